@@ -1,0 +1,415 @@
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports GeoDatenDLL
+
+
+
+Partial Public Class frmFavorites
+    Inherits System.Windows.Forms.Form
+
+    Private Class ShowPoints
+        Private Shared myPen As New Pen(Color.Black, 2), myFont As New Font("Arial", 10)
+        Private Shared g As Graphics
+        Private Shared br, ho As Single
+        Private Shared xa, xe, ya, ye As Single, xaP, xeP, yaP, yeP As Single
+        ''' <summary>
+        ''' Init must run before Kurve because it sets the plot margins that NtoX and PtoY use.
+        ''' </summary>
+        Friend Sub New(ByVal gr As Graphics, ByVal b As Single, ByVal h As Single, ByVal Origpts() As PointF, ByVal pts() As PointF, ByVal AvgPts As Single, ByVal KorAvg As Single)
+            g = gr : br = b : ho = h
+            Init(AvgPts, KorAvg)
+            Kurve(Origpts, pts)
+        End Sub
+        ''' <summary>
+        ''' ptsPix is sized from pts but filled from origpts as well, so origpts needs at least as
+        ''' many points as pts.
+        ''' </summary>
+        Private Sub Kurve(ByVal origpts() As PointF, ByVal pts() As PointF)
+            Dim i, nBlack As Integer
+            Dim ptsPix(pts.GetUpperBound(0)) As PointF
+            For i = 0 To ptsPix.GetUpperBound(0)
+                ptsPix(i).X = NtoX(origpts(i).X)
+                ptsPix(i).Y = PtoY(origpts(i).Y)
+            Next
+            For i = 0 To ptsPix.GetUpperBound(0)
+                ptsPix(i).X = NtoX(origpts(i).X)
+                ptsPix(i).Y = PtoY(origpts(i).Y)
+            Next
+            myPen.Width = 2.0F
+            g.DrawLines(myPen, ptsPix)
+            ' This needs at least three points, otherwise nBlack - 1 is negative. If both curves
+            ' agree at that point, the dashed corrected curve is not drawn.
+            nBlack = ptsPix.GetUpperBound(0) - 1
+            If origpts(nBlack - 1).Y = pts(nBlack - 1).Y Then Exit Sub
+            For i = 0 To ptsPix.GetUpperBound(0)
+                ptsPix(i).X = NtoX(pts(i).X)
+                ptsPix(i).Y = PtoY(pts(i).Y)
+            Next
+            For i = 0 To ptsPix.GetUpperBound(0)
+                ptsPix(i).X = NtoX(pts(i).X)
+                ptsPix(i).Y = PtoY(pts(i).Y)
+            Next
+            myPen.DashStyle = Drawing2D.DashStyle.Dash
+            g.DrawLines(myPen, ptsPix)
+            myPen.DashStyle = Drawing2D.DashStyle.Solid
+        End Sub
+        Private Sub Init(ByVal AvgPts As Double, ByVal korAvg As Double)
+            Dim b, e As Single
+            xe = br - g.MeasureString("A", myFont).Width * 1.5
+            ' The left margin is the width of a padded "1000" label, so the point labels fit left
+            ' of the frame.
+            xa = g.MeasureString("  1000   ", myFont).Width
+            ' The top margin of 2.5 text lines leaves room for the title. ya reuses the same
+            ' margin at the bottom for the % labels.
+            ye = 2.5 * g.MeasureString("A", myFont).Height
+
+            Dim titleStr As String = "Point Distribution over Number of Pilots in %"
+            Dim titleWidth As Single = g.MeasureString(titleStr, myFont).Width
+            Dim titleHeight As Single = g.MeasureString(titleStr, myFont).Height * 0.5
+            g.DrawString(titleStr, myFont, Brushes.Black, (br - titleWidth) / 2, titleHeight)
+
+            ya = ho - ye
+            xaP = 0 : xeP = 100 : yaP = 0 : yeP = 1000
+            g.DrawRectangle(myPen, xa, ye, xe - xa, ya - ye)
+            myPen.Width = 1.0F
+            ' A grid line is drawn every 50 points. Only multiples of 100 get a solid line and a
+            ' label; the others are dotted.
+            For P As Single = 0 To 1000 Step 50
+                e = PtoY(P)
+                If P Mod 100 = 0 Then
+                    g.DrawLine(myPen, xa, e, xe, e)
+                    g.DrawString(P.ToString, myFont, Brushes.Black, xa - g.MeasureString(P.ToString, myFont).Width - 5, e - g.MeasureString("A", myFont).Height * 0.4)
+                Else
+                    myPen.DashStyle = Drawing2D.DashStyle.Dot
+                    g.DrawLine(myPen, xa, e, xe, e)
+                    myPen.DashStyle = Drawing2D.DashStyle.Solid
+                End If
+            Next
+            For n As Single = 0 To 100 Step 10
+                b = NtoX(n)
+                g.DrawLine(myPen, b, ya, b, ye)
+                g.DrawString(n.ToString & "%", myFont, Brushes.Black, b - 0.5 * g.MeasureString(n.ToString & "%", myFont).Width, ya + 5)
+            Next
+            ''Durchschnittlinie
+            e = PtoY(CInt(AvgPts))
+            g.DrawLine(New Pen(Color.Red, 2), xa, e, xe, e)
+            ' A korAvg of 0 means no corrected average line is drawn.
+            If korAvg <> 0 Then
+                e = PtoY(korAvg)
+                Dim penR As New Pen(Color.Red, 2)
+                penR.DashStyle = Drawing2D.DashStyle.Dot
+                g.DrawLine(penR, xa, e, xe, e) : penR.Dispose()
+            End If
+        End Sub
+        Private Function PtoY(ByVal P As Single) As Single
+            ' This maps 0..1000 points onto ya (bottom) up to ye (top). For example, 500 lands
+            ' halfway between them.
+            PtoY = ya - (P * (ya - ye) / (yeP - yaP))
+        End Function
+        Private Function NtoX(ByVal n As Single) As Single
+            ' This maps 0..100 % of pilots onto xa..xe. For example, 50 gives the horizontal
+            ' middle.
+            NtoX = xa + n * (xe - xa) / (xeP - xaP)
+        End Function
+    End Class
+    Private Structure CSVID_Type
+        Dim Dat As String, ID As Long
+    End Structure
+    Private Structure Calcu
+        Dim i As Integer
+        Public Shared Imin As Double, Pvm, Pdm, F, Vo, D0 As Single
+    End Structure
+    Private Structure FavCheckFeld
+        Dim No As Integer
+        Dim Pilot As String
+        Dim CN As String
+        Dim RN As String
+        Dim Status As String
+        Dim File As String
+        Dim RaceID As String
+    End Structure
+    ''' <summary>
+    ''' Checks run in order: RaceID, then Status, then speed for "Finished" or distance for
+    ''' "Landed". Only the first mismatch is reported, and other statuses pass after the first two
+    ''' checks.
+    ''' </summary>
+    Private Function Check_CSVIGC(ByVal i As Integer, ByVal j As Integer) As Boolean
+        If FavCheck(i).RaceID <> FavCheck(j).RaceID Then
+            txtFileRaceID.Text &= FavCheck(i).Pilot & ": CSV and IGC: RaceID!" & vbNewLine
+            Return False
+        End If
+        If FavCheck(i).Status <> FavCheck(j).Status Then
+            txtFileRaceID.Text &= FavCheck(i).Pilot & ": CSV and IGC: Status!" & vbNewLine
+            Return False
+        End If
+        If FavCheck(i).Status = "Finished" Then
+            If Not VergleichSpeedOK(i, j) Then
+                txtFileRaceID.Text &= FavCheck(i).Pilot & ": CSV and IGC: Speed!" & vbNewLine
+                Return False
+            End If
+        ElseIf FavCheck(i).Status = "Landed" Then
+            If Not VergleichDistanceOK(i, j) Then
+                txtFileRaceID.Text &= FavCheck(i).Pilot & ": CSV and IGC: Distance!" & vbNewLine
+                Return False
+            End If
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The IGC entry j holds the flight plan lines; the CSV entry i holds the speed. Without an
+    ''' AverageSpeed= line Speed1 stays 0, so the check passes only when the CSV speed is also under
+    ''' 1.
+    ''' </summary>
+    Private Function VergleichSpeedOK(ByVal i As Integer, ByVal j As Integer) As Boolean
+        If IsNothing(Favo(j).FPL) Then Return False
+        Dim Speed1, Speed2 As Double
+        ' The search runs backwards, so the last AverageSpeed= line appended by the reader wins.
+        ' Substring(13) skips "AverageSpeed=".
+        For a As Integer = Favo(j).FPL.Length - 1 To 0 Step -1
+            If Favo(j).FPL(a).StartsWith("AverageSpeed=") Then
+                Dim Ss As String = Favo(j).FPL(a).Substring(13) : Speed1 = CDbl(Ss) : Exit For
+            End If
+        Next
+        Speed2 = Favo(i).Speed
+        ' A difference under 1 unit counts as a match, so rounding of the stored values is
+        ' tolerated.
+        If Math.Abs(Speed1 - Speed2) < 1 Then Return True Else Return False
+    End Function
+    Private Function VergleichDistanceOK(ByVal i As Integer, ByVal j As Integer) As Boolean
+        If IsNothing(Favo(j).FPL) Then Return False
+        Dim Dist1, Dist2 As Double
+        ' The last DistanceFlown= line wins. Substring(14) skips "DistanceFlown=".
+        For a As Integer = Favo(j).FPL.Length - 1 To 0 Step -1
+            If Favo(j).FPL(a).StartsWith("DistanceFlown=") Then
+                Dim Ds As String = Favo(j).FPL(a).Substring(14) : Dist1 = CDbl(Ds) : Exit For
+            End If
+        Next
+        Dist2 = Favo(i).Dist
+        If Math.Abs(Dist1 - Dist2) < 1 Then Return True Else Return False
+    End Function
+
+    Private Sub btnResetControl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnResetControl.Click
+        FavToControl()
+    End Sub
+
+    Private Sub mnuSplitClass_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSplitClass.Click
+        SplitInClasses()
+    End Sub
+
+    Private Sub mnuMNSExport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMNSExport.Click
+        If nFav = 0 Then MessageBox.Show("No Datas for export!") : Exit Sub
+        diaSaveFile.DefaultExt = "csv"
+        diaSaveFile.Filter = "csv files (*.csv)|*.csv|All files (*.*)|*.*" : diaSaveFile.FilterIndex = 1
+        If diaSaveFile.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        Dim FileName As String = diaSaveFile.FileName
+        SaveCSV(FileName) : MessageBox.Show("Datas saved in " & FileName)
+    End Sub
+
+    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFTRtoIGC.Click
+        ''Aufruf CoFliCo - Convert FTR 2 IGC
+        Try
+            ' Waiting is True, so the form blocks until the converter exits. Any failure is
+            ' reported as a missing install.
+            Shell(CondorPath & "CoFliCo.exe", AppWinStyle.NormalFocus, True)
+        Catch ex As Exception
+            MessageBox.Show("You must install 'CoFliCo' a program of Tom Becker into the Condor2 folder!")
+        End Try
+    End Sub
+End Class
+Public Class Favorite
+    Structure TData
+        Dim Dist As Single
+        Dim Time As Long
+        Dim Speed, mCR, mGN, mIAS, Vmet As Single
+        Dim DeltaGN As Single
+        Dim nLift, AltLift As Single
+        Dim DGN_Dist As Single
+        Dim Detour As Single
+        Dim Start As Long
+    End Structure
+    Public PfadDat, Dat As String
+    Public OK As Boolean, CN, RN, Pilot, Plane As String
+    Public Dist As Single, TaskStart As String, Zeit As String, Speed As Single, Penal As Integer, Finish As Boolean, Status As String, Points As Integer, TeamScore As Integer, Team As String, Index As String, Remark As String
+    Public FPL() As String, CheckPassed As Boolean
+    Public Data As TData
+    Private Declare Ansi Function Vali Lib "ValiCon.dll" Alias "Validate" (ByRef Datei As String) As Byte
+    Public Sub New(ByVal PfadDatei As String)
+        Dim inf As New FileInfo(PfadDatei), s, ss() As String, sePos, se, sk, sd2, sg, se2, si, se3 As Integer
+        ' OK stays False on every early exit and becomes True only after the whole file has been
+        ' read.
+        OK = False
+
+        ' Index is a String, so this stores "100".
+        Index = 100
+
+        ' FromFav and IGCCorrupt are set before the Track is built because its constructor reads
+        ' or sets them. FromFav is cleared again afterwards.
+        FromFav = True
+        IGCCorrupt = False
+
+        Dim f As New Track(PfadDatei, winIGC, -1)
+        If IGCCorrupt Then
+            MessageBox.Show("'" & inf.Name & "' is corrupt or not a CondorIGC!")
+            Exit Sub
+        End If
+        With f
+            With f.GlDat
+                Data.Dist = .Dist : Data.Time = .Time : Data.Speed = .speed
+                Data.mCR = .mCR : Data.mGN = .mGN : Data.mIAS = .mIAS : Data.Vmet = .Vmet
+                Data.DeltaGN = .DeltaGN : Data.AltLift = .AltLift : Data.nLift = .nLift
+                Data.DGN_Dist = .DGN_Dist : Data.Detour = .Detour : Data.Start = .Start
+            End With
+            FromFav = False
+
+            Dat = inf.Name : Remark = Dat & ": "
+            PfadDat = PfadDatei
+            Dim sr = New IO.StreamReader(inf.FullName)
+            s = sr.ReadLine() : s = sr.ReadLine()
+            ' The second line of the file must be exactly "HFFXA050".
+            If s <> "HFFXA050" Then
+                MessageBox.Show("Corrupt file format! Only Condor IGC-files are accepted!")
+                sr.Close() : Remark &= "No Condor IGC-file!" : Exit Sub
+            End If
+            Do
+                s = sr.ReadLine()
+                If IsNothing(s) Then
+                    sr.Close() : Remark &= "No Header information (Pilot, Glider, CN) found!" : Exit Sub
+                End If
+                If s.StartsWith("H") Then
+                    sePos = s.IndexOf("PILOT:") : If sePos <> -1 Then Pilot = s.Substring(sePos + 6)
+                    sePos = s.IndexOf("GLIDERTYPE:") : If sePos <> -1 Then Plane = s.Substring(sePos + 11)
+                    sePos = s.IndexOf("GLIDERID:") : If sePos <> -1 Then RN = s.Substring(sePos + 9)
+                    ' The header scan stops at COMPETITIONID, so PILOT, GLIDERTYPE and GLIDERID
+                    ' must come before it.
+                    sePos = s.IndexOf("COMPETITIONID:") : If sePos <> -1 Then CN = s.Substring(sePos + 14) : Exit Do
+                End If
+            Loop
+            Do
+                s = sr.ReadLine()
+                If IsNothing(s) Then
+                    sr.Close() : Remark &= "No Flighplan found!"
+                    MessageBox.Show("'" & Dat & "' contains no flightplan!")
+                    Exit Sub
+                End If
+                If s.StartsWith("LCONFPL") Then Exit Do
+            Loop
+            Do While s.StartsWith("LCONFPL")
+                If Not IsNothing(FPL) Then se = FPL.Length Else se = 0
+                ReDim Preserve FPL(se)
+                ' Substring(7) drops the "LCONFPL" prefix.
+                FPL(se) = s.Substring(7) : se += 1
+                s = sr.ReadLine()
+            Loop
+            If s.StartsWith("LCONFlightInfoRaceID") Then
+                ReDim Preserve FPL(FPL.Length)
+                ' Substring(14) drops "LCONFlightInfo" and keeps "RaceID…".
+                FPL(FPL.Length - 1) = s.Substring(14)
+            End If
+            Do
+                s = sr.ReadLine()
+                If IsNothing(s) Then
+                    sr.Close() : Remark &= "No FlighInfo found!" : Exit Sub
+                End If
+                If s.StartsWith("LCONFlightInfo") Then Exit Do
+            Loop
+            Do
+                If s.StartsWith("LCONFlightInfoTaskTime=") Then
+                    sk = s.IndexOf("=") + 1 : Zeit = s.Substring(sk)
+
+                    ' For MAT with MAType 2 the task time is recomputed from f.Ti1. This relies on
+                    ' the TaskStart line coming before TaskTime.
+                    If FavTask = "MAT" AndAlso f.MAType = 2 Then
+                        Zeit = SekToHHMMSS(f.Ti1 - HHMMSStoSek(TaskStart))
+                    End If
+                ElseIf s.StartsWith("LCONFlightInfoTaskStart=") Then
+                    sd2 = s.IndexOf("=") + 1 : TaskStart = s.Substring(sd2)
+                ElseIf s.StartsWith("LCONFlightInfoPlayerStatus=") Then
+                    sg = s.IndexOf("=") + 1 : Status = s.Substring(sg)
+
+                    ' For MAT with MAType 2 the status follows the track, not the file: Ti1 = 0
+                    ' gives "Landed", otherwise "Finished". "Crashed" is kept.
+                    If FavTask = "MAT" AndAlso f.MAType = 2 AndAlso Status <> "Crashed" Then
+                        If f.Ti1 = 0 Then
+                            Status = "Landed"
+                        Else
+                            Status = "Finished"
+                        End If
+                    End If
+
+                    If Status = "Finished" Then
+                        Finish = True
+                    Else
+                        Finish = False
+                    End If
+                ElseIf s.StartsWith("LCONFlightInfoDistanceFlown=") Then
+                    se2 = s.IndexOf("=") + 1
+                    ss = s.Substring(se2).Split : Dist = Val(ss(0))
+                    ' 1.851996 converts nautical miles to km. For example, 100 nm becomes 185.2.
+                    If ss.Length > 1 Then If ss(1) = "nm" Then Dist = Math.Round(Dist * 1.851996, 2)
+                    ' The file's distance is stored before Dist may be replaced by the track
+                    ' distance, so the CSV comparison uses the logged value.
+                    ReDim Preserve FPL(FPL.Length)
+                    FPL(FPL.Length - 1) = "DistanceFlown=" & Dist
+
+                    ' Status must already have been read for this to apply to non-finishers.
+                    If Status <> "Finished" And Not CondorScore Then Dist = Math.Round(Data.Dist, 2)
+
+                    If FavTask = "AAT" Or FavTask = "MAT" Then Dist = Math.Round(Data.Dist, 2)
+                ElseIf s.StartsWith("LCONFlightInfoAverageSpeed=") Then
+                    se3 = s.IndexOf("=") + 1
+                    ss = s.Substring(se3).Split : Speed = Val(ss(0))
+                    If ss.Length > 1 Then If ss(1) = "kts" Then Speed = Math.Round(Speed * 1.851996, 2)
+                    ReDim Preserve FPL(FPL.Length)
+                    FPL(FPL.Length - 1) = "AverageSpeed=" & Speed
+
+                    ' For AAT/MAT the speed is distance over the longer of flown time and minimum
+                    ' time. For example, 300 km in 2:30:00 with a 3:00:00 minimum gives 300 /
+                    ' 10800 × 3600 = 100.
+                    If FavTask = "AAT" Or FavTask = "MAT" Then
+                        If HHMMSStoSek(Zeit) < HHMMSStoSek(FavMinTime) Then
+                            Speed = Dist / HHMMSStoSek(FavMinTime) * 3600
+                        Else
+                            Speed = Dist / HHMMSStoSek(Zeit) * 3600
+                        End If
+                    End If
+
+                ElseIf s.StartsWith("LCONFlightInfoPenaltyPoints=") Then
+                    si = s.IndexOf("=") + 1 : Penal = Val(s.Substring(si))
+                ElseIf s.StartsWith("LCONFlightInfoFinished=") Then
+                    se3 = s.IndexOf("=") + 1
+                    If CDbl(s.Substring(se3)) = 1 Then
+                        Finish = True
+                    Else
+                        Finish = False
+                    End If
+                    ' A Finished= line overrides any earlier status and finish flag.
+                    If Finish Then Status = "Finished" Else Status = "No finish"
+                ElseIf s.StartsWith("LCONFlightInfoGhostCount=") Then
+                    ReDim Preserve FPL(FPL.Length)
+                    FPL(FPL.Length - 1) = s.Substring(14)
+                End If
+
+                s = sr.ReadLine()
+                If IsNothing(s) Then Exit Do
+            Loop
+            sr.Close()
+            ' Non-finishers always end with speed 0, whatever the file or the AAT/MAT formula
+            ' gave.
+            If Finish = False Then Speed = 0
+            OK = True
+        End With
+    End Sub
+    Public Sub New(ByVal CNr As String, ByVal RNr As String, ByVal PilotNa As String, ByVal Glider As String, ByVal Distance As Single, ByVal TaskZeit As String, ByVal Geschw As Single, ByVal Penalty As Integer, ByVal Pts As Integer, ByVal StatusFlight As String, ByVal TeamscoreP As String, ByVal TeamP As String)
+        CN = CNr : Pilot = PilotNa : Plane = Glider : Dist = Distance : Zeit = TaskZeit : Speed = Geschw : Penal = Penalty : Points = Pts : Status = StatusFlight
+        If Status = "Finished" Then Finish = True Else Finish = False
+        RN = RNr
+        ' An empty team score becomes 0. Any other text is converted implicitly to Integer.
+        If TeamscoreP = "" Then TeamScore = 0 Else TeamScore = TeamscoreP
+        Team = TeamP
+        OK = True
+    End Sub
+    Private Function Vergleich(ByVal s1 As String, ByVal s2 As String) As Boolean
+        If s1 = s2 Then Return True Else Return False
+    End Function
+End Class
