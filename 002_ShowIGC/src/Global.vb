@@ -55,6 +55,10 @@ Public Class [Global]
     Public Shared FavTask As String
     Public Shared FavMinTime As String
     Public Shared MATask As Boolean
+    Public Enum MATS
+        _1 = 1
+        _2 = 2
+    End Enum
     Public Shared TaskType As String
     Public Shared MinTime As Long
     Public Shared IGCCorrupt As Boolean

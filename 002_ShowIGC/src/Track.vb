@@ -1097,7 +1097,7 @@ Public Class Track
     Public Water As Double
     Public WaterOrigin As Double
     Public FixedMass As Double
-    Public Plane As GD_dll.GD_Plane
+    Public Property Plane As GD_dll.GD_Plane
     Public mFL As Double
     Public WPs() As WP
     Private MATWPs() As WP
