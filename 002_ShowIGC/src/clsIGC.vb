@@ -61,11 +61,9 @@ Public Class clsIGC
             ReDim Preserve Fixes(u)
             Fixes(u).Time = Start + u * s
             ReadBRLA(r, Fixes(u))
-            ' Exits only when the sample time equals Finish exactly; otherwise sampling runs to
-            ' end of file.
-            If Start + u * s = Finish Then Exit Do
-            ' The next sample is 60 lines on; Time comes from u and s, not from the record.
-            For v = 1 To 60
+            If Start + u * s >= Finish Then Exit Do
+            ' The next sample is s lines (one fix a second) on; Time comes from u and s, not from the record.
+            For v = 1 To s
                 r = oStreamReader.ReadLine
             Next
         Loop Until oStreamReader.EndOfStream
