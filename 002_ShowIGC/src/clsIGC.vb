@@ -62,10 +62,10 @@ Public Class clsIGC
             Fixes(u).Time = Start + u * s
             ReadBRLA(r, Fixes(u))
             If Start + u * s >= Finish Then Exit Do
-            ' The next sample is s lines (one fix a second) on; Time comes from u and s, not from the record.
-            For v = 1 To s
+            ' The next sample is the B record at the next stamped time.
+            Do
                 r = oStreamReader.ReadLine
-            Next
+            Loop Until r.StartsWith("B" & frmTeamFlight.Tohhmmss(Start + (u + 1) * s)) OrElse oStreamReader.EndOfStream
         Loop Until oStreamReader.EndOfStream
     End Sub
 
