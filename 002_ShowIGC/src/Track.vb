@@ -523,7 +523,7 @@ Public Class Track
         End With
     End Sub
     Public Sub WpZeit(ByVal WPNr As Integer)
-        WpZeit(WPNr, 0, 0)
+        WpZeit(WPNr, 0, Math.Min(3, iFinish))
     End Sub
     Public Sub WpZeit(ByVal WPNr As Integer, ByVal Startzeit As Integer, ByVal Nr As Integer)
         Dim Dist As Single
