@@ -130,7 +130,13 @@ Partial Class Track
         For i As Integer = iStart + 1 To iFinish
             WpZeit(i)
         Next
-        WpZeit(iStart)
+        ' The simulator's own start time, when the file has it, lets the start be searched back
+        ' from the first point reached after it.
+        If IsDate(CoStartzeit) Then
+            WpZeit(iStart, CInt(HHMMSStoSek(CoStartzeit)), iStart + 1)
+        Else
+            WpZeit(iStart)
+        End If
         For i As Integer = iStart + 1 To iFinish
             WpZeit(i)
         Next

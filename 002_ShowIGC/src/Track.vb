@@ -844,7 +844,7 @@ Public Class Track
             ' the farthest fix from it. Ti1 = 0 marks the task as unfinished for later code.
             If [Global].MATask Then
                 For j = iAnf To NFix - 1
-                    Kurs(Fixes(j).Br, Fixes(j).La, WPs(iLast).BrSng, WPs(iLast).LaSng, Dist)
+                    Kurs(Fixes(j).Br, Fixes(j).La, GradToDez(WPs(iLast).Br), GradToDez(WPs(iLast).La), Dist)
                     If Dist > maxDist Then
                         maxDist = Dist
                         Ti2 = Fixes(j).Ti
