@@ -1,4 +1,5 @@
 Imports ShowIGC
+Imports ShowIGC.Global
 
 Public Class FormsTests
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "frm" & Guid.NewGuid.ToString("N"))
@@ -14,7 +15,7 @@ Public Class FormsTests
     Private Function Igc(name As String, start As Integer, lon As Single, alt As Integer, climb As Integer) As String
         Dim w As New List(Of String) From {"AXXXSIM", "HFFXA050", "HFPLTPILOT:P " & name, "HFCIDCOMPETITIONID:" & name,
             "LCONFlightInfoTaskStart=" & Hms(start), "LCONFlightInfoTaskTime=00:10:00"}
-        For t = start - 120 To start + 900
+        For t As Integer = start - 120 To start + 900
             Dim m As Integer = CInt(Math.Round((46 + (t - start) * 0.0002) * 60000)), l As Integer = CInt(Math.Round(lon * 60000))
             w.Add("B" & Hms(t).Replace(":", "") & (m \ 60000).ToString("00") & (m Mod 60000).ToString("00000") & "N" &
                   (l \ 60000).ToString("000") & (l Mod 60000).ToString("00000") & "EA" & (alt + climb * (t - start) \ 60).ToString("00000") & "00000")
@@ -58,5 +59,42 @@ Public Class FormsTests
         Assert.True([Global].winTFOpen)
         f.Close()
         Assert.False([Global].winTFOpen)
+    End Sub
+
+    <Fact>
+    Public Sub M13_FlightDatasShowTheChosenTrackAndPoint()
+        [Global].FromFav = False : [Global].TaskType = "Racing" : [Global].IGCCorrupt = False
+        Dim r As New Track(IgcData.Write(Path.Combine(Dir, "r.igc")), Nothing, 0)
+        Tr(0) = r
+        Tr(1) = New Track(IgcData.Write(Path.Combine(Dir, "b.igc"), finished:=False, pilot:="Eva Roth", cn:="ER"), Nothing, 1)
+        r.FlightDatas(0)
+        Dim f As frmFlightDat = Application.OpenForms.OfType(Of frmFlightDat).Last
+        Try
+            Assert.Equal(r.iStart, f.liTps.SelectedIndex)
+            Assert.Equal({"Hans Meier", "LS8", "50 kg", Math.Round(r.Strecke, 2) & " km", Math.Round(r.Speed, 2) & " km/h"}, f.lblTrack.Text.Split({vbCrLf}, StringSplitOptions.None))
+            f.liTps.SelectedIndex = 4
+            Dim v As Double = Math.Round((r.WPs(4).e - r.WPs(3).e) / (r.WPs(4).ti - r.WPs(3).ti) * 3600, 2)
+            Dim p() As String = f.lblTp.Text.Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Equal({SekToHHMMSS(r.WPs(4).ti), r.WPs(4).Alt & " m", Math.Round(r.WPs(4).e, 2) & " km", v & " km/h"}, p.Take(4))
+            Assert.Equal(Math.Round(r.WPs(4).Vmet, 3) & " m/s", p(8))
+            ' Blue landed out before the finish: its finish has no time.
+            f.coTrack.SelectedIndex = 1
+            Assert.StartsWith("Eva Roth", f.lblTrack.Text)
+            Assert.StartsWith("00:00:00" & vbCrLf, f.lblTp.Text)
+        Finally
+            f.Close()
+            Tr(0) = Nothing : Tr(1) = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PolarOfTheGliderGivesVmetAndDeltaGN()
+        [Global].FromFav = False : [Global].TaskType = "Racing" : [Global].IGCCorrupt = False
+        ' The test glider sinks 0.5 m/s at 108 km/h, less than the LS8's polar: the air rose.
+        Dim t As New Track(IgcData.Write(Path.Combine(Dir, "r.igc")), Nothing, 0)
+        Assert.NotNull(t.Plane)
+        Assert.InRange(t.Vmet, 0.1, 0.5)
+        Assert.InRange(t.DeltaGN, 10, 30)
+        Assert.InRange(t.WPs(t.iFinish).Vmet, 0.1, 0.5)
     End Sub
 End Class

@@ -216,7 +216,7 @@ Public Class Track
     ''' name comparison. Returns Nothing when the folder or the file is missing.
     ''' </summary>
     Private Function GetPlane(ByVal Name As String) As GD_dll.GD_Plane
-        Dim Pfad As String = My.Application.Info.DirectoryPath & "\Datas"
+        Dim Pfad As String = My.Application.Info.DirectoryPath & IO.Path.DirectorySeparatorChar & "Datas"
         Dim di As New System.IO.DirectoryInfo(Pfad)
         Dim fi() As System.IO.FileInfo
         If Not di.Exists Then
@@ -224,7 +224,7 @@ Public Class Track
         Else
             fi = di.GetFiles("*.pol")
             For i As Integer = 0 To fi.Length - 1
-                If fi(i).Name = Name & ".pol" Then Return New GD_dll.GD_Plane(Pfad & "\" & fi(i).Name)
+                If fi(i).Name = Name & ".pol" Then Return New GD_dll.GD_Plane(Pfad & IO.Path.DirectorySeparatorChar & fi(i).Name)
             Next
             Return Nothing
         End If
