@@ -28,7 +28,7 @@ Public Class SCI64Tests
         clsKoordinaten.InitKoordinaten(trn)
         Dim mx = clsKoordinaten.GetMaxX, my = clsKoordinaten.GetMaxY
         Dim s = mx & "," & my
-        For Each c In {({0F, 0F}), ({0F, my}), ({mx, 0F}), ({mx, my})}
+        For Each c As Single() In {({0F, 0F}), ({0F, my}), ({mx, 0F}), ({mx, my})}
             Dim br, la As Single
             clsKoordinaten.CoXYToBrLa(c(0), c(1), br, la)
             s &= "," & Str(la) & "," & Str(br)

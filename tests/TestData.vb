@@ -26,7 +26,7 @@ Public Module TestData
             w.Write(zone) : w.Write(New Byte(2) {})
             w.Write(CByte(AscW(ns))) : w.Write(New Byte(2) {})
             Dim h(xPix * yPix * 2 - 1) As Byte
-            For c = 1 To xPix
+            For c As Integer = 1 To xPix
                 For r = 1 To yPix
                     Dim k = ((c - 1) * yPix + r - 1) * 2
                     h(k) = CByte(Ground(c, r) And 255) : h(k + 1) = CByte(Ground(c, r) >> 8)
