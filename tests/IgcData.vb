@@ -5,52 +5,53 @@ Imports System.Drawing
 ''' <summary>
 ''' Writes IGC files as the simulator writes them: "HFFXA050" as line 2, the H header, C task
 ''' records (takeoff, start, turnpoints, finish, landing), the LCONFPL flight plan, the
-''' LCONFlightInfo lines and 2-second B fixes. The glider takes off at 11:30:00 from a 300 m field,
+''' LCONFlightInfo lines and 2-second B fixes, all inside TestData's default landscape. The glider takes off at 11:30:00 from a 300 m field,
 ''' circles up to 1500 m, crosses the start line, climbs again at every turnpoint and glides at
 ''' 30 m/s sinking 0.5 m/s.
 ''' Kinds: "Race" (start, A, B, finish), "AAT" (areas of 20 km around A and B, turned 10 km short of
 ''' A's centre), "MAT" (assigned A, B, C, then back into A before the finish).
 ''' </summary>
 Public Module IgcData
-    Public ReadOnly T As PointF = New PointF(46.0F, 14.0F)     ' takeoff and landing (lat, lon)
-    Public ReadOnly S As PointF = New PointF(46.05F, 14.0F)    ' start
-    Public ReadOnly A As PointF = New PointF(46.3F, 14.0F)
-    Public ReadOnly B As PointF = New PointF(46.3F, 14.35F)
-    Public ReadOnly C As PointF = New PointF(46.05F, 14.35F)
-    Public ReadOnly F As PointF = New PointF(46.01F, 14.0F)    ' finish
+    Public ReadOnly Takeoff As PointF = New PointF(47.1F, 10.6F)     ' takeoff and landing (lat, lon)
+    Public ReadOnly StartPt As PointF = New PointF(47.15F, 10.6F)    ' start
+    Public ReadOnly TpA As PointF = New PointF(47.4F, 10.6F)
+    Public ReadOnly TpB As PointF = New PointF(47.4F, 10.95F)
+    Public ReadOnly TpC As PointF = New PointF(47.15F, 10.95F)
+    Public ReadOnly FinishPt As PointF = New PointF(47.11F, 10.6F)    ' finish
     ''' <summary>The turn point of the area task, 10 km short of A towards the start.</summary>
-    Public ReadOnly A10 As PointF = New PointF(46.3F - 10 / 111.2F, 14.0F)
-    Public Const Ground As Integer = 300
+    Public ReadOnly TpA10 As PointF = New PointF(47.4F - 10 / 111.2F, 10.6F)
+    Public Const FieldAlt As Integer = 300
 
     Private Fx As List(Of String)
     Private Tm As Integer
     Private Pos As PointF
     Private Alt As Single
-    Private StartTime, FinishTime As Integer
+    ''' <summary>Times (s of day) of the last written flight's fixes at the start and the finish point.</summary>
+    Public StartTime, FinishTime As Integer
 
     ''' <summary>
-    ''' Writes one flight. finished = False lands out halfway from A to B. plan: extra or changed
+    ''' Writes one flight. finished = False lands out halfway from TpA to TpB. plan: extra or changed
     ''' flight-plan lines "Key=Value", separated by "|".
     ''' </summary>
     Public Function Write(path As String, Optional kind As String = "Race", Optional finished As Boolean = True,
                           Optional pilot As String = "Hans Meier", Optional cn As String = "AB",
                           Optional glider As String = "LS8", Optional plan As String = "") As String
-        Dim pts As New List(Of PointF) From {T, S, A, B}
-        If kind = "MAT" Then pts.Add(C)
-        pts.Add(F) : pts.Add(T)
-        Fx = New List(Of String) : Tm = 11 * 3600 + 30 * 60 : Pos = T : Alt = Ground
+        Dim pts As New List(Of PointF) From {Takeoff, StartPt, TpA, TpB}
+        If kind = "MAT" Then pts.Add(TpC)
+        pts.Add(FinishPt) : pts.Add(Takeoff)
+        Fx = New List(Of String) : Tm = 11 * 3600 + 30 * 60 : Pos = Takeoff : Alt = FieldAlt
         StartTime = 0 : FinishTime = 0
         Stand(60)
         Climb(1500)
-        FlyTo(S) : StartTime = Tm
-        FlyTo(If(kind = "AAT", A10, A)) : Climb(1500)
+        FlyTo(StartPt) : StartTime = Tm - 2
+        FlyTo(If(kind = "AAT", TpA10, TpA)) : Climb(1500)
         If finished Then
-            FlyTo(B) : Climb(1500)
-            If kind = "MAT" Then FlyTo(C) : Climb(1500) : FlyTo(A) : Climb(1500)
-            FlyTo(F) : FinishTime = Tm
-            FlyTo(T, Ground)
+            FlyTo(TpB) : Climb(1500)
+            If kind = "MAT" Then FlyTo(TpC) : Climb(1500) : FlyTo(TpA) : Climb(1500)
+            FlyTo(FinishPt) : FinishTime = Tm - 2
+            FlyTo(Takeoff, FieldAlt)
         Else
-            FlyTo(New PointF((A.X + B.X) / 2, (A.Y + B.Y) / 2), Ground)
+            FlyTo(New PointF((TpA.X + TpB.X) / 2, (TpA.Y + TpB.Y) / 2), FieldAlt)
         End If
         Stand(60)
 
@@ -98,11 +99,11 @@ Public Module IgcData
     End Function
 
     Private Function Name(p As PointF) As String
-        If p = T Then Return "Field"
-        If p = S Then Return "Start"
-        If p = F Then Return "Finish"
-        If p = A Then Return "Alpha"
-        If p = B Then Return "Bravo"
+        If p = Takeoff Then Return "Field"
+        If p = StartPt Then Return "Start"
+        If p = FinishPt Then Return "Finish"
+        If p = TpA Then Return "Alpha"
+        If p = TpB Then Return "Bravo"
         Return "Charlie"
     End Function
 

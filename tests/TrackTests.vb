@@ -1,33 +1,185 @@
 Imports ShowIGC
 
+''' <summary>New Track(file, form, nr) on IGC files that IgcData writes, and the rows built from it.</summary>
 Public Class TrackTests
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "trk" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(Dir)
         [Global].FromFav = False
+        [Global].FavTask = Nothing
         [Global].TaskType = "Racing"
         [Global].IGCCorrupt = False
+        [Global].fiTRN = Nothing
+        [Global].UTC = True
     End Sub
 
-    Private Shared Function Km(p As Drawing.PointF, q As Drawing.PointF) As Single
-        Dim d As Single
-        Track.Kurs(p.X, p.Y, q.X, q.Y, d)
-        Return d
+    Private Shared Function Km(ParamArray p() As Drawing.PointF) As Single
+        Dim d, s As Single
+        For i = 1 To p.Length - 1
+            Track.Kurs(p(i - 1).X, p(i - 1).Y, p(i).X, p(i).Y, d)
+            s += d
+        Next
+        Return s
+    End Function
+
+    Private Function Read(kind As String, Optional finished As Boolean = True) As Track
+        Return New Track(IgcData.Write(Path.Combine(Dir, kind & finished & ".igc"), kind, finished), Nothing, 0)
+    End Function
+
+    ''' <summary>The report (Ausgabe.c) of one track as the main window shows it: headline and summary.</summary>
+    Private Shared Function Report(t As Track) As String
+        [Global].Tr = {t, Nothing, Nothing}
+        [Global].VisibleRedBlueGreen = {True, False, False}
+        [Global].ShowActual = True : [Global].ShowSummary = True : [Global].ShowSection = False : [Global].SpecSect = False
+        Using f As New frmShowIGC
+            Dim a As New Ausgabe(f)
+            a.c(f.txtBox, t.Ti1 - 600)
+            Return f.txtBox.Text
+        End Using
+    End Function
+
+    Private Shared Function Row(report As String, label As String) As String
+        Return report.Split({vbCrLf}, StringSplitOptions.None).SkipWhile(Function(l) Not l.StartsWith("SUMMARY")).First(Function(l) l.StartsWith(label)).Substring(10).Trim
     End Function
 
     <Fact>
-    Public Sub RaceThatFinishes()
-        Dim t As New Track(IgcData.Write(Path.Combine(Dir, "r.igc")), Nothing, 0)
+    Public Sub RaceThatFinishes_TimesDistanceSpeedGroundAndReport()
+        ' The polar beside the program (xunit runs a shadow copy of it).
+        Dim datas = Path.Combine(ShowIGC.My.MyProject.Application.Info.DirectoryPath, "Datas")
+        Directory.CreateDirectory(datas)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Datas", "LS8.pol"), Path.Combine(datas, "LS8.pol"), True)
+        [Global].fiTRN = TestData.MakeTrn(Dir, "Sc")
+        clsKoordinaten.InitKoordinaten([Global].fiTRN)
+        Dim t = Read("Race")
         Assert.False([Global].IGCCorrupt)
-        Assert.Equal("Hans Meier", t.Pilot)
-        Assert.Equal("LS8", t.Flugzeug)
-        Assert.Equal("AB", t.WBKz)
+        Assert.True([Global].Condor)
+        Assert.Equal({"Hans Meier", "LS8", "AB", "D-AB"}, {t.Pilot, t.Flugzeug, t.WBKz, t.DNr})
+        Assert.Equal({"Field", "Start", "Alpha", "Bravo", "Finish", "Field"}, t.WPs.Select(Function(w) w.Na))
         Assert.Equal(4, t.iFinish)
-        Dim e As Single = Km(IgcData.S, IgcData.A) + Km(IgcData.A, IgcData.B) + Km(IgcData.B, IgcData.F)
+        Assert.Equal(IgcData.Hms(IgcData.StartTime), t.CoStartzeit)
+        Assert.InRange(t.Ti0, IgcData.StartTime - 2, IgcData.StartTime)
+        Assert.InRange(t.Ti1, IgcData.FinishTime - 2, IgcData.FinishTime + 2)
+        Dim e = Km(IgcData.StartPt, IgcData.TpA, IgcData.TpB, IgcData.FinishPt)
         Assert.Equal(e, t.Strecke, 1)
         Assert.Equal(100.0F, t.StrePro, 1)
-        Dim s = File.ReadAllLines(t.Datei)
-        Console.WriteLine("Ti0 " & [Global].SekToHHMMSS(t.Ti0) & " Ti1 " & [Global].SekToHHMMSS(t.Ti1) & " v " & t.Speed & " e " & e)
+        Assert.Equal(e / (t.Ti1 - t.Ti0) * 3600, t.Speed, 2)
+        ' Ground level from the landscape under the first fix, as TestData wrote it.
+        Assert.Equal(TestData.Ground(CInt(t.Fixes(0).x / 200), CInt(t.Fixes(0).y / 200)), t.Fixes(0).HoGL)
+        Assert.Equal(0.0F, t.Fixes(0).vabs)
+        Assert.Equal(2, t.DeltaFix)
+        Assert.Equal(2, t.nCircle)
+        Assert.NotNull(t.Plane)
+        Assert.NotEqual(0.0, t.Vmet)
+
+        Dim r = Report(t)
+        Assert.StartsWith("Task: Race", r)
+        Assert.Equal(Math.Round(e, 1).ToString, Row(r, "Dist.:"))
+        Assert.Equal([Global].SekToHHMMSS(t.Ti1 - t.Ti00), Row(r, "Time:"))
+        Assert.Equal(Math.Round(t.Strecke / (t.Ti1 - t.Ti00) * 3600, 2).ToString, Row(r, "V:"))
+    End Sub
+
+    <Fact>
+    Public Sub Outlanding_DistanceToTheLandingAndNoSpeed()
+        Dim t = Read("Race", False)
+        Dim e = Km(IgcData.StartPt, IgcData.TpA) + Km(IgcData.TpA, IgcData.TpB) / 2
+        Assert.Equal(e, t.Strecke, 0)
+        Assert.True(t.StrePro < 50)
+        Assert.Equal(0.0F, t.Speed)
+        Assert.Equal(0, t.WPs(t.iFinish).ti)
+        ' The flight ends where the glider stopped.
+        Assert.Equal(0.0F, t.Fixes(t.FindeIx(t.Ti1)).vabs)
+        Assert.NotEqual(0.0F, t.Fixes(t.FindeIx(t.Ti1) - 1).vabs)
+        Dim r = Report(t)
+        Assert.Equal(Math.Round(t.Strecke, 1).ToString, Row(r, "Dist.:"))
+        Assert.Equal("", Row(r, "V:"))
+    End Sub
+
+    <Fact>
+    Public Sub AreaTask_DistanceThroughTheTurnInTheAreaAndSpeedOverMinTime()
+        [Global].TaskType = "AAT" : [Global].MinTime = 3 * 3600
+        Dim t = Read("AAT")
+        Assert.True(t.AATask)
+        Assert.Equal(3 * 3600, t.AATime)
+        Dim e = Km(IgcData.StartPt, IgcData.TpA10, IgcData.TpB, IgcData.FinishPt)
+        Assert.InRange(t.Strecke, e - 0.1, e + 0.6)
+        Assert.True(t.Ti1 - t.Ti00 < t.AATime)
+        Dim r = Report(t)
+        Assert.StartsWith("Task: AAT, MinTime: 03:00:00", r)
+        Assert.Equal(Math.Round(t.Strecke / t.AATime * 3600, 2).ToString, Row(r, "V:"))
+    End Sub
+
+    <Fact>
+    Public Sub MinimumTimeTask_PointFlownAfterTheLastAssignedIsAdded()
+        [Global].TaskType = "MAT" : [Global].MinTime = 3 * 3600
+        Dim t = Read("MAT")
+        Assert.True([Global].MATask)
+        Assert.Equal(1, t.MAType)
+        Assert.Equal({"Field", "Start", "Alpha", "Bravo", "Charlie", "Alpha", "Finish", "Field"}, t.WPs.Select(Function(w) w.Na))
+        Assert.Equal(6, t.iFinish)
+        For i = 2 To 6
+            Assert.True(t.WPs(i).ti > t.WPs(i - 1).ti)
+        Next
+        Assert.Equal(t.WPs(6).ti, t.Ti1)
+        Assert.Equal(Km(IgcData.StartPt, IgcData.TpA, IgcData.TpB, IgcData.TpC, IgcData.TpA, IgcData.FinishPt), t.WPs(6).e, 1)
+        Assert.StartsWith("Task: MAT1, MinTime: 03:00:00", Report(t))
+    End Sub
+
+    <Fact>
+    Public Sub MinimumTimeTaskOutlanded_DistanceFromTheLastPointReached()
+        [Global].TaskType = "MAT" : [Global].MinTime = 3 * 3600
+        Dim t = Read("MAT", False)
+        Dim e = Km(IgcData.StartPt, IgcData.TpA) + Km(IgcData.TpA, IgcData.TpB) / 2
+        Assert.Equal(e, t.Strecke, 0)
+    End Sub
+
+    <Fact>
+    Public Sub CorruptFile_SetsIGCCorruptAndFavoriteSaysSo()
+        Dim f = Path.Combine(Dir, "bad.igc")
+        File.WriteAllText(f, "AXXX" & vbCrLf & "HFFXA050" & vbCrLf & "B12x" & vbCrLf)
+        Dim t As New Track(f, Nothing, 0)
+        Assert.True([Global].IGCCorrupt)
+        Using d As New Dialogs
+            Dim fav As New Favorite(f)
+            Assert.False(fav.OK)
+            Assert.Contains(d.Texts, Function(x) x.Contains("'bad.igc' is corrupt or not a CondorIGC!"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Favorite_RowFromTheFileAndTheTrack()
+        Dim fav As New Favorite(IgcData.Write(Path.Combine(Dir, "f.igc"), pilot:="Eva Berg", cn:="XY"))
+        Assert.True(fav.OK)
+        Assert.Equal({"Eva Berg", "XY", "LS8", "D-XY", "Finished"}, {fav.Pilot, fav.CN, fav.Plane, fav.RN, fav.Status})
+        Assert.True(fav.Finish)
+        Dim e = Km(IgcData.StartPt, IgcData.TpA, IgcData.TpB, IgcData.FinishPt)
+        Assert.Equal(e, fav.Data.Dist, 1)
+        Assert.Equal(e / fav.Data.Time * 3600, fav.Data.Speed, 2)
+        Assert.InRange(fav.Data.Start, IgcData.StartTime - 2, IgcData.StartTime)
+        Assert.Contains("Water=50", fav.FPL)
+        Assert.Contains("RaceID=4711", fav.FPL)
+    End Sub
+
+    <Fact>
+    Public Sub Competition_ReadAllFlightsBuildsRowsAndPoints()
+        Dim task = Path.Combine(Application.StartupPath, "Competition", "Cup", "Day1")
+        Directory.CreateDirectory(task)
+        IgcData.Write(Path.Combine(task, "a.igc"), pilot:="Eva Berg")
+        IgcData.Write(Path.Combine(task, "b.igc"), finished:=False, pilot:="Tom Kurz", cn:="TK")
+        Try
+            Using f As New frmCompetition
+                f.Show()
+                f.mnuReadTask.PerformClick()
+                Dim rows = f.dsFluege.Tables("tbFluege").Select("Task = 'Day1'", "No")
+                Assert.Equal(2, rows.Length)
+                Assert.Equal({"a.igc", "Eva Berg", "LS8"}, {rows(0)("File"), rows(0)("Pilot"), rows(0)("Plane")})
+                Assert.Equal(100.0F, CSng(rows(0)("Dist%")), 1)
+                Assert.True(CSng(rows(0)("Speed")) > 0 And CSng(rows(1)("Speed")) = 0)
+                Assert.True(CInt(rows(0)("TotPts")) > CInt(rows(1)("TotPts")))
+                f.Close()
+            End Using
+        Finally
+            Directory.Delete(Path.Combine(Application.StartupPath, "Competition"), True)
+        End Try
     End Sub
 End Class

@@ -129,7 +129,7 @@ Public Class frmCompetition
         Dim zeile As DataRow
         Try
             zeile = tb.NewRow
-            Datei = Datei.Substring(Datei.LastIndexOf("\") + 1)
+            Datei = Datei.Substring(Datei.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
             zeile("No") = No + 1
             zeile("File") = Datei
             zeile("Task") = Task
