@@ -12,6 +12,7 @@ Public Class TrackTests
         [Global].IGCCorrupt = False
         [Global].fiTRN = Nothing
         [Global].UTC = True
+        [Global].TPSector = False
     End Sub
 
     Private Shared Function Km(ParamArray p() As Drawing.PointF) As Single
@@ -112,6 +113,7 @@ Public Class TrackTests
     <Fact>
     Public Sub MinimumTimeTask_PointFlownAfterTheLastAssignedIsAdded()
         [Global].TaskType = "MAT" : [Global].MinTime = 3 * 3600
+        [Global].TPSector = True
         Dim t = Read("MAT")
         Assert.True([Global].MATask)
         Assert.Equal(1, t.MAType)
@@ -119,6 +121,12 @@ Public Class TrackTests
         Assert.Equal(6, t.iFinish)
         For i = 2 To 6
             Assert.True(t.WPs(i).ti > t.WPs(i - 1).ti)
+        Next
+        ' Timed again after InitAAWPs stored their full circles as Angle 0: still where the
+        ' glider entered the 3 km cylinder.
+        For i = 2 To 5
+            Dim p = t.Fixes(t.WPs(i).FixNr)
+            Assert.InRange(Km(New Drawing.PointF(p.Br, p.La), New Drawing.PointF(Track.GradToDez(t.WPs(i).Br), Track.GradToDez(t.WPs(i).La))), 2.9, 3.0)
         Next
         Assert.Equal(t.WPs(6).ti, t.Ti1)
         Assert.Equal(Km(IgcData.StartPt, IgcData.TpA, IgcData.TpB, IgcData.TpC, IgcData.TpA, IgcData.FinishPt), t.WPs(6).e, 1)

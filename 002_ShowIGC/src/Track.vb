@@ -625,7 +625,7 @@ Public Class Track
                     ' A fix counts if it is inside the sector, within 100 m of the point, or the
                     ' sector is a full circle. It also counts if TPSector is off and the point is
                     ' not the finish. Not and And bind tighter than Or here.
-                    If InSektor Or Dist <= 100 Or Not [Global].TPSector And iFinish <> WPNr Or WPs(WPNr).Angle = 360 Then
+                    If InSektor Or Dist <= 100 Or Not [Global].TPSector And iFinish <> WPNr Or WPs(WPNr).Angle Mod 360 = 0 Then
                         If Fixes(ii).Ho >= WPs(WPNr).minAlt And Fixes(ii).Ho <= WPs(WPNr).maxAlt Then
                             If WPNr <> iFinish Then
                                 WPs(WPNr).Alt = CInt(Fixes(ii).Ho)
