@@ -52,8 +52,11 @@ Public Class TrackTests
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Datas", "LS8.pol"), Path.Combine(datas, "LS8.pol"), True)
         [Global].fiTRN = TestData.MakeTrn(Dir, "Sc")
         clsKoordinaten.InitKoordinaten([Global].fiTRN)
-        Dim t = Read("Race")
+        Dim t As New Track(IgcData.Write(Path.Combine(Dir, "r.igc"), plan:="PZ0Point0PosX=1000|PZ0Point3PosY=2000|PZ0Base=50000"), Nothing, 0)
         Assert.False([Global].IGCCorrupt)
+        Assert.Equal(New Date(2026, 12, 15), t.Datum)
+        Assert.Equal(1, [Global].nPZ)
+        Assert.Equal({1000.0F, 2000.0F, 50000.0F}, {[Global].PenZone(0).PosX(0), [Global].PenZone(0).PosY(3), [Global].PenZone(0).Base})
         Assert.True([Global].Condor)
         Assert.Equal({"Hans Meier", "LS8", "AB", "D-AB"}, {t.Pilot, t.Flugzeug, t.WBKz, t.DNr})
         Assert.Equal({"Field", "Start", "Alpha", "Bravo", "Finish", "Field"}, t.WPs.Select(Function(w) w.Na))
@@ -82,7 +85,12 @@ Public Class TrackTests
 
     <Fact>
     Public Sub Outlanding_DistanceToTheLandingAndNoSpeed()
-        Dim t = Read("Race", False)
+        Dim f = IgcData.Write(Path.Combine(Dir, "o.igc"), finished:=False)
+        Dim l = File.ReadAllLines(f).ToList
+        l.RemoveRange(l.FindIndex(Function(x) x.StartsWith("B")) + 100, 5)
+        File.WriteAllLines(f, l)
+        Dim t As New Track(f, Nothing, 0)
+        Assert.Equal(5, t.MissingFixes)
         Dim e = Km(IgcData.StartPt, IgcData.TpA) + Km(IgcData.TpA, IgcData.TpB) / 2
         Assert.Equal(e, t.Strecke, 0)
         Assert.True(t.StrePro < 50)
@@ -94,6 +102,7 @@ Public Class TrackTests
         Dim r = Report(t)
         Assert.Equal(Math.Round(t.Strecke, 1).ToString, Row(r, "Dist.:"))
         Assert.Equal("", Row(r, "V:"))
+        Assert.Equal("5", Row(r, "Miss Fix:"))
     End Sub
 
     <Fact>
@@ -184,6 +193,11 @@ Public Class TrackTests
                 Assert.Equal(100.0F, CSng(rows(0)("Dist%")), 1)
                 Assert.True(CSng(rows(0)("Speed")) > 0 And CSng(rows(1)("Speed")) = 0)
                 Assert.True(CInt(rows(0)("TotPts")) > CInt(rows(1)("TotPts")))
+                ' A task folder without flights.
+                Directory.CreateDirectory(Path.Combine(task, "..", "Day2"))
+                f.coTasks.Items.Add("Day2")
+                f.coTasks.Text = "Day2"
+                f.mnuReadTask.PerformClick()
                 f.Close()
             End Using
         Finally

@@ -295,6 +295,8 @@ Public Class frmCompetition
                 End If
             End If
         Next
+        ' A task without flights has nothing to score.
+        If j = 0 Then Exit Sub
 
         If AspPct = 24 Then
             k = 0
