@@ -61,13 +61,11 @@ Public Class clsIGC
             ReDim Preserve Fixes(u)
             Fixes(u).Time = Start + u * s
             ReadBRLA(r, Fixes(u))
-            ' Exits only when the sample time equals Finish exactly; otherwise sampling runs to
-            ' end of file.
-            If Start + u * s = Finish Then Exit Do
-            ' The next sample is 60 lines on; Time comes from u and s, not from the record.
-            For v = 1 To 60
+            If Start + u * s >= Finish Then Exit Do
+            ' The next sample is the B record at the next stamped time.
+            Do
                 r = oStreamReader.ReadLine
-            Next
+            Loop Until r.StartsWith("B" & frmTeamFlight.Tohhmmss(Start + (u + 1) * s)) OrElse oStreamReader.EndOfStream
         Loop Until oStreamReader.EndOfStream
     End Sub
 
