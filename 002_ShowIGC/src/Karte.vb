@@ -120,19 +120,19 @@ Public Class Karte
 
     Public Sub New(ByVal Datei As String, ByRef picMap As PictureBox, ByRef OK As Boolean)
         Dim fiTRN As String
-        Dim i As Integer = Datei.LastIndexOf("Landscapes\")
+        Dim i As Integer = Datei.LastIndexOf("Landscapes" & IO.Path.DirectorySeparatorChar)
         If i < 0 Then                                                   '  prüfen, ob richtig gewählt
             MessageBox.Show("No Condor scenery!")
             OK = False
             Exit Sub
         End If
         Dim s As String = Datei.Substring(i)
-        Dim p As Integer = s.LastIndexOf("\")
+        Dim p As Integer = s.LastIndexOf(IO.Path.DirectorySeparatorChar)
         ' Skips the 11 characters of "Landscapes\". For example, "...\Landscapes\AA\map.bmp" gives
         ' the scenery "AA" and the file "Landscapes\AA\AA.trn".
         Dim Scenery As String = s.Substring(11, p - 11)
-        fiTRN = Datei.Substring(0, Datei.IndexOf("Landscapes")) & _
-        "Landscapes\" & Scenery & "\" & Scenery & ".trn"
+        fiTRN = IO.Path.Combine(Datei.Substring(0, Datei.IndexOf("Landscapes")), _
+        "Landscapes", Scenery, Scenery & ".trn")
         [Global].fiTRN = fiTRN
         If Not IO.File.Exists(fiTRN) Then
             MessageBox.Show("No 'trn-file found!")

@@ -561,7 +561,7 @@ Partial Public Class frmShowIGC
         TracksNeu()
     End Sub
 
-    Private Sub mnuWind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuWind.Click
+    Private Sub mnuWind_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuWind.Popup
         If SpecSect Then Aus.GetWindDatas(Zeit)
         mnuWiSpeed.Text = "Speed: " & Format(Track.Wi.wi, "0.00") & " m/s"
         mnuWiFrom.Text = "From: " & Format(Track.Wi.dir, "0") & "°"
