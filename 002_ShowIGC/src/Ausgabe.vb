@@ -42,6 +42,7 @@ Public Class Ausgabe
     ''' </summary>
     Sub RedBlueGreen()
         Dim i As Integer
+        nTr = 0
         For i = 0 To 2
             If IsNothing(Tr(i)) Then Exit For
             nTr = i + 1
