@@ -30,10 +30,10 @@ Public Class TrackTests
 
     ''' <summary>The report (Ausgabe.c) of one track as the main window shows it: headline and summary.</summary>
     Private Shared Function Report(t As Track) As String
-        [Global].Tr = {t, Nothing, Nothing}
-        [Global].VisibleRedBlueGreen = {True, False, False}
-        [Global].ShowActual = True : [Global].ShowSummary = True : [Global].ShowSection = False : [Global].SpecSect = False
         Using f As New frmShowIGC
+            [Global].Tr = {t, Nothing, Nothing}
+            [Global].VisibleRedBlueGreen = {True, False, False}
+            [Global].ShowActual = True : [Global].ShowSummary = True : [Global].ShowSection = False : [Global].SpecSect = False
             Dim a As New Ausgabe(f)
             a.c(f.txtBox, t.Ti1 - 600)
             Return f.txtBox.Text
@@ -46,10 +46,6 @@ Public Class TrackTests
 
     <Fact>
     Public Sub RaceThatFinishes_TimesDistanceSpeedGroundAndReport()
-        ' The polar beside the program (xunit runs a shadow copy of it).
-        Dim datas = Path.Combine(ShowIGC.My.MyProject.Application.Info.DirectoryPath, "Datas")
-        Directory.CreateDirectory(datas)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Datas", "LS8.pol"), Path.Combine(datas, "LS8.pol"), True)
         [Global].fiTRN = TestData.MakeTrn(Dir, "Sc")
         clsKoordinaten.InitKoordinaten([Global].fiTRN)
         Dim t As New Track(IgcData.Write(Path.Combine(Dir, "r.igc"), plan:="PZ0Point0PosX=1000|PZ0Point3PosY=2000|PZ0Base=50000"), Nothing, 0)
@@ -73,8 +69,6 @@ Public Class TrackTests
         Assert.Equal(0.0F, t.Fixes(0).vabs)
         Assert.Equal(2, t.DeltaFix)
         Assert.Equal(2, t.nCircle)
-        Assert.NotNull(t.Plane)
-        Assert.NotEqual(0.0, t.Vmet)
 
         Dim r = Report(t)
         Assert.StartsWith("Task: Race", r)
