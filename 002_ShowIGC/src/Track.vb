@@ -216,7 +216,7 @@ Public Class Track
     ''' name comparison. Returns Nothing when the folder or the file is missing.
     ''' </summary>
     Private Function GetPlane(ByVal Name As String) As GD_dll.GD_Plane
-        Dim Pfad As String = My.Application.Info.DirectoryPath & "\Datas"
+        Dim Pfad As String = My.Application.Info.DirectoryPath & IO.Path.DirectorySeparatorChar & "Datas"
         Dim di As New System.IO.DirectoryInfo(Pfad)
         Dim fi() As System.IO.FileInfo
         If Not di.Exists Then
@@ -224,7 +224,7 @@ Public Class Track
         Else
             fi = di.GetFiles("*.pol")
             For i As Integer = 0 To fi.Length - 1
-                If fi(i).Name = Name & ".pol" Then Return New GD_dll.GD_Plane(Pfad & "\" & fi(i).Name)
+                If fi(i).Name = Name & ".pol" Then Return New GD_dll.GD_Plane(Pfad & IO.Path.DirectorySeparatorChar & fi(i).Name)
             Next
             Return Nothing
         End If
@@ -625,7 +625,7 @@ Public Class Track
                     ' A fix counts if it is inside the sector, within 100 m of the point, or the
                     ' sector is a full circle. It also counts if TPSector is off and the point is
                     ' not the finish. Not and And bind tighter than Or here.
-                    If InSektor Or Dist <= 100 Or Not [Global].TPSector And iFinish <> WPNr Or WPs(WPNr).Angle = 360 Then
+                    If InSektor Or Dist <= 100 Or Not [Global].TPSector And iFinish <> WPNr Or WPs(WPNr).Angle Mod 360 = 0 Then
                         If Fixes(ii).Ho >= WPs(WPNr).minAlt And Fixes(ii).Ho <= WPs(WPNr).maxAlt Then
                             If WPNr <> iFinish Then
                                 WPs(WPNr).Alt = CInt(Fixes(ii).Ho)
