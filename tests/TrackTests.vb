@@ -169,6 +169,11 @@ Public Class TrackTests
         Assert.InRange(fav.Data.Start, IgcData.StartTime - 2, IgcData.StartTime)
         Assert.Contains("Water=50", fav.FPL)
         Assert.Contains("RaceID=4711", fav.FPL)
+        ' A favourite takes its task type from FavTask, not from TaskType.
+        [Global].FavTask = "AAT" : [Global].FavMinTime = "03:00:00"
+        fav = New Favorite(IgcData.Write(Path.Combine(Dir, "a.igc"), "AAT"))
+        Assert.Equal(fav.Data.Dist / 10800 * 3600, fav.Data.Speed, 2)
+        Assert.Equal(Math.Round(fav.Data.Dist, 2), fav.Dist)
     End Sub
 
     <Fact>
