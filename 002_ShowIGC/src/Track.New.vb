@@ -8,6 +8,8 @@ Partial Class Track
     Public Sub New(ByVal Datei As String, ByVal frm As Form, ByVal nr As Integer)
         Dim FPL As New Dictionary(Of String, String)
         Dim Zeilen() As String
+        Dim B As New List(Of Fix)
+        Dim f As Fix
         Me.Datei = Datei
         nTr = nr
         Try
@@ -37,15 +39,17 @@ Partial Class Track
                 ElseIf s.StartsWith("B") AndAlso s.Length >= 30 Then
                     Dim t As Integer = CInt(s.Substring(1, 2)) * 3600 + CInt(s.Substring(3, 2)) * 60 + CInt(s.Substring(5, 2))
                     ' FindeIx needs strictly rising times, so a repeated second is skipped.
-                    If NFix > 0 AndAlso t <= Fixes(NFix - 1).Ti Then Continue For
-                    ReDim Preserve Fixes(NFix)
-                    Fixes(NFix).Ti = t
-                    Fixes(NFix).Br = GradToDez(s.Substring(7, 8))
-                    Fixes(NFix).La = GradToDez(s.Substring(15, 9))
-                    Fixes(NFix).Ho = CSng(s.Substring(25, 5))
-                    NFix += 1
+                    If B.Count > 0 AndAlso t <= B(B.Count - 1).Ti Then Continue For
+                    f = New Fix
+                    f.Ti = t
+                    f.Br = GradToDez(s.Substring(7, 8))
+                    f.La = GradToDez(s.Substring(15, 9))
+                    f.Ho = CSng(s.Substring(25, 5))
+                    B.Add(f)
                 End If
             Next
+            Fixes = B.ToArray
+            NFix = B.Count
             ' Takeoff, start, finish and landing at least, and enough fixes to fly them.
             If IsNothing(WPs) OrElse WPs.Length < 4 OrElse NFix < 10 Then
                 [Global].IGCCorrupt = True
