@@ -129,7 +129,7 @@ Public Class frmCompetition
         Dim zeile As DataRow
         Try
             zeile = tb.NewRow
-            Datei = Datei.Substring(Datei.LastIndexOf("\") + 1)
+            Datei = Datei.Substring(Datei.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
             zeile("No") = No + 1
             zeile("File") = Datei
             zeile("Task") = Task
@@ -295,6 +295,8 @@ Public Class frmCompetition
                 End If
             End If
         Next
+        ' A task without flights has nothing to score.
+        If j = 0 Then Exit Sub
 
         If AspPct = 24 Then
             k = 0
