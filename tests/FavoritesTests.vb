@@ -138,4 +138,30 @@ Public Class FavoritesTests
         End Using
         Assert.Equal(0, Fv.lvTab.Items.Count)
     End Sub
+    <Fact>
+    Public Sub F2_CsvExportImportMns()
+        LoadFolder()
+        Dim before = {Col(19), Col(21)}
+        Dim csv = Path.Combine(Dir, "out.csv"), mns = Path.Combine(Dir, "mns.csv")
+        Using d As New Dialogs(Ans("Yes", csv))
+            Fv.btnExport.PerformClick()
+        End Using
+        Dim l = File.ReadAllLines(csv)
+        Assert.StartsWith("Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score,TeamScore,Team,mCR,", l(0))
+        Assert.Equal("0", l(1).Split(","c)(11))
+        Using d As New Dialogs(Ans(mns))
+            Fv.mnuMNSExport.PerformClick()
+            Assert.Equal("Datas saved in " & mns, d.Texts.Last.Split({": "}, 2, StringSplitOptions.None)(1))
+        End Using
+        Assert.Equal({"Anna.Berg", "Bert.Carl", "Cora.Dahl", "Dirk.Ernst", "Zed"}, File.ReadLines(mns).Skip(1).Select(Function(x) x.Split(","c)(2)))
+        Using d As New Dialogs(Ans("OK"))
+            Fv.btnClear.PerformClick()
+        End Using
+        Using d As New Dialogs(Ans("OK", csv))
+            Fv.btnImport.PerformClick()
+        End Using
+        Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl", "Dirk Ernst", "Zed"}, Col(1))
+        Assert.Equal({"out.csv"}, Col(11).Distinct())
+        Assert.Equal(before, {Col(19), Col(21)})
+    End Sub
 End Class

@@ -508,8 +508,8 @@ Partial Public Class frmFavorites
                         ' Text after the first space is dropped, e.g. "2.1 m/s" becomes "2.1".
                         index = rr.IndexOf(" ")
                         If index > 0 Then rr = rr.Substring(0, index)
-                        ' Column 18 also loses its last character before parsing.
-                        If j = 18 AndAlso rr.Length > 0 Then rr = rr.Substring(0, rr.Length - 1)
+                        ' Column 20 (Detour, "x.xx%") loses its % sign before parsing.
+                        If j = 20 AndAlso rr.Length > 0 Then rr = rr.Substring(0, rr.Length - 1)
                         If IsNumeric(rr) Or IsDate(rr) Then
                             Select Case j
                                 Case 13 : Fav.Data.mCR = Val(rr)       '13 Contest Rating in Favorite,ok

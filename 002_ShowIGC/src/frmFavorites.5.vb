@@ -135,9 +135,12 @@ Partial Public Class frmFavorites
             pilot = fa.Pilot
             ' The name is split at its last space, so "Anna Maria Berg" becomes "Anna Maria.Berg".
             Space = pilot.LastIndexOf(" ")
-            cName1 = pilot.Substring(0, Space)
-            cname2 = pilot.Substring(Space + 1, pilot.Length - Space - 1)
-            pilot = cName1 & "." & cname2
+            ' A one-word name stays as it is.
+            If Space >= 0 Then
+                cName1 = pilot.Substring(0, Space)
+                cname2 = pilot.Substring(Space + 1, pilot.Length - Space - 1)
+                pilot = cName1 & "." & cname2
+            End If
 
             Line = CStr(i + 1) & "," & fa.Status & "," & pilot & _
                         "," & fa.CN & ","
@@ -156,7 +159,7 @@ Partial Public Class frmFavorites
                 Line = Line & " , ,"
             End If
 
-            Line = Line & fa.Penal & ".0 p," & fa.Points & ".0 p," & fa.Team & "," & fa.TeamScore
+            Line = Line & fa.Penal & ".0 p," & fa.Points & ".0 p," & fa.TeamScore & "," & fa.Team
 
             fa = Nothing
 
@@ -201,7 +204,7 @@ Partial Public Class frmFavorites
                     Line = Line & " , ,"
                 End If
 
-                Line = Line & fa.Penal & " p," & fa.Points & " p," & fa.Team & "," & fa.TeamScore
+                Line = Line & fa.Penal & " p," & fa.Points & " p," & fa.TeamScore & "," & fa.Team
 
                 If rundendaten Then
                     Line = Line & ","
@@ -555,7 +558,7 @@ e As System.EventArgs) Handles mnuWatch.Click
             zs = CStr(i + 1) & "," & FF.Status & "," & FF.Pilot & "," & FF.CN & ","
             zs = zs & FF.RN & "," & FF.Plane & "," & Trim(Str(FF.Dist)) & " km,"
             zs = zs & FF.Zeit & "," & Trim(Str(Math.Round(FF.Speed, 1))) & " km/h,"
-            zs = zs & FF.Penal & " p," & FF.Points & " p," & FF.Team & "," & FF.TeamScore
+            zs = zs & FF.Penal & " p," & FF.Points & " p," & FF.TeamScore & "," & FF.Team
             If ToCSV Then
                 zs = zs & ","
                 zs = zs & Str(Math.Round(FF.Data.mCR, 2)) & " m/s,"
