@@ -9,7 +9,7 @@ Public Class FavoritesTests
     Implements IDisposable
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "fav" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Trk As String = Path.Combine(Dir, "FlightTracks")
-    Private ReadOnly Fv As frmFavorites
+    Private Fv As frmFavorites
 
     Public Sub New()
         Directory.CreateDirectory(Trk)
@@ -95,6 +95,7 @@ Public Class FavoritesTests
 
     Private Function LoadFolder(Optional more As Object = Nothing) As Dialogs
         Dim d As New Dialogs(Ans("OK", Trk & "/a.igc", more))
+        Fv.TabControl.SelectedTab = Fv.TabFav
         Fv.btnLoadFolder.PerformClick()
         d.Dispose()
         Return d
@@ -163,5 +164,58 @@ Public Class FavoritesTests
         Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl", "Dirk Ernst", "Zed"}, Col(1))
         Assert.Equal({"out.csv"}, Col(11).Distinct())
         Assert.Equal(before, {Col(19), Col(21)})
+    End Sub
+    <Fact>
+    Public Sub F3_ShowIgcGivesRedAndBlueToTheMainWindow()
+        Dim w As New frmShowIGC
+        w.Show()
+        Fv.Dispose()
+        w.mnuFavorites.PerformClick()
+        Fv = Application.OpenForms.OfType(Of frmFavorites).Single()
+        [Global].CondorPath = Dir : [Global].TrackPath = Trk
+        LoadFolder()
+        For Each r In {0, 2}
+            Fv.lvTab.SelectedItems.Cast(Of ListViewItem).ToList().ForEach(Sub(x) x.Selected = False)
+            Fv.lvTab.Items(r).Selected = True
+            Fv.lvIGC.Items(2).Selected = True
+            Run("lvIGC_Click")
+        Next
+        Assert.Equal({"Anna Berg", "Cora Dahl", "Nothing"}, Col(2, Fv.lvIGC))
+        Fv.btnShowIGC.PerformClick()
+        Assert.False(Fv.Visible)
+        Assert.Equal("Anna Berg", [Global].Tr(0).Pilot)
+        Assert.Equal("Cora Dahl", [Global].Tr(1).Pilot)
+        Assert.Null([Global].Tr(2))
+        w.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub F4_CalculateWithAndWithoutIndexSheetAndPlot()
+        Fv.TabControl.SelectedTab = Fv.TabCalc
+        ' An empty list: nothing to score, no plot.
+        Fv.btnCalc.PerformClick()
+        Fv.btnShowPoints.PerformClick()
+        Assert.Equal("Show Points", Fv.btnShowPoints.Text)
+        LoadFolder()
+        Fv.TabControl.SelectedTab = Fv.TabCalc
+        Fv.btnCalc.PerformClick()
+        Assert.Equal({"Finished", "Finished", "Finished", "Landed", "Crashed"}, Col(10))
+        Assert.Equal({"1000", "1000", "1000", "257", "0"}, Col(9))
+        File.WriteAllLines(Path.Combine(Dir, "PlaneIndices.txt"), {"LS8,100", "ASW28,100", "Ventus2,108", "ASG29,110"})
+        Fv.chkIndex.Checked = True
+        Using d As New Dialogs(Ans("No", "=104", "Yes", ""))
+            Fv.btnCalc.PerformClick()
+            Assert.Contains("Indices are saved in " & Dir & "\PlaneIndices.txt", d.Texts.Last)
+        End Using
+        Assert.Equal("Discus2,104", File.ReadLines(Path.Combine(Dir, "PlaneIndices.txt")).Last)
+        Assert.Equal({"Anna Berg", "Bert Carl", "Zed", "Cora Dahl", "Dirk Ernst"}, Col(1))
+        Fv.coComp.SelectedIndex = 2
+        Assert.Equal("0.962", Fv.lblHandicap.Text)
+        Assert.Equal(Fv.lvTab.Items(2).SubItems(9).Text, Fv.lblTotal.Text)
+        Fv.btnShowPoints.PerformClick()
+        Assert.Equal("Hide Points", Fv.btnShowPoints.Text)
+        Using b As New Drawing.Bitmap(Fv.picShowPoints.Width, Fv.picShowPoints.Height)
+            Fv.picShowPoints.DrawToBitmap(b, New Drawing.Rectangle(0, 0, b.Width, b.Height))
+        End Using
     End Sub
 End Class
