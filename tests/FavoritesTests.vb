@@ -218,4 +218,59 @@ Public Class FavoritesTests
             Fv.picShowPoints.DrawToBitmap(b, New Drawing.Rectangle(0, 0, b.Width, b.Height))
         End Using
     End Sub
+    <Fact>
+    Public Sub F5_FilterAgainstReferenceResetRemove()
+        LoadFolder()
+        Fv.TabControl.SelectedTab = Fv.TabFilter
+        Fv.coRefFPl.SelectedItem = "a.igc"
+        For i = 0 To Fv.chkRef.Items.Count - 1
+            If {"DistanceFlown", "AverageSpeed"}.Contains(Fv.chkRef.Items(i).Split("="c)(0)) Then Fv.chkRef.SetItemChecked(i, False)
+        Next
+        Fv.btnFilter.PerformClick()
+        Assert.Equal({"e.igc"}, Fv.coNotFilt.Items.Cast(Of String))
+        Assert.Contains("WindSpeed=5", Fv.liFile.Items.Cast(Of String))
+        Fv.btnResetFilter.PerformClick()
+        Assert.Equal(5, Fv.coNotFilt.Items.Count)
+        Fv.btnFilter.PerformClick()
+        Fv.btnRemoveNotFilt.PerformClick()
+        Assert.Equal({"a.igc", "b.igc", "c.igc", "d.igc"}, Col(11))
+    End Sub
+
+    <Fact>
+    Public Sub F6_ControlCsvRowsAgainstIgcRows()
+        LoadFolder()
+        Dim csv = Path.Combine(Dir, "res.csv")
+        Using d As New Dialogs(Ans("", csv))
+            Fv.btnExport.PerformClick()
+        End Using
+        File.WriteAllText(csv, File.ReadAllText(csv).Replace(",Zed,EF,D-EF,Discus2,95.76 km", ",Zed,EF,D-EF,Discus2,90 km"))
+        Using d As New Dialogs(Ans(csv))
+            Fv.btnImport.PerformClick()
+        End Using
+        Assert.Equal(10, Fv.lvTab.Items.Count)
+        Fv.mnuSortPilots.PerformClick()
+        Fv.mnuSortPilots.PerformClick()
+        Assert.Equal(8, Fv.lvControl.Columns.Count)
+        Assert.Contains("RES.CSV => 4711", Fv.txtFileRaceID.Text)
+        Fv.TabControl.SelectedTab = Fv.TabFavControl
+        Fv.btnRemoveCSV.PerformClick()
+        Assert.Contains("Cora Dahl: CSV and IGC: Distance!", Fv.txtFileRaceID.Text)
+        Assert.Contains("Zed: CSV and IGC: Speed!", Fv.txtFileRaceID.Text)
+        Assert.Equal({"a.igc", "b.igc", "c.igc", "res.csv", "d.igc", "e.igc", "res.csv"}, Col(11))
+    End Sub
+
+    <Fact>
+    Public Sub F7_SplitInClasses()
+        LoadFolder()
+        Dim cls = Path.Combine(Dir, "cls")
+        Directory.CreateDirectory(cls)
+        Using d As New Dialogs(Ans(cls & "/Dummy", ""))
+            Fv.mnuSplitClass.PerformClick()
+            Assert.Contains("Standard.csv(3)", d.Texts.Last)
+        End Using
+        Assert.Equal({"Anna.Berg", "Bert.Carl", "Zed"}, File.ReadLines(Path.Combine(cls, "Standard.csv")).Skip(1).Select(Function(x) x.Split(","c)(2)).OrderBy(Function(x) x))
+        Assert.Equal(2, File.ReadLines(Path.Combine(cls, "FAI15.csv")).Count)
+        Assert.Equal(2, File.ReadLines(Path.Combine(cls, "FAI18.csv")).Count)
+        Assert.Equal(5, Fv.lvTab.Items.Count)
+    End Sub
 End Class

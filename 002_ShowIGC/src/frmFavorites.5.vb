@@ -591,8 +591,8 @@ e As System.EventArgs) Handles mnuWatch.Click
             di = .FileName
         End With
         ' The save dialog is only used to pick a folder. The dummy file name is cut off at the
-        ' last backslash.
-        di = di.Substring(0, di.LastIndexOf("\"))
+        ' last path separator.
+        di = di.Substring(0, di.LastIndexOf(IO.Path.DirectorySeparatorChar))
         Dim alterS As String = Watch.Folder
         ' ScoreClass writes into Watch.Folder, so it is switched to the chosen folder and restored
         ' afterwards.

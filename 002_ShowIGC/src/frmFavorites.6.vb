@@ -345,6 +345,7 @@ Partial Public Class frmFavorites
             .HideSelection = False
             .GridLines = True
             With .Columns
+                .Clear()
                 .Add("No", -2, HorizontalAlignment.Right)
                 .Add("Pilot", -2, HorizontalAlignment.Left)
                 .Add("CN", -2, HorizontalAlignment.Left)
