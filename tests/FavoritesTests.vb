@@ -273,4 +273,114 @@ Public Class FavoritesTests
         Assert.Equal(2, File.ReadLines(Path.Combine(cls, "FAI18.csv")).Count)
         Assert.Equal(5, Fv.lvTab.Items.Count)
     End Sub
+    ''' <summary>Menu Watch: fills frmWatch (window name, folder, result file, interval 60 s, then what setup does), presses OK.</summary>
+    Private Function Watch(name As String, folder As String, csv As String, Optional setup As Action(Of frmWatch) = Nothing,
+                           Optional more As Object = Nothing, Optional thenCancel As Boolean = False) As List(Of String)
+        Dim fill = Function(x As Form)
+                       Dim w = CType(x, frmWatch)
+                       w.txtWindowName.Text = name : w.lblFolder.Text = folder : w.txtCSV.Text = csv : w.txtInterval.Text = "60"
+                       w.optWatchOn.Checked = True
+                       If setup IsNot Nothing Then setup(w)
+                       w.BeginInvoke(Sub()
+                                         w.btnOK.PerformClick()
+                                         If thenCancel Then w.btnCancel.PerformClick()
+                                     End Sub)
+                       Return True
+                   End Function
+        Using d As New Dialogs(Ans(fill, more))
+            Fv.mnuWatch.PerformClick()
+            Return d.Texts
+        End Using
+    End Function
+
+    Private Sub WatchOff()
+        Using d As New Dialogs(Ans(Function(x As Form)
+                                       CType(x, frmWatch).optWatchOff.Checked = True
+                                       Return Press(All(x), "OK")
+                                   End Function))
+            Fv.mnuWatch.PerformClick()
+        End Using
+        Assert.Equal("Watch Off", Fv.mnuWatch.Text)
+    End Sub
+
+    Private Function Csv(f As String, c As Integer) As String()
+        Return File.ReadLines(f).Skip(1).Select(Function(x) x.Split(","c)(c)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub F8_WatchNormalWithGroupsRefreshAndSettings()
+        Dim w = Path.Combine(Dir, "watch")
+        Directory.CreateDirectory(w)
+        File.Copy(Path.Combine(Trk, "a.igc"), Path.Combine(w, "a.igc"))
+        File.Copy(Path.Combine(Trk, "c.igc"), Path.Combine(w, "c.igc"))
+        File.WriteAllLines(Path.Combine(w, "Group.txt"), {"AB,D-AB,1"})
+        Assert.Contains("Folder does not exist!", String.Join("|", Watch("Day", w & "x", "live.csv", thenCancel:=True)))
+        Assert.Equal("Watch Off", Fv.mnuWatch.Text)
+        Watch("Day", w, "live.csv", Sub(x) x.btnAdd.PerformClick(), "OK")
+        Assert.Equal("Day", Fv.Text)
+        Dim live = Path.Combine(w, "live.csv")
+        Assert.Equal({"Anna Berg", "Cora Dahl"}, Csv(live, 2))
+        Assert.True(File.Exists(Path.Combine(w, "a.igc.txt")))
+        Assert.Equal({"Cora.Dahl"}, Csv(Path.Combine(w, "Group0.csv"), 2))
+        Assert.Equal({"Anna.Berg"}, Csv(Path.Combine(w, "Group1.csv"), 2))
+        Assert.Equal(2, Fv.lvTab.Items.Count)
+        File.Copy(Path.Combine(Trk, "b.igc"), Path.Combine(w, "b.igc"))
+        Run("Timer_Tick")
+        Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl"}, Csv(live, 2))
+        WatchOff()
+        Assert.Equal("Day|" & w & "|live.csv|60", File.ReadAllText(Path.Combine(Dir, "SCIWatchSettings.txt")).Trim)
+        Assert.True(File.Exists(Path.Combine(w, "a.igc")))
+    End Sub
+
+    <Fact>
+    Public Sub F8_WatchClassesScoresEachClass()
+        Dim w = Path.Combine(Dir, "sky")
+        Directory.CreateDirectory(w)
+        For Each n In {"a", "b", "c", "d", "e"}
+            File.Copy(Path.Combine(Trk, n & ".igc"), Path.Combine(w, n & ".igc"))
+        Next
+        File.WriteAllLines(Path.Combine(w, "Result.csv"), {"Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score",
+            "1,Finished,Ola Nord,ON,D-ON,LS10,100.0 km,01:00:00,100.0 km/h,0,0", "2,Landed,Per Sand,PS,D-PS,ASG29,60.0 km,,,0,0"})
+        Watch("Sky", w, "sky.csv", Sub(x) x.chkSkyrace.Checked = True, "OK")
+        Assert.Equal({"Anna.Berg", "Bert.Carl", "Zed"}, Csv(Path.Combine(w, "Standard.csv"), 2).OrderBy(Function(x) x))
+        Assert.Equal({"Cora.Dahl"}, Csv(Path.Combine(w, "FAI15.csv"), 2))
+        Assert.Equal(5, Fv.lvTab.Items.Count)
+        WatchOff()
+    End Sub
+
+    <Fact>
+    Public Sub F8_Watch247BestListBadListAndHtm()
+        Dim w = Path.Combine(Dir, "w247"), h = "Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score"
+        Directory.CreateDirectory(w)
+        File.WriteAllLines(Path.Combine(Dir, "RegPilots.txt"), {"AB, Anna Berg", "CD, Cora Dahl"})
+        File.WriteAllLines(Path.Combine(Dir, "BadWords.txt"), {"idiot"})
+        File.WriteAllLines(Path.Combine(w, "r1.csv"), {h, "1,Finished,Anna Berg,AB,D-AB,LS8,100.0 km,01:00:00,100.0 km/h,0 p,0 p",
+            "2,Landed,Cora Dahl,CD,D-CD,Ventus2,50.0 km,,,0 p,0 p", "3,Finished,Ugo Vau,UV,D-UV,LS8,100.0 km,00:50:00,120.0 km/h,0 p,0 p",
+            "4,Finished,idiot,CD,D-CD,LS8,100.0 km,00:50:00,120.0 km/h,0 p,0 p"})
+        Watch("Cup", w, "best.csv", Sub(x)
+                                       x.chk247.Checked = True : x.nudMaxTry.Value = 3
+                                       x.chkPen.Checked = True : x.nudPenalty.Value = 10
+                                   End Sub)
+        Dim best = Path.Combine(w, "best.csv")
+        Assert.Equal({"Anna Berg", "Cora Dahl"}, Csv(best, 2))
+        Assert.Equal(2, Fv.lv247.Items.Count)
+        Dim prot = File.ReadAllText(Path.Combine(w, "Protocol.txt"))
+        Assert.Contains("CN not registered!", prot)
+        Assert.Contains("idiot" & vbLf & "---", prot.Replace(vbCr, ""))
+        File.WriteAllLines(Path.Combine(w, "r2.csv"), {h, "1,Finished,Anna Berg,AB,D-AB,LS8,100.0 km,00:57:00,105.3 km/h,3 p,0 p"})
+        Run("Timer_Tick")
+        Assert.Equal({" 104.35 km/h", "2 of 2"}, File.ReadLines(best).ElementAt(1).Split(","c).Skip(9).Take(2))
+        Assert.Equal({"r1.csv", "r2.csv"}, Directory.GetFiles(Path.Combine(w, "Done")).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x))
+        WatchOff()
+        Dim w2 = Path.Combine(Dir, "pts")
+        Directory.CreateDirectory(w2)
+        File.Move(Path.Combine(w, "Done", "r1.csv"), Path.Combine(w2, "r1.csv"))
+        Watch("Cup", w2, "pts.csv", Sub(x)
+                                       x.chk247.Checked = True : x.chkPen.Checked = False
+                                       x.chkHTM.Checked = True : x.txtHTMComment.Text = "Cup"
+                                   End Sub)
+        Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
+        Assert.Contains("<td>Anna Berg</td>", File.ReadAllText(Path.Combine(w2, "pts.htm")))
+        WatchOff()
+    End Sub
 End Class

@@ -164,6 +164,8 @@ Public Class M24_7
 
         For mal = 0 To igcs.Length - 1
             Datei = igcs(mal)
+            ' The ranking file itself is no report.
+            If Datei.Substring(Datei.Length - BestDat.Length) = BestDat Then Continue For
 
             CrDat = File.GetCreationTimeUtc(Datei)
             sr = New StreamReader(Datei)
@@ -285,7 +287,7 @@ Public Class M24_7
         For i As Integer = 0 To B.Count - 1
             e = B(i)
             If e.Status = "Finished" Then
-                e.Speed = CInt(e.Speed * 100 + 0.5) / 100
+                e.Speed = Fix(e.Speed * 100 + 0.5) / 100
             End If
             st = CStr(i + 1) & "," & e.Status & "," & e.Na & "," & e.CN & "," & e.RN & "," & e.Plane
             st = st & "," & String.Format(Str(e.Dist), "0.0") & " km,"

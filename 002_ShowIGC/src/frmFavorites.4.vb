@@ -173,14 +173,15 @@ Partial Public Class frmFavorites
 
         'Proof if there is a Result.csv in the folder skyrace
         OnlineRefresh()
+        oFav = Favo : onFav = nFav
         'Split into classes and score
         SplitCSV(DownloadPfad, Standard, FAI15, FAI18, Open)
-        ' Each ScoreCSV replaces Favo with its own class, so afterwards Favo holds the last class
-        ' that had results.
+        ' Each ScoreCSV replaces Favo with its own class; the full list is put back afterwards.
         ScoreCSV(DownloadPfad & "\" & "Open.CSV", Open)
         ScoreCSV(DownloadPfad & "\" & "FAI18.CSV", FAI18)
         ScoreCSV(DownloadPfad & "\" & "FAI15.CSV", FAI15)
         ScoreCSV(DownloadPfad & "\" & "Standard.CSV", Standard)
+        Favo = oFav : nFav = onFav : MakeTab(0, True)
     End Sub
     Private Sub SplitClass()
         Dim Pfad As String = Watch.Folder

@@ -40,6 +40,7 @@ Partial Public Class frmFavorites
         Dim PfadDat As String = Pfad & "\" & "Group.txt"
         Dim Points, MaxPts As Integer
         If Not File.Exists(PfadDat) Then Exit Sub
+        oFav = Favo : onFav = nFav
         Dim Tabg() As String
         ' 101 slots to start, grown by 100 whenever full. Unfilled slots stay Nothing.
         ReDim Tabg(100)
@@ -105,6 +106,8 @@ Partial Public Class frmFavorites
             PfadDat = Pfad & "\" & "Group" & j.ToString & ".tmp"
             File.Delete(PfadDat)
         Next
+        ' The full list comes back, scored again (Points held the group numbers).
+        Favo = oFav : nFav = onFav : InitCalc() : CalculateAll()
     End Sub
     ''' <summary>
     ''' Binary search over the sorted group list. The key is the text before the last comma, the
