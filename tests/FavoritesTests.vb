@@ -383,4 +383,16 @@ Public Class FavoritesTests
         Assert.Contains("<td>Anna Berg</td>", File.ReadAllText(Path.Combine(w2, "pts.htm")))
         WatchOff()
     End Sub
+    <Fact>
+    Public Sub F9_FtrToIgcStartsCoFliCoFromTheCondorFolder()
+        Using d As New Dialogs()
+            Fv.mnuFTRtoIGC.PerformClick()
+            Assert.Contains("You must install 'CoFliCo'", String.Join("|", d.Texts))
+        End Using
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CoFliCo.exe"), Path.Combine(Dir, "CoFliCo.exe"))
+        Using d As New Dialogs()
+            Fv.mnuFTRtoIGC.PerformClick()
+            Assert.Empty(d.Texts)
+        End Using
+    End Sub
 End Class

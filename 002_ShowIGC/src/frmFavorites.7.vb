@@ -211,7 +211,7 @@ Partial Public Class frmFavorites
         Try
             ' Waiting is True, so the form blocks until the converter exits. Any failure is
             ' reported as a missing install.
-            Shell(CondorPath & "CoFliCo.exe", AppWinStyle.NormalFocus, True)
+            Shell(CondorPath & "\CoFliCo.exe", AppWinStyle.NormalFocus, True)
         Catch ex As Exception
             MessageBox.Show("You must install 'CoFliCo' a program of Tom Becker into the Condor2 folder!")
         End Try
