@@ -395,4 +395,23 @@ Public Class FavoritesTests
             Assert.Empty(d.Texts)
         End Using
     End Sub
+    <Fact>
+    Public Sub A1_AutoScoreFileStartsTheWatchWithItsTask()
+        Dim w = Path.Combine(Dir, "auto"), f = Path.Combine(Dir, "auto.txt")
+        Directory.CreateDirectory(w)
+        File.Copy(Path.Combine(Trk, "a.igc"), Path.Combine(w, "a.igc"))
+        File.WriteAllLines(f, {"Window: Auto", "Folder: " & w, "Result File: auto.csv", "Interval: 60", "FavTask: AAT", "FavminTime: 02:00:00"})
+        Dim a As New AutoScore(f)
+        Assert.Equal("AAT", [Global].FavTask)
+        Fv.Dispose()
+        Using d As New Dialogs()
+            Fv = New frmFavorites
+            Fv.Show()
+        End Using
+        AutoScore.AutoUsed = False
+        Assert.Equal("Auto", Fv.Text)
+        Dim r = File.ReadLines(Path.Combine(w, "auto.csv")).ElementAt(1).Split(","c)
+        Assert.Equal(Math.Round(Val(r(6)) / 2, 1), Val(r(8)))
+        WatchOff()
+    End Sub
 End Class

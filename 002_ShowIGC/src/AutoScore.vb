@@ -59,10 +59,9 @@ Public Class AutoScore
             Case "Interval:"
                 Interval = Wert.Trim
             Case "FavTask:"
-                FavTask = Wert
+                FavTask = Wert.Trim
             Case "FavminTime:"
-                ' FavTask is stored untrimmed, so FavminTime is kept only if an earlier FavTask
-                ' value is exactly "AAT".
+                ' FavminTime is kept only if an earlier FavTask value is "AAT".
                 If FavTask = "AAT" Then FavMinTime = Wert
             Case "Finish Time:"
                 FinishTime = Wert.Trim
