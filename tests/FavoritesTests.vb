@@ -382,6 +382,9 @@ Public Class FavoritesTests
         Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
         Assert.Contains("<td>Anna Berg</td>", File.ReadAllText(Path.Combine(w2, "pts.htm")))
         WatchOff()
+        Watch("Cup", w2, "pts.csv")
+        Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
+        WatchOff()
     End Sub
     <Fact>
     Public Sub F9_FtrToIgcStartsCoFliCoFromTheCondorFolder()

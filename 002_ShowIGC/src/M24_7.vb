@@ -653,9 +653,9 @@ Public Class M24_7
                 If entry.Status = "Finished" Then
                     entry.Zeit = line(7)
                     entry.Speed = Val(ToNumber(line(8)))
-                    entry.TimePenalty = Val(ToNumber(line(9)))
-                    entry.Points = Val(ToNumber(line(10)))
                 End If
+                entry.TimePenalty = Val(ToNumber(line(9)))
+                entry.Points = Val(ToNumber(line(10)))
             End If
             ' Splits "Tr of TTry" back into the try the best was flown on and the total number of
             ' tries.
