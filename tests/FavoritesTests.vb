@@ -329,6 +329,17 @@ Public Class FavoritesTests
         Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl"}, Csv(live, 2))
         WatchOff()
         Assert.Equal("Day|" & w & "|live.csv|60", File.ReadAllText(Path.Combine(Dir, "SCIWatchSettings.txt")).Trim)
+        Dim got As String = Nothing
+        Using d As New Dialogs(Ans(Function(x As Form)
+                                       Dim fw = CType(x, frmWatch)
+                                       fw.liSettings.SelectedIndex = 0 : fw.txtCSV.Text = ""
+                                       Run("liSettings_Click", target:=fw)
+                                       got = fw.txtCSV.Text
+                                       Return Press(All(x), "Cancel")
+                                   End Function))
+            Fv.mnuWatch.PerformClick()
+        End Using
+        Assert.Equal("live.csv", got)
         Assert.True(File.Exists(Path.Combine(w, "a.igc")))
     End Sub
 
