@@ -56,8 +56,8 @@ Partial Public Class frmFavorites
             Tabg(i) = s
         End While
         sr.Close()
-        ' Sorted so SearchInGroup can search it by halving.
-        Array.Sort(Tabg)
+        ' Sorted ordinally, as SearchInGroup compares, so it can search it by halving.
+        Array.Sort(Tabg, StringComparer.Ordinal)
         Dim Group As String
         Dim aaa, bbb As String
         MaxPts = 0
