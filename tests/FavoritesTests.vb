@@ -428,4 +428,20 @@ Public Class FavoritesTests
         Assert.Equal(Math.Round(Val(r(6)) / 2, 1), Val(r(8)))
         WatchOff()
     End Sub
+    <Fact>
+    Public Sub F6_IgcWithoutRaceIdDoesNotConfirmItsCsvRow()
+        Dim a = Path.Combine(Trk, "a.igc"), csv = Path.Combine(Dir, "res.csv")
+        File.WriteAllLines(a, File.ReadAllLines(a).Where(Function(l) Not l.StartsWith("LCONFlightInfoRaceID")))
+        LoadFolder()
+        Using d As New Dialogs(Ans("", csv))
+            Fv.btnExport.PerformClick()
+        End Using
+        Using d As New Dialogs(Ans(csv))
+            Fv.btnImport.PerformClick()
+        End Using
+        Fv.mnuSortPilots.PerformClick()
+        Fv.TabControl.SelectedTab = Fv.TabFavControl
+        Fv.btnRemoveCSV.PerformClick()
+        Assert.Contains("Anna Berg: CSV and IGC: RaceID!", Fv.txtFileRaceID.Text)
+    End Sub
 End Class

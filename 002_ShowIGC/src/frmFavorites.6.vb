@@ -485,7 +485,7 @@ Partial Public Class frmFavorites
                     For j As Integer = 0 To nFav - 1
                         If Cn = FavCheck(j).CN And Rn = FavCheck(j).RN And FavCheck(j).File.ToUpper.IndexOf(".IGC") > -1 Then
                             ri = ri + 1
-                            RaceID(ri) = FavCheck(j).RaceID
+                            RaceID(ri) = Val(FavCheck(j).RaceID)
                         End If
                     Next
                 End If
