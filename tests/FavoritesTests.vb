@@ -85,21 +85,20 @@ Public Class FavoritesTests
     ''' <summary>Calls one of the form's private handlers.</summary>
     Private Sub Run(name As String, Optional e As EventArgs = Nothing, Optional target As Object = Nothing)
         Dim o = If(target, Fv)
-        Dim m = o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(o, If(m.GetParameters().Length = 1, {If(e, EventArgs.Empty)}, {o, If(e, EventArgs.Empty)}))
+        o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, {o, If(e, EventArgs.Empty)})
     End Sub
 
     Private Function Col(i As Integer, Optional lv As ListView = Nothing) As String()
         Return If(lv, Fv.lvTab).Items.Cast(Of ListViewItem).Select(Function(x) x.SubItems(i).Text).ToArray()
     End Function
 
-    Private Function LoadFolder(Optional more As Object = Nothing) As Dialogs
-        Dim d As New Dialogs(Ans("OK", Trk & "/a.igc", more))
-        Fv.TabControl.SelectedTab = Fv.TabFav
-        Fv.btnLoadFolder.PerformClick()
-        d.Dispose()
-        Return d
-    End Function
+    ''' <summary>Load Folder: the task dialog (Racing) and the folder of a.igc.</summary>
+    Private Sub LoadFolder()
+        Using d As New Dialogs(Ans("OK", Trk & "/a.igc"))
+            Fv.TabControl.SelectedTab = Fv.TabFav
+            Fv.btnLoadFolder.PerformClick()
+        End Using
+    End Sub
 
     <Fact>
     Public Sub F1_LoadAddRemoveSortSearchViewTask()
@@ -139,6 +138,7 @@ Public Class FavoritesTests
         End Using
         Assert.Equal(0, Fv.lvTab.Items.Count)
     End Sub
+
     <Fact>
     Public Sub F2_CsvExportImportMns()
         LoadFolder()
@@ -165,6 +165,7 @@ Public Class FavoritesTests
         Assert.Equal({"out.csv"}, Col(11).Distinct())
         Assert.Equal(before, {Col(19), Col(21)})
     End Sub
+
     <Fact>
     Public Sub F3_ShowIgcGivesRedAndBlueToTheMainWindow()
         Dim w As New frmShowIGC
@@ -218,6 +219,7 @@ Public Class FavoritesTests
             Fv.picShowPoints.DrawToBitmap(b, New Drawing.Rectangle(0, 0, b.Width, b.Height))
         End Using
     End Sub
+
     <Fact>
     Public Sub F5_FilterAgainstReferenceResetRemove()
         LoadFolder()
@@ -273,6 +275,7 @@ Public Class FavoritesTests
         Assert.Equal(2, File.ReadLines(Path.Combine(cls, "FAI18.csv")).Count)
         Assert.Equal(5, Fv.lvTab.Items.Count)
     End Sub
+
     ''' <summary>Menu Watch: fills frmWatch (window name, folder, result file, interval 60 s, then what setup does), presses OK.</summary>
     Private Function Watch(name As String, folder As String, csv As String, Optional setup As Action(Of frmWatch) = Nothing,
                            Optional more As Object = Nothing, Optional thenCancel As Boolean = False) As List(Of String)
@@ -397,6 +400,7 @@ Public Class FavoritesTests
         Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
         WatchOff()
     End Sub
+
     <Fact>
     Public Sub F9_FtrToIgcStartsCoFliCoFromTheCondorFolder()
         Using d As New Dialogs()
@@ -409,6 +413,7 @@ Public Class FavoritesTests
             Assert.Empty(d.Texts)
         End Using
     End Sub
+
     <Fact>
     Public Sub A1_AutoScoreFileStartsTheWatchWithItsTask()
         Dim w = Path.Combine(Dir, "auto"), f = Path.Combine(Dir, "auto.txt")
@@ -428,6 +433,8 @@ Public Class FavoritesTests
         Assert.Equal(Math.Round(Val(r(6)) / 2, 1), Val(r(8)))
         WatchOff()
     End Sub
+
+    ' Faults in the rules the jobs rest on (the others show in the job tests: one-word pilot, mixed-case groups).
     <Fact>
     Public Sub F6_IgcWithoutRaceIdDoesNotConfirmItsCsvRow()
         Dim a = Path.Combine(Trk, "a.igc"), csv = Path.Combine(Dir, "res.csv")
