@@ -276,21 +276,25 @@ Public Class FavoritesTests
         Assert.Equal(5, Fv.lvTab.Items.Count)
     End Sub
 
-    ''' <summary>Menu Watch: fills frmWatch (window name, folder, result file, interval 60 s, then what setup does), presses OK.</summary>
-    Private Function Watch(name As String, folder As String, csv As String, Optional setup As Action(Of frmWatch) = Nothing,
-                           Optional more As Object = Nothing, Optional thenCancel As Boolean = False) As List(Of String)
+    ''' <summary>Menu Watch: fills frmWatch (window name, folder, result file, interval 60 s, or the Folder button when folder is Nothing, then what setup does), presses OK.</summary>
+    Private Function Watch(name As String, folder As String, csv As String, setup As Action(Of frmWatch), thenCancel As Boolean,
+                           ParamArray more() As Object) As List(Of String)
         Dim fill = Function(x As Form)
                        Dim w = CType(x, frmWatch)
-                       w.txtWindowName.Text = name : w.lblFolder.Text = folder : w.txtCSV.Text = csv : w.txtInterval.Text = "60"
+                       w.txtWindowName.Text = name : w.txtCSV.Text = csv : w.txtInterval.Text = "60"
                        w.optWatchOn.Checked = True
-                       If setup IsNot Nothing Then setup(w)
+                       If folder Is Nothing Then w.SaveFolder.InitialDirectory = Path.GetDirectoryName(CStr(more(0)))
                        w.BeginInvoke(Sub()
+                                         If folder Is Nothing Then w.btnFolder.PerformClick() Else w.lblFolder.Text = folder
+                                         If setup IsNot Nothing Then setup(w)
                                          w.btnOK.PerformClick()
                                          If thenCancel Then w.btnCancel.PerformClick()
                                      End Sub)
                        Return True
                    End Function
-        Using d As New Dialogs(Ans(fill, more))
+        Dim a As New List(Of Object) From {fill}
+        a.AddRange(more)
+        Using d As New Dialogs(Ans(a.ToArray()))
             Fv.mnuWatch.PerformClick()
             Return d.Texts
         End Using
@@ -317,9 +321,9 @@ Public Class FavoritesTests
         File.Copy(Path.Combine(Trk, "a.igc"), Path.Combine(w, "a.igc"))
         File.Copy(Path.Combine(Trk, "c.igc"), Path.Combine(w, "c.igc"))
         File.WriteAllLines(Path.Combine(w, "Group.txt"), {"AB,D-AB,1", "aa,D-aa,1", "bc,D-bc,2", "CD,D-CD,2"})
-        Assert.Contains("Folder does not exist!", String.Join("|", Watch("Day", w & "x", "live.csv", thenCancel:=True)))
+        Assert.Contains("Folder does not exist!", String.Join("|", Watch("Day", w & "x", "live.csv", Nothing, True)))
         Assert.Equal("Watch Off", Fv.mnuWatch.Text)
-        Watch("Day", w, "live.csv", Sub(x) x.btnAdd.PerformClick(), "OK")
+        Watch("Day", Nothing, "live.csv", Sub(x) x.btnAdd.PerformClick(), False, w & "/Dummy", "OK")
         Assert.Equal("Day", Fv.Text)
         Dim live = Path.Combine(w, "live.csv")
         Assert.Equal({"Anna Berg", "Cora Dahl"}, Csv(live, 2))
@@ -355,7 +359,7 @@ Public Class FavoritesTests
         Next
         File.WriteAllLines(Path.Combine(w, "Result.csv"), {"Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score",
             "1,Finished,Ola Nord,ON,D-ON,LS10,100.0 km,01:00:00,100.0 km/h,0,0", "2,Landed,Per Sand,PS,D-PS,ASG29,60.0 km,,,0,0"})
-        Watch("Sky", w, "sky.csv", Sub(x) x.chkSkyrace.Checked = True, "OK")
+        Watch("Sky", w, "sky.csv", Sub(x) x.chkSkyrace.Checked = True, False, "OK")
         Assert.Equal({"Anna.Berg", "Bert.Carl", "Zed"}, Csv(Path.Combine(w, "Standard.csv"), 2).OrderBy(Function(x) x))
         Assert.Equal({"Cora.Dahl"}, Csv(Path.Combine(w, "FAI15.csv"), 2))
         Assert.Equal(5, Fv.lvTab.Items.Count)
@@ -374,7 +378,7 @@ Public Class FavoritesTests
         Watch("Cup", w, "best.csv", Sub(x)
                                        x.chk247.Checked = True : x.nudMaxTry.Value = 3
                                        x.chkPen.Checked = True : x.nudPenalty.Value = 10
-                                   End Sub)
+                                   End Sub, False)
         Dim best = Path.Combine(w, "best.csv")
         Assert.Equal({"Anna Berg", "Cora Dahl"}, Csv(best, 2))
         Assert.Equal(2, Fv.lv247.Items.Count)
@@ -392,11 +396,11 @@ Public Class FavoritesTests
         Watch("Cup", w2, "pts.csv", Sub(x)
                                        x.chk247.Checked = True : x.chkPen.Checked = False
                                        x.chkHTM.Checked = True : x.txtHTMComment.Text = "Cup"
-                                   End Sub)
+                                   End Sub, False)
         Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
         Assert.Contains("<td>Anna Berg</td>", File.ReadAllText(Path.Combine(w2, "pts.htm")))
         WatchOff()
-        Watch("Cup", w2, "pts.csv")
+        Watch("Cup", w2, "pts.csv", Nothing, False)
         Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
         WatchOff()
     End Sub

@@ -139,8 +139,8 @@ Public Class frmWatch
     Private Sub btnFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFolder.Click
         SaveFolder.ShowDialog()
         Dim h As String = SaveFolder.FileName
-        Dim k As Integer = h.LastIndexOf("\")
-        ' On cancel FileName keeps its last value. The initial "Dummy" has no backslash, so the
+        Dim k As Integer = h.LastIndexOf(IO.Path.DirectorySeparatorChar)
+        ' On cancel FileName keeps its last value. The initial "Dummy" has no path separator, so the
         ' folder stays unchanged.
         If k < 0 Then Exit Sub
         h = h.Substring(0, k)
