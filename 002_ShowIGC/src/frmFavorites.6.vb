@@ -40,6 +40,7 @@ Partial Public Class frmFavorites
         Dim PfadDat As String = Pfad & "\" & "Group.txt"
         Dim Points, MaxPts As Integer
         If Not File.Exists(PfadDat) Then Exit Sub
+        oFav = Favo : onFav = nFav
         Dim Tabg() As String
         ' 101 slots to start, grown by 100 whenever full. Unfilled slots stay Nothing.
         ReDim Tabg(100)
@@ -55,8 +56,8 @@ Partial Public Class frmFavorites
             Tabg(i) = s
         End While
         sr.Close()
-        ' Sorted so SearchInGroup can search it by halving.
-        Array.Sort(Tabg)
+        ' Sorted ordinally, as SearchInGroup compares, so it can search it by halving.
+        Array.Sort(Tabg, StringComparer.Ordinal)
         Dim Group As String
         Dim aaa, bbb As String
         MaxPts = 0
@@ -105,6 +106,8 @@ Partial Public Class frmFavorites
             PfadDat = Pfad & "\" & "Group" & j.ToString & ".tmp"
             File.Delete(PfadDat)
         Next
+        ' The full list comes back, scored again (Points held the group numbers).
+        Favo = oFav : nFav = onFav : InitCalc() : CalculateAll()
     End Sub
     ''' <summary>
     ''' Binary search over the sorted group list. The key is the text before the last comma, the
@@ -345,6 +348,7 @@ Partial Public Class frmFavorites
             .HideSelection = False
             .GridLines = True
             With .Columns
+                .Clear()
                 .Add("No", -2, HorizontalAlignment.Right)
                 .Add("Pilot", -2, HorizontalAlignment.Left)
                 .Add("CN", -2, HorizontalAlignment.Left)
@@ -481,7 +485,7 @@ Partial Public Class frmFavorites
                     For j As Integer = 0 To nFav - 1
                         If Cn = FavCheck(j).CN And Rn = FavCheck(j).RN And FavCheck(j).File.ToUpper.IndexOf(".IGC") > -1 Then
                             ri = ri + 1
-                            RaceID(ri) = FavCheck(j).RaceID
+                            RaceID(ri) = Val(FavCheck(j).RaceID)
                         End If
                     Next
                 End If
