@@ -16,7 +16,7 @@ Public Class frmCompetition
     Private Sub frmCompetition_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i As Integer
 
-        AktWB = Application.StartupPath + "\Competition"
+        AktWB = IO.Path.Combine(Application.StartupPath, "Competition")
         CompetitionTracks = False
         Dim dirComp As New DirectoryInfo(AktWB)
         WBs = dirComp.GetDirectories()

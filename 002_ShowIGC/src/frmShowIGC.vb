@@ -278,11 +278,11 @@ Partial Public Class frmShowIGC
         If FolderBrowserDia.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         CondorPath = FolderBrowserDia.SelectedPath
         FolderBrowserDia.Description = "Flight track folder"
-        FolderBrowserDia.SelectedPath = CondorPath & "\FlightTracks"
+        FolderBrowserDia.SelectedPath = IO.Path.Combine(CondorPath, "FlightTracks")
         If FolderBrowserDia.ShowDialog() = Windows.Forms.DialogResult.OK Then
             TrackPath = FolderBrowserDia.SelectedPath
         Else
-            TrackPath = CondorPath & "\FlightTracks"
+            TrackPath = IO.Path.Combine(CondorPath, "FlightTracks")
         End If
         IO.File.WriteAllLines(IniDatei, New String() {CondorPath, TrackPath})
     End Sub
@@ -291,7 +291,7 @@ Partial Public Class frmShowIGC
         Dim OK As Boolean
         diaOpenFile.Multiselect = False
         diaOpenFile.Filter = "Map (*.bmp;*.jpg;*.png)|*.bmp;*.jpg;*.png|All files (*.*)|*.*"
-        diaOpenFile.InitialDirectory = CondorPath & "\Landscapes"
+        diaOpenFile.InitialDirectory = IO.Path.Combine(CondorPath, "Landscapes")
         If diaOpenFile.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         Dim k As New Karte(diaOpenFile.FileName, picMap, OK)
         If Not OK Then Exit Sub
@@ -398,7 +398,7 @@ Partial Public Class frmShowIGC
     Private Function WaehleIGC(ByVal Mehrere As Boolean) As String()
         diaOpenFile.Multiselect = Mehrere
         diaOpenFile.Filter = "IGC files (*.igc)|*.igc;*.IGC|All files (*.*)|*.*"
-        diaOpenFile.InitialDirectory = If(TrackPath <> "", TrackPath, CondorPath & "\FlightTracks")
+        diaOpenFile.InitialDirectory = If(TrackPath <> "", TrackPath, IO.Path.Combine(CondorPath, "FlightTracks"))
         If diaOpenFile.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return New String() {}
         Return diaOpenFile.FileNames
     End Function
@@ -433,7 +433,7 @@ Partial Public Class frmShowIGC
 
     Private Sub mnuFTRtoIGC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFTRtoIGC.Click
         Try
-            Shell(CondorPath & "\CoFliCo.exe", AppWinStyle.NormalFocus, True)
+            Shell(IO.Path.Combine(CondorPath, "CoFliCo.exe"), AppWinStyle.NormalFocus, True)
         Catch ex As Exception
             MessageBox.Show("You must install 'CoFliCo' a program of Tom Becker into the Condor2 folder!")
         End Try
