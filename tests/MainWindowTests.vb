@@ -19,6 +19,10 @@ Public Class MainWindowTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If f IsNot Nothing Then f.Close()
+        ' The designer's states again, for the other tests.
+        EnergyBased = True : TPSector = True : UTC = True : MATask = False : TaskType = "Racing"
+        SpecSect = False : ShowSection = False : ShowSummary = False : VisibleRedBlueGreen = {True, True, True}
+        Tr = New Track(2) {}
     End Sub
 
     Private Function Fenster() As frmShowIGC
@@ -89,7 +93,20 @@ Public Class MainWindowTests
         Dim ini = Path.Combine(Application.StartupPath, "Paths.ini")
         Fenster()
         Try
-            Lade(f.mnuIniPath, "OK", "Cancel")
+            ' Both folder dialogs (Mono shows the same one twice) are answered with OK on the folder set before.
+            Using d As New Dialogs(Function(fb)
+                                       Dim n = 0, t As New Timer With {.Interval = 1000}
+                                       AddHandler t.Tick, Sub()
+                                                              If Not fb.Visible Then Return
+                                                              n += 1
+                                                              If n = 2 Then t.Stop()
+                                                              fb.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                                          End Sub
+                                       t.Start()
+                                       Return True
+                                   End Function)
+                f.mnuIniPath.PerformClick()
+            End Using
             Assert.Equal({Dir, Trk}, File.ReadAllLines(ini))
             CondorPath = "" : TrackPath = ""
             f.Close()
