@@ -9,7 +9,7 @@ Public Class FavoritesTests
     Implements IDisposable
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "fav" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Trk As String = Path.Combine(Dir, "FlightTracks")
-    Private ReadOnly Fv As frmFavorites
+    Private Fv As frmFavorites
 
     Public Sub New()
         Directory.CreateDirectory(Trk)
@@ -85,20 +85,20 @@ Public Class FavoritesTests
     ''' <summary>Calls one of the form's private handlers.</summary>
     Private Sub Run(name As String, Optional e As EventArgs = Nothing, Optional target As Object = Nothing)
         Dim o = If(target, Fv)
-        Dim m = o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(o, If(m.GetParameters().Length = 1, {If(e, EventArgs.Empty)}, {o, If(e, EventArgs.Empty)}))
+        o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, {o, If(e, EventArgs.Empty)})
     End Sub
 
     Private Function Col(i As Integer, Optional lv As ListView = Nothing) As String()
         Return If(lv, Fv.lvTab).Items.Cast(Of ListViewItem).Select(Function(x) x.SubItems(i).Text).ToArray()
     End Function
 
-    Private Function LoadFolder(Optional more As Object = Nothing) As Dialogs
-        Dim d As New Dialogs(Ans("OK", Trk & "/a.igc", more))
-        Fv.btnLoadFolder.PerformClick()
-        d.Dispose()
-        Return d
-    End Function
+    ''' <summary>Load Folder: the task dialog (Racing) and the folder of a.igc.</summary>
+    Private Sub LoadFolder()
+        Using d As New Dialogs(Ans("OK", Trk & "/a.igc"))
+            Fv.TabControl.SelectedTab = Fv.TabFav
+            Fv.btnLoadFolder.PerformClick()
+        End Using
+    End Sub
 
     <Fact>
     Public Sub F1_LoadAddRemoveSortSearchViewTask()
@@ -137,5 +137,322 @@ Public Class FavoritesTests
             Fv.btnClear.PerformClick()
         End Using
         Assert.Equal(0, Fv.lvTab.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub F2_CsvExportImportMns()
+        LoadFolder()
+        Dim before = {Col(19), Col(21)}
+        Dim csv = Path.Combine(Dir, "out.csv"), mns = Path.Combine(Dir, "mns.csv")
+        Using d As New Dialogs(Ans("Yes", csv))
+            Fv.btnExport.PerformClick()
+        End Using
+        Dim l = File.ReadAllLines(csv)
+        Assert.StartsWith("Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score,TeamScore,Team,mCR,", l(0))
+        Assert.Equal("0", l(1).Split(","c)(11))
+        Using d As New Dialogs(Ans(mns))
+            Fv.mnuMNSExport.PerformClick()
+            Assert.Equal("Datas saved in " & mns, d.Texts.Last.Split({": "}, 2, StringSplitOptions.None)(1))
+        End Using
+        Assert.Equal({"Anna.Berg", "Bert.Carl", "Cora.Dahl", "Dirk.Ernst", "Zed"}, File.ReadLines(mns).Skip(1).Select(Function(x) x.Split(","c)(2)))
+        Using d As New Dialogs(Ans("OK"))
+            Fv.btnClear.PerformClick()
+        End Using
+        Using d As New Dialogs(Ans("OK", csv))
+            Fv.btnImport.PerformClick()
+        End Using
+        Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl", "Dirk Ernst", "Zed"}, Col(1))
+        Assert.Equal({"out.csv"}, Col(11).Distinct())
+        Assert.Equal(before, {Col(19), Col(21)})
+    End Sub
+
+    <Fact>
+    Public Sub F3_ShowIgcGivesRedAndBlueToTheMainWindow()
+        Dim w As New frmShowIGC
+        w.Show()
+        Fv.Dispose()
+        w.mnuFavorites.PerformClick()
+        Fv = Application.OpenForms.OfType(Of frmFavorites).Single()
+        [Global].CondorPath = Dir : [Global].TrackPath = Trk
+        LoadFolder()
+        For Each r In {0, 2}
+            Fv.lvTab.SelectedItems.Cast(Of ListViewItem).ToList().ForEach(Sub(x) x.Selected = False)
+            Fv.lvTab.Items(r).Selected = True
+            Fv.lvIGC.Items(2).Selected = True
+            Run("lvIGC_Click")
+        Next
+        Assert.Equal({"Anna Berg", "Cora Dahl", "Nothing"}, Col(2, Fv.lvIGC))
+        Fv.btnShowIGC.PerformClick()
+        Assert.False(Fv.Visible)
+        Assert.Equal("Anna Berg", [Global].Tr(0).Pilot)
+        Assert.Equal("Cora Dahl", [Global].Tr(1).Pilot)
+        Assert.Null([Global].Tr(2))
+        w.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub F4_CalculateWithAndWithoutIndexSheetAndPlot()
+        Fv.TabControl.SelectedTab = Fv.TabCalc
+        ' An empty list: nothing to score, no plot.
+        Fv.btnCalc.PerformClick()
+        Fv.btnShowPoints.PerformClick()
+        Assert.Equal("Show Points", Fv.btnShowPoints.Text)
+        LoadFolder()
+        Fv.TabControl.SelectedTab = Fv.TabCalc
+        Fv.btnCalc.PerformClick()
+        Assert.Equal({"Finished", "Finished", "Finished", "Landed", "Crashed"}, Col(10))
+        Assert.Equal({"1000", "1000", "1000", "257", "0"}, Col(9))
+        File.WriteAllLines(Path.Combine(Dir, "PlaneIndices.txt"), {"LS8,100", "ASW28,100", "Ventus2,108", "ASG29,110"})
+        Fv.chkIndex.Checked = True
+        Using d As New Dialogs(Ans("No", "=104", "Yes", ""))
+            Fv.btnCalc.PerformClick()
+            Assert.Contains("Indices are saved in " & Dir & "\PlaneIndices.txt", d.Texts.Last)
+        End Using
+        Assert.Equal("Discus2,104", File.ReadLines(Path.Combine(Dir, "PlaneIndices.txt")).Last)
+        Assert.Equal({"Anna Berg", "Bert Carl", "Zed", "Cora Dahl", "Dirk Ernst"}, Col(1))
+        Fv.coComp.SelectedIndex = 2
+        Assert.Equal("0.962", Fv.lblHandicap.Text)
+        Assert.Equal(Fv.lvTab.Items(2).SubItems(9).Text, Fv.lblTotal.Text)
+        Fv.btnShowPoints.PerformClick()
+        Assert.Equal("Hide Points", Fv.btnShowPoints.Text)
+        Using b As New Drawing.Bitmap(Fv.picShowPoints.Width, Fv.picShowPoints.Height)
+            Fv.picShowPoints.DrawToBitmap(b, New Drawing.Rectangle(0, 0, b.Width, b.Height))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub F5_FilterAgainstReferenceResetRemove()
+        LoadFolder()
+        Fv.TabControl.SelectedTab = Fv.TabFilter
+        Fv.coRefFPl.SelectedItem = "a.igc"
+        For i = 0 To Fv.chkRef.Items.Count - 1
+            If {"DistanceFlown", "AverageSpeed"}.Contains(Fv.chkRef.Items(i).Split("="c)(0)) Then Fv.chkRef.SetItemChecked(i, False)
+        Next
+        Fv.btnFilter.PerformClick()
+        Assert.Equal({"e.igc"}, Fv.coNotFilt.Items.Cast(Of String))
+        Assert.Contains("WindSpeed=5", Fv.liFile.Items.Cast(Of String))
+        Fv.btnResetFilter.PerformClick()
+        Assert.Equal(5, Fv.coNotFilt.Items.Count)
+        Fv.btnFilter.PerformClick()
+        Fv.btnRemoveNotFilt.PerformClick()
+        Assert.Equal({"a.igc", "b.igc", "c.igc", "d.igc"}, Col(11))
+    End Sub
+
+    <Fact>
+    Public Sub F6_ControlCsvRowsAgainstIgcRows()
+        LoadFolder()
+        Dim csv = Path.Combine(Dir, "res.csv")
+        Using d As New Dialogs(Ans("", csv))
+            Fv.btnExport.PerformClick()
+        End Using
+        File.WriteAllText(csv, File.ReadAllText(csv).Replace(",Zed,EF,D-EF,Discus2,95.76 km", ",Zed,EF,D-EF,Discus2,90 km"))
+        Using d As New Dialogs(Ans(csv))
+            Fv.btnImport.PerformClick()
+        End Using
+        Assert.Equal(10, Fv.lvTab.Items.Count)
+        Fv.mnuSortPilots.PerformClick()
+        Fv.mnuSortPilots.PerformClick()
+        Assert.Equal(8, Fv.lvControl.Columns.Count)
+        Assert.Contains("RES.CSV => 4711", Fv.txtFileRaceID.Text)
+        Fv.TabControl.SelectedTab = Fv.TabFavControl
+        Fv.btnRemoveCSV.PerformClick()
+        Assert.Contains("Cora Dahl: CSV and IGC: Distance!", Fv.txtFileRaceID.Text)
+        Assert.Contains("Zed: CSV and IGC: Speed!", Fv.txtFileRaceID.Text)
+        Assert.Equal({"a.igc", "b.igc", "c.igc", "res.csv", "d.igc", "e.igc", "res.csv"}, Col(11))
+    End Sub
+
+    <Fact>
+    Public Sub F7_SplitInClasses()
+        LoadFolder()
+        Dim cls = Path.Combine(Dir, "cls")
+        Directory.CreateDirectory(cls)
+        Using d As New Dialogs(Ans(cls & "/Dummy", ""))
+            Fv.mnuSplitClass.PerformClick()
+            Assert.Contains("Standard.csv(3)", d.Texts.Last)
+        End Using
+        Assert.Equal({"Anna.Berg", "Bert.Carl", "Zed"}, File.ReadLines(Path.Combine(cls, "Standard.csv")).Skip(1).Select(Function(x) x.Split(","c)(2)).OrderBy(Function(x) x))
+        Assert.Equal(2, File.ReadLines(Path.Combine(cls, "FAI15.csv")).Count)
+        Assert.Equal(2, File.ReadLines(Path.Combine(cls, "FAI18.csv")).Count)
+        Assert.Equal(5, Fv.lvTab.Items.Count)
+    End Sub
+
+    ''' <summary>Menu Watch: fills frmWatch (window name, folder, result file, interval 60 s, or the Folder button when folder is Nothing, then what setup does), presses OK.</summary>
+    Private Function Watch(name As String, folder As String, csv As String, setup As Action(Of frmWatch), thenCancel As Boolean,
+                           ParamArray more() As Object) As List(Of String)
+        Dim fill = Function(x As Form)
+                       Dim w = CType(x, frmWatch)
+                       w.txtWindowName.Text = name : w.txtCSV.Text = csv : w.txtInterval.Text = "60"
+                       w.optWatchOn.Checked = True
+                       If folder Is Nothing Then w.SaveFolder.InitialDirectory = Path.GetDirectoryName(CStr(more(0)))
+                       w.BeginInvoke(Sub()
+                                         If folder Is Nothing Then w.btnFolder.PerformClick() Else w.lblFolder.Text = folder
+                                         If setup IsNot Nothing Then setup(w)
+                                         w.btnOK.PerformClick()
+                                         If thenCancel Then w.btnCancel.PerformClick()
+                                     End Sub)
+                       Return True
+                   End Function
+        Dim a As New List(Of Object) From {fill}
+        a.AddRange(more)
+        Using d As New Dialogs(Ans(a.ToArray()))
+            Fv.mnuWatch.PerformClick()
+            Return d.Texts
+        End Using
+    End Function
+
+    Private Sub WatchOff()
+        Using d As New Dialogs(Ans(Function(x As Form)
+                                       CType(x, frmWatch).optWatchOff.Checked = True
+                                       Return Press(All(x), "OK")
+                                   End Function))
+            Fv.mnuWatch.PerformClick()
+        End Using
+        Assert.Equal("Watch Off", Fv.mnuWatch.Text)
+    End Sub
+
+    Private Function Csv(f As String, c As Integer) As String()
+        Return File.ReadLines(f).Skip(1).Select(Function(x) x.Split(","c)(c)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub F8_WatchNormalWithGroupsRefreshAndSettings()
+        Dim w = Path.Combine(Dir, "watch")
+        Directory.CreateDirectory(w)
+        File.Copy(Path.Combine(Trk, "a.igc"), Path.Combine(w, "a.igc"))
+        File.Copy(Path.Combine(Trk, "c.igc"), Path.Combine(w, "c.igc"))
+        File.WriteAllLines(Path.Combine(w, "Group.txt"), {"AB,D-AB,1", "aa,D-aa,1", "bc,D-bc,2", "CD,D-CD,2"})
+        Assert.Contains("Folder does not exist!", String.Join("|", Watch("Day", w & "x", "live.csv", Nothing, True)))
+        Assert.Equal("Watch Off", Fv.mnuWatch.Text)
+        Watch("Day", Nothing, "live.csv", Sub(x) x.btnAdd.PerformClick(), False, w & "/Dummy", "OK")
+        Assert.Equal("Day", Fv.Text)
+        Dim live = Path.Combine(w, "live.csv")
+        Assert.Equal({"Anna Berg", "Cora Dahl"}, Csv(live, 2))
+        Assert.True(File.Exists(Path.Combine(w, "a.igc.txt")))
+        Assert.Equal({"Cora.Dahl"}, Csv(Path.Combine(w, "Group2.csv"), 2))
+        Assert.Equal({"Anna.Berg"}, Csv(Path.Combine(w, "Group1.csv"), 2))
+        Assert.Equal(2, Fv.lvTab.Items.Count)
+        File.Copy(Path.Combine(Trk, "b.igc"), Path.Combine(w, "b.igc"))
+        Run("Timer_Tick")
+        Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl"}, Csv(live, 2))
+        WatchOff()
+        Assert.Equal("Day|" & w & "|live.csv|60", File.ReadAllText(Path.Combine(Dir, "SCIWatchSettings.txt")).Trim)
+        Dim got As String = Nothing
+        Using d As New Dialogs(Ans(Function(x As Form)
+                                       Dim fw = CType(x, frmWatch)
+                                       fw.liSettings.SelectedIndex = 0 : fw.txtCSV.Text = ""
+                                       Run("liSettings_Click", target:=fw)
+                                       got = fw.txtCSV.Text
+                                       Return Press(All(x), "Cancel")
+                                   End Function))
+            Fv.mnuWatch.PerformClick()
+        End Using
+        Assert.Equal("live.csv", got)
+        Assert.True(File.Exists(Path.Combine(w, "a.igc")))
+    End Sub
+
+    <Fact>
+    Public Sub F8_WatchClassesScoresEachClass()
+        Dim w = Path.Combine(Dir, "sky")
+        Directory.CreateDirectory(w)
+        For Each n In {"a", "b", "c", "d", "e"}
+            File.Copy(Path.Combine(Trk, n & ".igc"), Path.Combine(w, n & ".igc"))
+        Next
+        File.WriteAllLines(Path.Combine(w, "Result.csv"), {"Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score",
+            "1,Finished,Ola Nord,ON,D-ON,LS10,100.0 km,01:00:00,100.0 km/h,0,0", "2,Landed,Per Sand,PS,D-PS,ASG29,60.0 km,,,0,0"})
+        Watch("Sky", w, "sky.csv", Sub(x) x.chkSkyrace.Checked = True, False, "OK")
+        Assert.Equal({"Anna.Berg", "Bert.Carl", "Zed"}, Csv(Path.Combine(w, "Standard.csv"), 2).OrderBy(Function(x) x))
+        Assert.Equal({"Cora.Dahl"}, Csv(Path.Combine(w, "FAI15.csv"), 2))
+        Assert.Equal(5, Fv.lvTab.Items.Count)
+        WatchOff()
+    End Sub
+
+    <Fact>
+    Public Sub F8_Watch247BestListBadListAndHtm()
+        Dim w = Path.Combine(Dir, "w247"), h = "Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score"
+        Directory.CreateDirectory(w)
+        File.WriteAllLines(Path.Combine(Dir, "RegPilots.txt"), {"AB, Anna Berg", "CD, Cora Dahl"})
+        File.WriteAllLines(Path.Combine(Dir, "BadWords.txt"), {"idiot"})
+        File.WriteAllLines(Path.Combine(w, "r1.csv"), {h, "1,Finished,Anna Berg,AB,D-AB,LS8,100.0 km,01:00:00,100.0 km/h,0 p,0 p",
+            "2,Landed,Cora Dahl,CD,D-CD,Ventus2,50.0 km,,,0 p,0 p", "3,Finished,Ugo Vau,UV,D-UV,LS8,100.0 km,00:50:00,120.0 km/h,0 p,0 p",
+            "4,Finished,idiot,CD,D-CD,LS8,100.0 km,00:50:00,120.0 km/h,0 p,0 p"})
+        Watch("Cup", w, "best.csv", Sub(x)
+                                       x.chk247.Checked = True : x.nudMaxTry.Value = 3
+                                       x.chkPen.Checked = True : x.nudPenalty.Value = 10
+                                   End Sub, False)
+        Dim best = Path.Combine(w, "best.csv")
+        Assert.Equal({"Anna Berg", "Cora Dahl"}, Csv(best, 2))
+        Assert.Equal(2, Fv.lv247.Items.Count)
+        Dim prot = File.ReadAllText(Path.Combine(w, "Protocol.txt"))
+        Assert.Contains("CN not registered!", prot)
+        Assert.Contains("idiot" & vbLf & "---", prot.Replace(vbCr, ""))
+        File.WriteAllLines(Path.Combine(w, "r2.csv"), {h, "1,Finished,Anna Berg,AB,D-AB,LS8,100.0 km,00:57:00,105.3 km/h,3 p,0 p"})
+        Run("Timer_Tick")
+        Assert.Equal({" 104.35 km/h", "2 of 2"}, File.ReadLines(best).ElementAt(1).Split(","c).Skip(9).Take(2))
+        Assert.Equal({"r1.csv", "r2.csv"}, Directory.GetFiles(Path.Combine(w, "Done")).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x))
+        WatchOff()
+        Dim w2 = Path.Combine(Dir, "pts")
+        Directory.CreateDirectory(w2)
+        File.Move(Path.Combine(w, "Done", "r1.csv"), Path.Combine(w2, "r1.csv"))
+        Watch("Cup", w2, "pts.csv", Sub(x)
+                                       x.chk247.Checked = True : x.chkPen.Checked = False
+                                       x.chkHTM.Checked = True : x.txtHTMComment.Text = "Cup"
+                                   End Sub, False)
+        Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
+        Assert.Contains("<td>Anna Berg</td>", File.ReadAllText(Path.Combine(w2, "pts.htm")))
+        WatchOff()
+        Watch("Cup", w2, "pts.csv", Nothing, False)
+        Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
+        WatchOff()
+    End Sub
+
+    <Fact>
+    Public Sub F9_FtrToIgcStartsCoFliCoFromTheCondorFolder()
+        Using d As New Dialogs()
+            Fv.mnuFTRtoIGC.PerformClick()
+            Assert.Contains("You must install 'CoFliCo'", String.Join("|", d.Texts))
+        End Using
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CoFliCo.exe"), Path.Combine(Dir, "CoFliCo.exe"))
+        Using d As New Dialogs()
+            Fv.mnuFTRtoIGC.PerformClick()
+            Assert.Empty(d.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A1_AutoScoreFileStartsTheWatchWithItsTask()
+        Dim w = Path.Combine(Dir, "auto"), f = Path.Combine(Dir, "auto.txt")
+        Directory.CreateDirectory(w)
+        File.Copy(Path.Combine(Trk, "a.igc"), Path.Combine(w, "a.igc"))
+        File.WriteAllLines(f, {"Window: Auto", "Folder: " & w, "Result File: auto.csv", "Interval: 60", "FavTask: AAT", "FavminTime: 02:00:00"})
+        Dim a As New AutoScore(f)
+        Assert.Equal("AAT", [Global].FavTask)
+        Fv.Dispose()
+        Using d As New Dialogs()
+            Fv = New frmFavorites
+            Fv.Show()
+        End Using
+        AutoScore.AutoUsed = False
+        Assert.Equal("Auto", Fv.Text)
+        Dim r = File.ReadLines(Path.Combine(w, "auto.csv")).ElementAt(1).Split(","c)
+        Assert.Equal(Math.Round(Val(r(6)) / 2, 1), Val(r(8)))
+        WatchOff()
+    End Sub
+
+    ' Faults in the rules the jobs rest on (the others show in the job tests: one-word pilot, mixed-case groups).
+    <Fact>
+    Public Sub F6_IgcWithoutRaceIdDoesNotConfirmItsCsvRow()
+        Dim a = Path.Combine(Trk, "a.igc"), csv = Path.Combine(Dir, "res.csv")
+        File.WriteAllLines(a, File.ReadAllLines(a).Where(Function(l) Not l.StartsWith("LCONFlightInfoRaceID")))
+        LoadFolder()
+        Using d As New Dialogs(Ans("", csv))
+            Fv.btnExport.PerformClick()
+        End Using
+        Using d As New Dialogs(Ans(csv))
+            Fv.btnImport.PerformClick()
+        End Using
+        Fv.mnuSortPilots.PerformClick()
+        Fv.TabControl.SelectedTab = Fv.TabFavControl
+        Fv.btnRemoveCSV.PerformClick()
+        Assert.Contains("Anna Berg: CSV and IGC: RaceID!", Fv.txtFileRaceID.Text)
     End Sub
 End Class

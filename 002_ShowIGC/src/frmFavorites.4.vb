@@ -173,14 +173,15 @@ Partial Public Class frmFavorites
 
         'Proof if there is a Result.csv in the folder skyrace
         OnlineRefresh()
+        oFav = Favo : onFav = nFav
         'Split into classes and score
         SplitCSV(DownloadPfad, Standard, FAI15, FAI18, Open)
-        ' Each ScoreCSV replaces Favo with its own class, so afterwards Favo holds the last class
-        ' that had results.
+        ' Each ScoreCSV replaces Favo with its own class; the full list is put back afterwards.
         ScoreCSV(DownloadPfad & "\" & "Open.CSV", Open)
         ScoreCSV(DownloadPfad & "\" & "FAI18.CSV", FAI18)
         ScoreCSV(DownloadPfad & "\" & "FAI15.CSV", FAI15)
         ScoreCSV(DownloadPfad & "\" & "Standard.CSV", Standard)
+        Favo = oFav : nFav = onFav : MakeTab(0, True)
     End Sub
     Private Sub SplitClass()
         Dim Pfad As String = Watch.Folder
@@ -508,8 +509,8 @@ Partial Public Class frmFavorites
                         ' Text after the first space is dropped, e.g. "2.1 m/s" becomes "2.1".
                         index = rr.IndexOf(" ")
                         If index > 0 Then rr = rr.Substring(0, index)
-                        ' Column 18 also loses its last character before parsing.
-                        If j = 18 AndAlso rr.Length > 0 Then rr = rr.Substring(0, rr.Length - 1)
+                        ' Column 20 (Detour, "x.xx%") loses its % sign before parsing.
+                        If j = 20 AndAlso rr.Length > 0 Then rr = rr.Substring(0, rr.Length - 1)
                         If IsNumeric(rr) Or IsDate(rr) Then
                             Select Case j
                                 Case 13 : Fav.Data.mCR = Val(rr)       '13 Contest Rating in Favorite,ok
