@@ -1,6 +1,3 @@
-Imports ShowIGC
-Imports System.Reflection
-
 ''' <summary>
 ''' Favorites jobs F1-F9 through frmFavorites' own buttons, menus and handlers, on a Condor folder made here:
 ''' FlightTracks with a, b (finished), c (landed), d (crashed), e (finished, other wind, one-word pilot).

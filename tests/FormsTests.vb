@@ -1,6 +1,3 @@
-Imports ShowIGC
-Imports ShowIGC.Global
-
 Public Class FormsTests
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "frm" & Guid.NewGuid.ToString("N"))
 

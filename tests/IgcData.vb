@@ -1,7 +1,3 @@
-Imports System.Globalization
-Imports System.Text
-Imports System.Drawing
-
 ''' <summary>
 ''' Writes IGC files as the simulator writes them: "HFFXA050" as line 2, the H header, C task
 ''' records (takeoff, start, turnpoints, finish, landing), the LCONFPL flight plan, the

@@ -1,6 +1,3 @@
-Imports ShowIGC
-Imports ShowIGC.Global
-
 ''' <summary>The main window's jobs through its own menus and controls, on a landscape and IGC files made here.</summary>
 Public Class MainWindowTests
     Implements IDisposable
@@ -367,6 +364,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub F3_FavoritesOpenOnce_ShowIGCLoadsTheirTracks()
         Fenster()
+        winFavOpen = False ' a Favorites window of another test may still be open
         f.mnuFavorites.PerformClick()
         Dim fav = Application.OpenForms.OfType(Of frmFavorites).Single
         FavTracks = {Igc("R1"), Igc("B2")}

@@ -1,5 +1,3 @@
-Imports ShowIGC
-
 ''' <summary>
 ''' SCI64 ends with `End` in Form1_Load, so it runs as its own process (mono beside the tests, which the build
 ''' copies with libNaviCon.so); mono's trace of the method that takes its output shows what it passed.

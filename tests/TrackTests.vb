@@ -1,5 +1,3 @@
-Imports ShowIGC
-
 ''' <summary>New Track(file, form, nr) on IGC files that IgcData writes, and the rows built from it.</summary>
 Public Class TrackTests
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "trk" & Guid.NewGuid.ToString("N"))
