@@ -14,7 +14,7 @@ Public Class MainWindowTests
         Directory.CreateDirectory(Trk)
         Tr = New Track(2) {}
         TaskType = "Racing" : FromFav = False : ShowFav = False : TimeCompare = False : Animation = False : TimeInterval = False
-        CondorPath = Dir : TrackPath = Trk : fiTRN = Nothing : nPZ = 0
+        CondorPath = Dir : TrackPath = Trk : fiTRN = Nothing : nPZ = 0 : winFavOpen = False : winTFOpen = False : winWBOpen = False
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
