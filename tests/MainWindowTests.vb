@@ -364,7 +364,6 @@ Public Class MainWindowTests
     <Fact>
     Public Sub F3_FavoritesOpenOnce_ShowIGCLoadsTheirTracks()
         Fenster()
-        winFavOpen = False ' a Favorites window of another test may still be open
         f.mnuFavorites.PerformClick()
         Dim fav = Application.OpenForms.OfType(Of frmFavorites).Single
         FavTracks = {Igc("R1"), Igc("B2")}
