@@ -49,10 +49,11 @@ Public Class FavoritesTests
                    If TypeOf s Is [Delegate] Then Return s.DynamicInvoke(d)
                    Dim c = All(d)
                    If s.StartsWith("/") Then
-                       ' Mono's file dialog hangs when closed while it still reads the folder.
+                       ' Mono's file dialog hangs when closed while it still reads the folder, and takes the
+                       ' name only once it has read it: wait, then press until it closes.
                        Dim t As New Timer With {.Interval = 1500}
+                       AddHandler d.VisibleChanged, Sub() If Not d.Visible Then t.Stop()
                        AddHandler t.Tick, Sub()
-                                              t.Stop()
                                               c.OfType(Of ComboBox).First(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = s
                                               Press(c, "Open") : Press(c, "Save")
                                           End Sub
@@ -408,7 +409,7 @@ Public Class FavoritesTests
             Fv.mnuFTRtoIGC.PerformClick()
             Assert.Contains("You must install 'CoFliCo'", String.Join("|", d.Texts))
         End Using
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CoFliCo.exe"), Path.Combine(Dir, "CoFliCo.exe"))
+        File.Copy(Path.Combine(TestData.Bin, "CoFliCo.exe"), Path.Combine(Dir, "CoFliCo.exe"))
         Using d As New Dialogs()
             Fv.mnuFTRtoIGC.PerformClick()
             Assert.Empty(d.Texts)

@@ -87,14 +87,18 @@ Public Class FormsTests
     <Fact>
     Public Sub PolarOfTheGliderGivesVmetAndDeltaGN()
         [Global].FromFav = False : [Global].TaskType = "Racing" : [Global].IGCCorrupt = False
-        ' The polar beside the program (xunit runs a shadow copy of it).
+        ' The polar beside the program, which is the test host here.
         Dim datas = Path.Combine(ShowIGC.My.MyProject.Application.Info.DirectoryPath, "Datas")
         Directory.CreateDirectory(datas)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Datas", "LS8.pol"), Path.Combine(datas, "LS8.pol"), True)
-        ' The test glider sinks 0.5 m/s at 108 km/h, less than the LS8's polar: the air rose.
-        Dim t As New Track(IgcData.Write(Path.Combine(Dir, "r.igc")), Nothing, 0)
-        Assert.InRange(t.Vmet, 0.1, 0.5)
-        Assert.InRange(t.DeltaGN, 10, 30)
-        Assert.InRange(t.WPs(t.iFinish).Vmet, 0.1, 0.5)
+        File.Copy(Path.Combine(TestData.Bin, "Datas", "LS8.pol"), Path.Combine(datas, "LS8.pol"), True)
+        Try
+            ' The test glider sinks 0.5 m/s at 108 km/h, less than the LS8's polar: the air rose.
+            Dim t As New Track(IgcData.Write(Path.Combine(Dir, "r.igc")), Nothing, 0)
+            Assert.InRange(t.Vmet, 0.1, 0.5)
+            Assert.InRange(t.DeltaGN, 10, 30)
+            Assert.InRange(t.WPs(t.iFinish).Vmet, 0.1, 0.5)
+        Finally
+            Directory.Delete(datas, True)
+        End Try
     End Sub
 End Class

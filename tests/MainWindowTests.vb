@@ -92,11 +92,10 @@ Public Class MainWindowTests
         Try
             ' Both folder dialogs (Mono shows the same one twice) are answered with OK on the folder set before.
             Using d As New Dialogs(Function(fb)
-                                       Dim n = 0, t As New Timer With {.Interval = 1000}
+                                       Dim t As New Timer With {.Interval = 1000}
                                        AddHandler t.Tick, Sub()
+                                                              If fb.IsDisposed Then t.Stop()
                                                               If Not fb.Visible Then Return
-                                                              n += 1
-                                                              If n = 2 Then t.Stop()
                                                               fb.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
                                                           End Sub
                                        t.Start()
@@ -320,7 +319,7 @@ Public Class MainWindowTests
     Public Sub M15_FTRtoIGCStartsTheConverter_RenameToCompetitionId()
         Fenster()
         Assert.Contains(": You must install 'CoFliCo' a program of Tom Becker into the Condor2 folder!", Lade(f.mnuFTRtoIGC))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CoFliCo.exe"), Path.Combine(Dir, "CoFliCo.exe"))
+        File.Copy(Path.Combine(TestData.Bin, "CoFliCo.exe"), Path.Combine(Dir, "CoFliCo.exe"))
         Assert.Empty(Lade(f.mnuFTRtoIGC))
         Lade(f.mnuIGCPilot, Igc("x1"))
         Assert.False(File.Exists(Path.Combine(Trk, "x1.igc")))

@@ -7,7 +7,7 @@ Public Class SCI64Tests
     ''' <summary>Runs SCI64.exe with args, returns the trace line of the call to method (Nothing if none), then kills it.</summary>
     Private Function Run(method As String, args As String) As String
         Dim psi As New ProcessStartInfo("mono", "--trace=M:" & method & " SCI64.exe " & args) With {
-            .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
+            .WorkingDirectory = TestData.Bin, .UseShellExecute = False, .RedirectStandardOutput = True}
         Using p = Process.Start(psi), t As New Threading.Timer(Sub()
                                                                   If Not p.HasExited Then p.Kill()
                                                               End Sub, Nothing, 60000, -1)

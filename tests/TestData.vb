@@ -6,6 +6,9 @@
 ''' </summary>
 Public Module TestData
 
+    ''' <summary>The tests' build folder, where the programs and their files lie beside Tests.dll.</summary>
+    Public ReadOnly Bin As String = Path.GetDirectoryName(GetType(TestData).Assembly.Location)
+
     ''' <summary>Ground height that MakeTrn writes for column col (1..xPix, from x = 0 at the east edge) and row (1..yPix, from the south).</summary>
     Public Function Ground(col As Integer, row As Integer) As Integer
         Return 400 + col + 2 * row
