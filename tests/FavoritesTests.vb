@@ -108,6 +108,11 @@ Public Class FavoritesTests
             Fv.btnAdd.PerformClick()
         End Using
         Assert.Equal("Gus Hahn", Col(1)(5))
+        Using d As New Dialogs(Ans(Trk & "/b.igc"))
+            Fv.btnAdd.PerformClick()
+        End Using
+        Assert.Equal(6, Fv.lvTab.Items.Count)
+        Assert.EndsWith("b.igc already exists!" & vbNewLine, CStr(GetType(frmFavorites).GetField("LoadProt", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fv)))
         Fv.lvTab.Items(0).Selected = True
         Fv.btnRemove.PerformClick()
         Assert.Equal({"Bert Carl", "Cora Dahl", "Dirk Ernst", "Zed", "Gus Hahn"}, Col(1))
@@ -123,14 +128,18 @@ Public Class FavoritesTests
         Fv.mnuCondorScore.PerformClick()
         Assert.True([Global].CondorScore)
         Assert.Equal("CondorScore ON", Fv.mnuCondorScore.Text)
-        ' The view-only task dialog keeps the focus (Validating), so it closes only without validation.
-        Using d As New Dialogs(Ans(Function(x)
-                                       All(x).ForEach(Sub(c) c.CausesValidation = False)
-                                       Return False
+        ' The view-only task dialog closes on the close request (refused: closed without validation, the test fails).
+        Dim refused As Boolean
+        Using d As New Dialogs(Ans(Function(x As Form)
+                                       AddHandler x.FormClosing, Sub(o, e) refused = refused Or e.Cancel
+                                       x.Close()
+                                       If refused Then All(x).ForEach(Sub(c) c.CausesValidation = False) : x.Close()
+                                       Return True
                                    End Function))
             Fv.mnuTask.PerformClick()
             Assert.Single(d.Texts)
         End Using
+        Assert.False(refused)
         Using d As New Dialogs(Ans("OK"))
             Fv.btnClear.PerformClick()
         End Using

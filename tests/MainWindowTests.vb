@@ -118,13 +118,13 @@ Public Class MainWindowTests
     <Fact>
     Public Sub M2_MapLoadsAndShowsPositionAndGround_WrongFilesGiveKartesMessages()
         Fenster()
+        ' A first start: no folders kept yet.
+        CondorPath = Nothing : TrackPath = Nothing
         File.Copy(Bmp, Path.Combine(Dir, "x.bmp"))
         Assert.Contains(": No Condor scenery!", Lade(f.mnuLoadMap, Path.Combine(Dir, "x.bmp")))
         Directory.CreateDirectory(Path.Combine(Dir, "Landscapes", "No"))
         File.Copy(Bmp, Path.Combine(Dir, "Landscapes", "No", "No.bmp"))
         Assert.Contains(": No 'trn-file found!", Lade(f.mnuLoadMap, Path.Combine(Dir, "Landscapes", "No", "No.bmp")))
-        File.WriteAllText(Path.Combine(Dir, "Landscapes", "Sc", "bad.bmp"), "no bitmap")
-        Assert.Contains(": No bitmap file format!", Lade(f.mnuLoadMap, Path.Combine(Dir, "Landscapes", "Sc", "bad.bmp")))
         Assert.False(f.mnuRemoveMap.Visible)
 
         MitKarte()
@@ -136,6 +136,11 @@ Public Class MainWindowTests
         Assert.Equal(10.98, CSng(f.txtLa.Text), 1)
         Assert.InRange(CInt(f.txtGL.Text), TestData.Ground(255, 255), TestData.Ground(257, 257))
 
+        ' A non-bitmap chosen over the shown map: the released map goes, the window paints on.
+        File.WriteAllText(Path.Combine(Dir, "Landscapes", "Sc", "bad.bmp"), "no bitmap")
+        Assert.Contains(": No bitmap file format!", Lade(f.mnuLoadMap, Path.Combine(Dir, "Landscapes", "Sc", "bad.bmp")))
+        Assert.Null(f.picMap.Image)
+        f.picMap.Refresh()
         f.mnuRemoveMap.PerformClick()
         Assert.Null(f.picMap.Image)
         Assert.False(f.mnuRemoveMap.Visible)
@@ -160,7 +165,9 @@ Public Class MainWindowTests
     Public Sub M4_M10_TracksLoadIntoTheirColours_CorruptFileMessage_DeleteAll()
         Fenster()
         MitKarte()
+        CondorPath = Nothing : TrackPath = Nothing
         Lade(f.mnuLoadRedTrack, Igc("R1"))
+        CondorPath = Dir : TrackPath = Trk
         Assert.Equal("R1", Tr(0).WBKz)
         Assert.True(Tr(0).Fixes(100).HoGL > 0)
         Assert.Contains("R1(Red)", f.txtBox.Text)
@@ -178,10 +185,13 @@ Public Class MainWindowTests
         Assert.Contains("G3(Blue)", f.txtBox.Text)
         Assert.True(f.mnuTimeCompare.Enabled)
         f.picMap.Refresh() : f.picBaro.Refresh()
+        f.chkShowSummary.Checked = True
+        Assert.Contains("SUMMARY", f.txtBox.Text)
 
         f.mnuDeleteAll.PerformClick()
         Assert.True(Tr.All(Function(t) t Is Nothing))
         Assert.DoesNotContain("(Red)", f.txtBox.Text)
+        Assert.DoesNotContain("SUMMARY", f.txtBox.Text)
         Assert.False(f.mnuTimeCompare.Enabled)
     End Sub
 
@@ -303,9 +313,14 @@ Public Class MainWindowTests
         f.mnuFlightDatasRed.PerformClick()
         Assert.Empty(Application.OpenForms.OfType(Of frmFlightDat))
         Lade(f.mnuLoadRedTrack, Igc("R1"))
+        Lade(f.mnuLoadGreenTrack, Igc("G3", "MAT"))
         f.mnuFlightDatasRed.PerformClick()
         Dim fd = Application.OpenForms.OfType(Of frmFlightDat).Single
         Assert.Equal(0, fd.coTrack.SelectedIndex)
+        ' Green chosen in the form lists Green's own points.
+        fd.coTrack.SelectedIndex = 2
+        Assert.Equal(Tr(2).WPs.Select(Function(w) w.Na), fd.liTps.Items.Cast(Of String))
+        Assert.Contains("Charlie", fd.liTps.Items.Cast(Of String))
         fd.Close()
         f.mnuTeam.PerformClick()
         Dim tf = winTF

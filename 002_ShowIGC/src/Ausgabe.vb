@@ -506,6 +506,7 @@ Public Class Ausgabe
     Sub MakeSummary()
         Dim j, i, si(2) As Integer, rg As Int64
         Dim w, deltaW As String, x As Single
+        Te(2) = ""
         If nTr = 0 Then Exit Sub
         w = Eintrag("SUMMARY", 0, 0) & vbCrLf
         w &= Eintrag("Dist.:", 0, 0) 'Gesamtdistanz ohne Fixes

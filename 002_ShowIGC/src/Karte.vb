@@ -157,6 +157,7 @@ Public Class Karte
             picMap.Image = New Bitmap(Datei)
             bm = picMap.Image
         Catch ex As Exception
+            picMap.Image = Nothing
             MessageBox.Show("No bitmap file format!")
             OK = False
             Exit Sub

@@ -62,10 +62,10 @@ Public Class clsIGC
             Fixes(u).Time = Start + u * s
             ReadBRLA(r, Fixes(u))
             If Start + u * s >= Finish Then Exit Do
-            ' The next sample is the B record at the next stamped time.
-            Do
+            ' The next sample is the B record at or just after the next stamped time.
+            Do Until (r.StartsWith("B") AndAlso r.Substring(1, 6) >= frmTeamFlight.Tohhmmss(Start + (u + 1) * s)) OrElse oStreamReader.EndOfStream
                 r = oStreamReader.ReadLine
-            Loop Until r.StartsWith("B" & frmTeamFlight.Tohhmmss(Start + (u + 1) * s)) OrElse oStreamReader.EndOfStream
+            Loop
         Loop Until oStreamReader.EndOfStream
     End Sub
 

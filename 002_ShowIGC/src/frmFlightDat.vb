@@ -1,5 +1,15 @@
 Public Class frmFlightDat
     Private Sub coTrack_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles coTrack.SelectedIndexChanged
+        ' The point list is the chosen track's own, as Track.FlightDatas fills it.
+        liTps.Items.Clear()
+        If coTrack.SelectedIndex >= 0 AndAlso Not IsNothing(Tr(coTrack.SelectedIndex)) Then
+            With Tr(coTrack.SelectedIndex)
+                For i As Integer = 0 To .WPs.GetLength(0) - 1
+                    liTps.Items.Add(.WPs(i).Na)
+                Next
+                liTps.SelectedIndex = .iStart
+            End With
+        End If
         ShowDatas()
     End Sub
 

@@ -291,7 +291,7 @@ Partial Public Class frmShowIGC
         Dim OK As Boolean
         diaOpenFile.Multiselect = False
         diaOpenFile.Filter = "Map (*.bmp;*.jpg;*.png)|*.bmp;*.jpg;*.png|All files (*.*)|*.*"
-        diaOpenFile.InitialDirectory = IO.Path.Combine(CondorPath, "Landscapes")
+        diaOpenFile.InitialDirectory = IO.Path.Combine(If(CondorPath, ""), "Landscapes")
         If diaOpenFile.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         Dim k As New Karte(diaOpenFile.FileName, picMap, OK)
         If Not OK Then Exit Sub
@@ -398,7 +398,7 @@ Partial Public Class frmShowIGC
     Private Function WaehleIGC(ByVal Mehrere As Boolean) As String()
         diaOpenFile.Multiselect = Mehrere
         diaOpenFile.Filter = "IGC files (*.igc)|*.igc;*.IGC|All files (*.*)|*.*"
-        diaOpenFile.InitialDirectory = If(TrackPath <> "", TrackPath, IO.Path.Combine(CondorPath, "FlightTracks"))
+        diaOpenFile.InitialDirectory = If(TrackPath <> "", TrackPath, IO.Path.Combine(If(CondorPath, ""), "FlightTracks"))
         If diaOpenFile.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return New String() {}
         Return diaOpenFile.FileNames
     End Function

@@ -146,6 +146,11 @@ Public Class frmTask
         End If
     End Sub
 
+    ' Mono validates before any close and refuses it for a view-only dialog; it closes all the same.
+    Private Sub frmTask_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If Active = False Then e.Cancel = False
+    End Sub
+
     Private Sub txtMATminTime_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtMATminTime.Validating
         If Active = False Then e.Cancel = True
     End Sub
