@@ -35,10 +35,10 @@ Public Class FormsTests
         Assert.Equal(43200 + 585, c.Fixes(13).Time)
         Assert.Equal(46 + 585 * 0.0002, c.Fixes(13).Br, 4)
         ' With a fix every 2 s, a sample between two fixes takes the one just after its stamped time.
-        Dim r = File.ReadAllLines(IgcData.Write(Path.Combine(Dir, "R.igc")))
-        c = New clsIGC(Path.Combine(Dir, "R.igc"))
+        Dim p = IgcData.Write(Path.Combine(Dir, "R.igc"))
+        c = New clsIGC(p)
         Assert.Equal((IgcData.FinishTime - IgcData.StartTime - 1) \ 45 + 1, c.Fixes.Length)
-        Dim fx = r.First(Function(l) l.StartsWith("B" & Hms(IgcData.StartTime + 46).Replace(":", "")))
+        Dim fx = File.ReadAllLines(p).First(Function(l) l.StartsWith("B" & Hms(IgcData.StartTime + 46).Replace(":", "")))
         Assert.Equal(CInt(fx.Substring(7, 2)) + CInt(fx.Substring(9, 5)) / 60000, c.Fixes(1).Br, 4)
 
         Dim f As New frmTeamFlight

@@ -511,16 +511,9 @@ Public Class Track
         Dim frm As New frmFlightDat
         frm.Show()
         ' Setting -1 first makes selecting nr raise SelectedIndexChanged even when nr was already
-        ' selected.
+        ' selected; the form then lists that track's points.
         frm.coTrack.SelectedIndex = -1
         frm.coTrack.SelectedIndex = nr
-        With frm.liTps
-            .Items.Clear()
-            For i As Integer = 0 To WPs.GetLength(0) - 1
-                .Items.Add(WPs(i).Na)
-            Next
-            frm.liTps.SelectedIndex = iStart
-        End With
     End Sub
     Public Sub WpZeit(ByVal WPNr As Integer)
         WpZeit(WPNr, 0, Math.Min(3, iFinish))

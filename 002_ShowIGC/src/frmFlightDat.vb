@@ -1,6 +1,6 @@
 Public Class frmFlightDat
     Private Sub coTrack_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles coTrack.SelectedIndexChanged
-        ' The point list is the chosen track's own, as Track.FlightDatas fills it.
+        ' The point list is the chosen track's own, its start point selected.
         liTps.Items.Clear()
         If coTrack.SelectedIndex >= 0 AndAlso Not IsNothing(Tr(coTrack.SelectedIndex)) Then
             With Tr(coTrack.SelectedIndex)
