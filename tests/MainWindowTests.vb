@@ -201,6 +201,10 @@ Public Class MainWindowTests
         Lade(f.mnuLoadRedTrack, Igc("R1"))
         Lade(f.mnuLoadBlueTrack, Igc("B2"))
         f.picBaro.Refresh()
+        ' Circling 100 m wide at 11:35, logged every 2 s: the radius counts seconds, not fixes.
+        Maus(f.picBaro, "OnMouseDown", Baro.TiToX(41700), 50)
+        Dim radius = f.txtBox.Text.Split({vbCrLf}, StringSplitOptions.None).First(Function(l) l.StartsWith("Radius:")).Substring(8).Trim.Split(" "c)(0)
+        Assert.InRange(CInt(radius), 80, 120)
         Maus(f.picBaro, "OnMouseDown", Baro.TiToX(IgcData.StartTime + 1800), 50)
         Assert.Contains(" 12:14:", f.txtBox.Text)
         f.optFlightTime.Checked = True
@@ -225,6 +229,14 @@ Public Class MainWindowTests
         f.mnuBarogram.PerformClick()
         f.picBaro.Refresh()
         Assert.True(f.mnuBarogram.Checked)
+        ' Blue with fewer climbs, then a Red flown straight without any: a click still finds no point.
+        Lade(f.mnuLoadBlueTrack, Igc("B3", finished:=False))
+        Dim s1 = File.ReadAllLines(Igc("S1"))
+        File.WriteAllLines(Path.Combine(Trk, "S1.igc"), s1.Select(Function(l, k) If(l.StartsWith("B"), l.Substring(0, 7) & "47" & (6000 + Math.Min(k, s1.Length - 40) * 5).ToString("00000") & "N" & l.Substring(15), l)))
+        Lade(f.mnuLoadRedTrack, Path.Combine(Trk, "S1.igc"))
+        Assert.Null(Tr(0).CR)
+        f.picBaro.Refresh()
+        Maus(f.picBaro, "OnMouseDown", 1, 1)
     End Sub
 
     <Fact>

@@ -124,7 +124,7 @@ Public Class Ausgabe
                 e(7, ih) = Math.Round(e(6, ih) / t.WPs(t.iFinish).e * 100, 2) & "%"
                 If dHoGL - t.Ti0 <= 0 Then
                     e(8, ih) = 0
-                ElseIf dHoGL > t.Ti1 Then 'nach t.Ti1:
+                ElseIf t.Ti1 <> 0 AndAlso dHoGL > t.Ti1 Then 'nach t.Ti1:
                     ' Average task speed in km/h from km and seconds. Example: 50 km after 1800 s
                     ' gives 100 km/h.
                     e(8, ih) = Math.Round(e(6, ih) / (t.Ti1 - t.Ti0) * 3600, 2)
@@ -205,7 +205,7 @@ Public Class Ausgabe
                 ARe = .Fixes(ix + i).dKu
                 b = Math.Abs(ARe - ALb)
                 If b > 355 Then
-                    r = i * 2
+                    r = i * 2 * .DeltaFix
                     If i > sekundenproFix Then ti = 0 'Abbruch beim Verändern der Auswahl
                     BerechneTK = r
                     Exit Function
@@ -1379,7 +1379,7 @@ Public Class Ausgabe
                 Return d / rho(0)
             End If
         Next
-        Return (rho(9) + (Ho - N(8)) / (N(9) - N(8)) * (rho(9) - rho(8))) / rho(0)
+        Return (rho(9) + (Ho - N(9)) / (N(9) - N(8)) * (rho(9) - rho(8))) / rho(0)
     End Function
 
 End Class

@@ -311,6 +311,7 @@ Public Class Baro
         'Geschwindigkeit
         nCRmax = 0
         For tn = 0 To 2
+            nCR(tn) = 0
             If Not IsNothing(Tr(tn)) AndAlso Not IsNothing(Tr(tn).CR) Then
                 nCR(tn) = Tr(tn).CR.GetUpperBound(0) + 1
                 If nCR(tn) > nCRmax Then nCRmax = nCR(tn)
