@@ -95,6 +95,12 @@ Public Class TrackTests
         Assert.Equal(Math.Round(t.Strecke, 1).ToString, Row(r, "Dist.:"))
         Assert.Equal("", Row(r, "V:"))
         Assert.Equal("5", Row(r, "Miss Fix:"))
+        ' A log that ends in the air before the first point: the flight ends at its last fix.
+        File.WriteAllLines(f, File.ReadAllLines(IgcData.Write(f, finished:=False)).Where(Function(x) Not x.StartsWith("B") OrElse x.Substring(1, 6) <= IgcData.Hms(IgcData.StartTime + 600).Replace(":", "")))
+        t = New Track(f, Nothing, 0)
+        Dim p = t.Fixes(t.NFix - 1)
+        Assert.Equal(p.Ti, t.Ti1)
+        Assert.Equal(Km(IgcData.StartPt, New Drawing.PointF(p.Br, p.La)), t.Strecke, 1)
     End Sub
 
     <Fact>

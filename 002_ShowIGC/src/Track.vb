@@ -660,11 +660,11 @@ Public Class Track
             ' A time for Nr is kept only if the point before it was reached.
             If WPs(Nr - 1).ti = 0 Then WPs(Nr).ti = 0
             ' If Nr was not reached, the backward search starts at the fix after the last fix with
-            ' nonzero vabs, and that fix's time becomes Ti1.
+            ' nonzero vabs (at the last fix if that one still moves), and that fix's time becomes Ti1.
             If WPs(Nr).ti = 0 Then
                 For iBack = NFix - 1 To 1 Step -1
                     If Fixes(iBack).vabs <> 0 Then
-                        iAnf = iBack + 1
+                        iAnf = Math.Min(iBack + 1, NFix - 1)
                         Ti1 = Fixes(iAnf).Ti
                         Exit For
                     End If
@@ -778,12 +778,12 @@ Public Class Track
         WPs(WPNr).Alt = 0
         WPs(WPNr).ti = 0
         ' An unreached start falls back to fix 1's time. An unreached finish ends the flight one
-        ' fix after the last fix with nonzero vabs.
+        ' fix after the last fix with nonzero vabs, or at the last fix if that one still moves.
         If WPNr = 1 Then Ti0 = Fixes(1).Ti
         If WPNr = iFinish Then
             For ii = NFix - 1 To 1 Step -1
                 If Fixes(ii).vabs <> 0 Then
-                    Ti1 = Fixes(ii + 1).Ti
+                    Ti1 = Fixes(Math.Min(ii + 1, NFix - 1)).Ti
                     Exit For
                 End If
             Next
