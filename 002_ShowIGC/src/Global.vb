@@ -205,24 +205,29 @@ Public Class [Global]
             If Min Then d = 40000 Else d = 0
             a += 180
             If a >= 360 Then a -= 360
+            ' The start is scored by the leg to the next point, the finish by the previous total
+            ' plus the leg from the point before it.
             For j = 0 To dj
                 Track.PosBrLa(b, l, 0.1, a, mB, mL)
                 If i = Start Then
                     Track.Kurs(mB, mL, WPs(i + 1).Br, WPs(i + 1).La, e)
-                    If Min Then
-                        tr = e < d
-                    Else
-                        tr = e > d
-                    End If
-                    If tr Then
-                        d = e
-                        dB = mB
-                        dL = mL
-                        jj = j
-                    End If
-                    b = mB
-                    l = mL
+                Else
+                    Track.Kurs(WPs(i - 1).Br, WPs(i - 1).La, mB, mL, e)
+                    e += WPs(i - 1).e
                 End If
+                If Min Then
+                    tr = e < d
+                Else
+                    tr = e > d
+                End If
+                If tr Then
+                    d = e
+                    dB = mB
+                    dL = mL
+                    jj = j
+                End If
+                b = mB
+                l = mL
             Next
             WPs(i).Br = dB
             WPs(i).La = dL
@@ -258,7 +263,7 @@ Public Class [Global]
                         dB = mB
                         dL = mL
                         jj = j
-                        WPs(i).e += ee
+                        WPs(i).e = WPs(i - 1).e + ee
                     End If
                     a += ad
                 Next
