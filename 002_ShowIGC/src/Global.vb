@@ -455,6 +455,8 @@ Public Class [Global]
             gr.DrawString(text, f, Brushes.Black, ptf.X - si.Width / 2, ptf.Y - si.Height / 2)
         Next
         f.Dispose()
+        hbr.Dispose()
+        p.Dispose()
     End Sub
     Private Shared Function PZText(ByVal PZ As TPenZone) As String
         ' For example, Base 50000, Top 120000 and TimeFaktor 3 give "500-1200 x 3".
