@@ -231,6 +231,7 @@ Public Class Map
         Try
             picMap.Image = New Bitmap(Datei)
         Catch ex As Exception
+            picMap.Image = Nothing
             MessageBox.Show("No bitmap file format!")
             OK = False
             Exit Sub
@@ -325,11 +326,11 @@ Public Class Map
         MapDat.x = MapDat.xOrig
         MapDat.y = MapDat.yOrig
 
-        If picMap.Width > paMap.Width Then
+        If picMap.Width <= paMap.Width Then
             picMap.Location = New Point((paMap.Width - picMap.Width) \ 2, 0)
         End If
 
-        If picMap.Height > paMap.Height Then
+        If picMap.Height < paMap.Height Then
             picMap.Location = New Point(0, (paMap.Height - picMap.Height) \ 2)
         End If
 
@@ -395,7 +396,7 @@ Public Class Map
 
     End Sub
 
-    Public Sub BrLa_xy(Br As Double, La As Double, x As Double, y As Double)
+    Public Sub BrLa_xy(Br As Double, La As Double, ByRef x As Double, ByRef y As Double)
 
         'x, y Entsteht aus Lanck, Bm, rne
 
