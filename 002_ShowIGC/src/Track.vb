@@ -126,25 +126,25 @@ Public Class Track
     ''' </summary>
     Private Sub ReadHoGroundlevel(ByVal fiTRN As String)
         Dim dt As Integer = 10000
-        Dim iStream As New System.IO.FileStream(fiTRN, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim Pos As Long
-        Dim lsb, msb As Byte
-        For i As Integer = 0 To NFix - 1
-            Pos = 36 + ((CInt(Fixes(i).x / -clsKoordinaten.resOstWest) - 1) * clsKoordinaten.yPix + CInt(Fixes(i).y / clsKoordinaten.resNordSued) - 1) * 2
-            ' Fixes outside the file get ground height 0, which can pull minHGL down to 0.
-            If Pos < 0 OrElse Pos >= iStream.Length Then
-                Fixes(i).HoGL = 0
-            Else
-                iStream.Seek(Pos, IO.SeekOrigin.Begin)
-                lsb = CByte(iStream.ReadByte)
-                msb = CByte(iStream.ReadByte)
-                Fixes(i).HoGL = lsb + msb * 256
-            End If
-            ' minHGL is the lowest ground height, starting from 10000.
-            If Fixes(i).HoGL < dt Then dt = CInt(Fixes(i).HoGL)
-        Next
-        MinMax.minHGL = dt
-        iStream.Close()
+        Using iStream As New System.IO.FileStream(fiTRN, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim Pos As Long
+            Dim lsb, msb As Byte
+            For i As Integer = 0 To NFix - 1
+                Pos = 36 + ((CInt(Fixes(i).x / -clsKoordinaten.resOstWest) - 1) * clsKoordinaten.yPix + CInt(Fixes(i).y / clsKoordinaten.resNordSued) - 1) * 2
+                ' Fixes outside the file get ground height 0, which can pull minHGL down to 0.
+                If Pos < 0 OrElse Pos >= iStream.Length Then
+                    Fixes(i).HoGL = 0
+                Else
+                    iStream.Seek(Pos, IO.SeekOrigin.Begin)
+                    lsb = CByte(iStream.ReadByte)
+                    msb = CByte(iStream.ReadByte)
+                    Fixes(i).HoGL = lsb + msb * 256
+                End If
+                ' minHGL is the lowest ground height, starting from 10000.
+                If Fixes(i).HoGL < dt Then dt = CInt(Fixes(i).HoGL)
+            Next
+            MinMax.minHGL = dt
+        End Using
     End Sub
     Public Structure MiMa
         Public maxBr As Single
@@ -335,20 +335,21 @@ Public Class Track
         If [Global].SpecSect And fa = [Global].NrSS + 1 Then
             aktKarte.BrLa_xy(Fixes([Global].iSS).Br, Fixes([Global].iSS).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
-            gr.FillEllipse(New Pen(Color.White, 1).Brush, xP - 3, yP - 3, 6, 6)
+            gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
         End If
         ' Draws rings at the start of section NrA and of the next section, or the same one again
         ' when NrA is the last column.
         If [Global].ShowSection Then
             aktKarte.BrLa_xy(Fixes(a(0, NrA)).Br, Fixes(a(0, NrA)).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
-            gr.FillEllipse(New Pen(Color.White, 1).Brush, xP - 3, yP - 3, 6, 6)
+            gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
             s = NrA + 1
             If s > UBound(a, 2) Then s = NrA
             aktKarte.BrLa_xy(Fixes(a(0, s)).Br, Fixes(a(0, s)).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
-            gr.FillEllipse(New Pen(Color.White, 1).Brush, xP - 3, yP - 3, 6, 6)
+            gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
         End If
+        stift.Dispose()
         Return Nothing
     End Function
     ''' <summary>
@@ -388,6 +389,7 @@ Public Class Track
             aktkarte.BrLa_xy(Br, La, pt(i - 1).X, pt(i - 1).Y)
         Next
         gr.DrawLines(stift, pt)
+        stift.Dispose()
         Return Nothing
     End Function
     Public Function DrawKurs(ByVal aktKarte As Karte, ByVal gr As Graphics) As Object
@@ -428,6 +430,7 @@ Public Class Track
                 aktKarte.BrLa_xy(Br, La, pt(i - 1).X, pt(i - 1).Y)
             Next
             gr.DrawLines(stift, pt)
+            stift.Dispose()
             stift = New Pen(Color.White, 1)
             With aktKarte
                 BrM = (.BrOL + .BrUL) / 2
@@ -484,6 +487,7 @@ Public Class Track
                 Next
             End With
         End If
+        stift.Dispose()
         Return Nothing
     End Function
     ''' <summary>
@@ -1390,7 +1394,7 @@ Public Class Track
                 Return Rho / dr(0)
             End If
         Next
-        Return (dr(9) + ((Ho - Hoe(8)) / (Hoe(9) - Hoe(8))) * (dr(9) - dr(8))) / dr(0)
+        Return (dr(8) + ((Ho - Hoe(8)) / (Hoe(9) - Hoe(8))) * (dr(9) - dr(8))) / dr(0)
 
     End Function
     Public Sub GlobalData()
