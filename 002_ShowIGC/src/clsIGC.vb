@@ -53,6 +53,7 @@ Public Class clsIGC
         Loop Until r.StartsWith("B" & sBegin) OrElse oStreamReader.EndOfStream
         ' Without a B record at the start time, Fixes stays Nothing.
         If oStreamReader.EndOfStream Then
+            oStreamReader.Close()
             Exit Sub
         End If
         t = Start
@@ -67,6 +68,7 @@ Public Class clsIGC
                 r = oStreamReader.ReadLine
             Loop
         Loop Until oStreamReader.EndOfStream
+        oStreamReader.Close()
     End Sub
 
     Private Sub ReadBRLA(ByVal s As String, ByRef f As strucFix)
