@@ -45,22 +45,24 @@ Public Class clsKoordinaten
             ds = New System.IO.FileStream(Datei, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             indat = New System.IO.BinaryReader(ds)
 
-            ' Hole Datei-Kopf
-            xPix = indat.ReadInt32()                            'x size of map
-            yPix = indat.ReadInt32()                            'y size of map
-            Ori = indat.ReadSingle()                            'not used
-            resOstWest = indat.ReadSingle()                     'resolution of x in meters per Pixel
-            resNordSued = indat.ReadSingle()                    'resolution of y in meters per Pixel
-            x0 = indat.ReadSingle()                             'x-start-coordinate, UTM globale coordinate
-            y0 = indat.ReadSingle()                             'y-start-coordinate, UTM globale coordinate
-            LaZone = indat.ReadByte()                           'Zone (1 - 60) See Homepage for details
-            ' The three filler bytes must be consumed so NSZone is read from the right position.
-            For i = 1 To 3
-                dummy = indat.ReadByte()
-            Next i
-            NSZone = indat.ReadChar()                           'North south zone see homepage
-
-            indat.Close()                                       ' done!
+            Try
+                ' Hole Datei-Kopf
+                xPix = indat.ReadInt32()                            'x size of map
+                yPix = indat.ReadInt32()                            'y size of map
+                Ori = indat.ReadSingle()                            'not used
+                resOstWest = indat.ReadSingle()                     'resolution of x in meters per Pixel
+                resNordSued = indat.ReadSingle()                    'resolution of y in meters per Pixel
+                x0 = indat.ReadSingle()                             'x-start-coordinate, UTM globale coordinate
+                y0 = indat.ReadSingle()                             'y-start-coordinate, UTM globale coordinate
+                LaZone = indat.ReadByte()                           'Zone (1 - 60) See Homepage for details
+                ' The three filler bytes must be consumed so NSZone is read from the right position.
+                For i = 1 To 3
+                    dummy = indat.ReadByte()
+                Next i
+                NSZone = indat.ReadChar()                           'North south zone see homepage
+            Finally
+                indat.Close()                                   ' done!
+            End Try
 
             ' Bounding box Pixel
             Xmax = -resOstWest * xPix
@@ -179,7 +181,7 @@ Public Class clsKoordinaten
              - (35 * Math.Pow(e2, 3) / 3072.0) * Math.Sin(6 * Br))
         ' Transverse Mercator series with scale k0, dLa relative to the central meridian, no false
         ' easting; l1, l3, l5 and c2 are zero, so those terms drop out.
-        x = k0 * nn * (d1 + (1 - n2 + v2) * Math.Pow(d1, 3) / 6 + (5 - 18 * n2 + Math.Pow(n2, 2) + 72 * v2 + 58 * m2 + c2) * Math.Pow(d1, 5) / 120 + l1)
+        x = k0 * nn * (d1 + (1 - n2 + v2) * Math.Pow(d1, 3) / 6 + (5 - 18 * n2 + Math.Pow(n2, 2) + 72 * v2 - 58 * m2 + c2) * Math.Pow(d1, 5) / 120 + l1)
         y = k0 * (dN + nn * Math.Tan(Br) * (Math.Pow(d1, 2) / 2 + (5 - n2 + 9 * v2 + 4 * Math.Pow(v2, 2)) * Math.Pow(d1, 4) / 24 + (61 - 58 * n2 + Math.Pow(n2, 2) + 600 * v2 - 330 * m2 + l3) * Math.Pow(d1, 6) / 720 + l5))
     End Sub
     Public Overloads Shared Sub XYtoLatLon(ByVal x As Double, ByVal y As Double, ByRef Br As Single, ByRef dLa As Single)
