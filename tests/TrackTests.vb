@@ -22,6 +22,25 @@ Public Class TrackTests
         Return s
     End Function
 
+    ''' <summary>Whether a point lies in area w of an area task (W1 = W2 is a full circle).</summary>
+    Private Shared Function InArea(w As Track.AAWP, br As Single, la As Single) As Boolean
+        Dim d As Single, k = Track.Kurs(w.Br, w.La, br, la, d)
+        If d * 1000 > w.Radius + 10 Then Return False
+        Return d < 0.01 OrElse w.W1 = w.W2 OrElse If(w.W1 < w.W2, k >= w.W1 - 0.5 And k <= w.W2 + 0.5, k >= w.W1 - 0.5 Or k <= w.W2 + 0.5)
+    End Function
+
+    ''' <summary>The shortest way from p through area w to q, searched every 250 m and 0.5°.</summary>
+    Private Shared Function Shortest(w As Track.AAWP, p As PointF, q As PointF) As Single
+        Dim m As Single = Single.MaxValue, b, l As Single
+        For r = 0 To w.Radius Step 250
+            For k = 0 To 719
+                Track.PosBrLa(w.Br, w.La, r / 1000, k / 2, b, l)
+                If InArea(w, b, l) Then m = Math.Min(m, Km(p, New PointF(b, l), q))
+            Next
+        Next
+        Return m
+    End Function
+
     Private Function Read(kind As String, Optional finished As Boolean = True) As Track
         Return New Track(IgcData.Write(Path.Combine(Dir, kind & finished & ".igc"), kind, finished), Nothing, 0)
     End Function
@@ -115,6 +134,15 @@ Public Class TrackTests
         Dim r = Report(t)
         Assert.StartsWith("Task: AAT, MinTime: 03:00:00", r)
         Assert.Equal(Math.Round(t.Strecke / t.AATime * 3600, 2).ToString, Row(r, "V:"))
+        ' Landed out before A (7 km): B's point is the one of its sector (15 km) on the shortest
+        ' way from A's point to the finish; a sector of 90° facing away cannot hold the arc's best.
+        For Each a In {350, 90}
+            t = New Track(IgcData.Write(Path.Combine(Dir, "s" & a & ".igc"), "AAT", False, plan:="TPRadius2=7000|TPRadius3=15000|TPAngle3=" & a), Nothing, 0)
+            Dim w = t.AAWPs(3), p As New PointF(t.AAWPs(2).minBr, t.AAWPs(2).minLa), q As New PointF(t.AAWPs(4).Br, t.AAWPs(4).La)
+            Assert.False(t.AAWPs(2).OK Or w.OK)
+            Assert.True(InArea(w, w.minBr, w.minLa))
+            If a = 350 Then Assert.Equal(Shortest(w, p, q), Km(p, New PointF(w.minBr, w.minLa), q), 1)
+        Next
     End Sub
 
     <Fact>

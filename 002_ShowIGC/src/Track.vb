@@ -1900,7 +1900,7 @@ Public Class Track
                     krmini = bi
                     krmini2 = mi
                     dist2 = dist
-                ElseIf krmin > .W1 Or (.W2 < .W1 And krmin < .W2) Then
+                ElseIf .W2 < .W1 And (krmin >= .W1 Or krmin <= .W2) Then
                     krmini = bi
                     krmini2 = mi
                     dist2 = dist
@@ -1908,7 +1908,8 @@ Public Class Track
             End With
         End If
         'Jetzt die Sektorgrenze W1 untersuchen:
-        dist2 = 40000
+        ' The edges must beat the arc point kept above; start and finish have none.
+        If Nr = iStart Or Nr = iFinish Then dist2 = 40000
         s = AAWPs(Nr).Radius / 1000
         krmin = AAWPs(Nr).W1
         ds = 0.1
