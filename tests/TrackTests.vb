@@ -143,6 +143,16 @@ Public Class TrackTests
             Assert.True(InArea(w, w.minBr, w.minLa))
             If a = 350 Then Assert.Equal(Shortest(w, p, q), Km(p, New PointF(w.minBr, w.minLa), q), 1)
         Next
+        ' B (6 km, 330°) moved 9 km beyond the corner the glider turns: never reached, its point is
+        ' the one of the sector nearest the fix chosen for it.
+        [Global].TaskType = "Racing" : [Global].TPSector = True
+        Dim fb = IgcData.Write(Path.Combine(Dir, "b.igc"), plan:="TPRadius3=6000|TPAngle3=330")
+        File.WriteAllText(fb, File.ReadAllText(fb).Replace("C4724000N01057000EBravo", "C4727000N01103000EBravo"))
+        t = New Track(fb, Nothing, 0)
+        Dim b = t.AAWPs(3), x As New PointF(t.Fixes(t.WPs(3).FixNr).Br, t.Fixes(t.WPs(3).FixNr).La)
+        Assert.True(t.AAWPs(2).OK And Not b.OK)
+        Assert.True(InArea(b, b.minBr, b.minLa))
+        Assert.Equal(Shortest(b, x, x) / 2, Km(x, New PointF(b.minBr, b.minLa)), 1)
     End Sub
 
     <Fact>

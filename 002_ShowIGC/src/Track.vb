@@ -2019,6 +2019,8 @@ Public Class Track
                     WPs(Nr).FixNr = jj
                 End If
             Next
+            ' The sector test below takes the bearing of the chosen point.
+            ex2 = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, miniB, miniL, k)
             If AAWPs(Nr).Angle = 0 Then 'der Sektor ist ein Vollkreis
                 minTan = True
             Else
@@ -2084,8 +2086,7 @@ Public Class Track
                 BrP = Br1
                 LaP = La1
             ElseIf DiLaMi = LaPu Then
-                BrP = BrW1
-                LaP = LaW1
+                PosBrLa(Br1, La1, r, WMi, BrP, LaP)
             Else
                 Dist3 = Math.Sqrt((BrPu ^ 2) - (Dist3 ^ 2))
                 PosBrLa(Br1, La1, Dist3, WMi, BrP, LaP)
