@@ -126,25 +126,25 @@ Public Class Track
     ''' </summary>
     Private Sub ReadHoGroundlevel(ByVal fiTRN As String)
         Dim dt As Integer = 10000
-        Dim iStream As New System.IO.FileStream(fiTRN, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim Pos As Long
-        Dim lsb, msb As Byte
-        For i As Integer = 0 To NFix - 1
-            Pos = 36 + ((CInt(Fixes(i).x / -clsKoordinaten.resOstWest) - 1) * clsKoordinaten.yPix + CInt(Fixes(i).y / clsKoordinaten.resNordSued) - 1) * 2
-            ' Fixes outside the file get ground height 0, which can pull minHGL down to 0.
-            If Pos < 0 OrElse Pos >= iStream.Length Then
-                Fixes(i).HoGL = 0
-            Else
-                iStream.Seek(Pos, IO.SeekOrigin.Begin)
-                lsb = CByte(iStream.ReadByte)
-                msb = CByte(iStream.ReadByte)
-                Fixes(i).HoGL = lsb + msb * 256
-            End If
-            ' minHGL is the lowest ground height, starting from 10000.
-            If Fixes(i).HoGL < dt Then dt = CInt(Fixes(i).HoGL)
-        Next
-        MinMax.minHGL = dt
-        iStream.Close()
+        Using iStream As New System.IO.FileStream(fiTRN, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim Pos As Long
+            Dim lsb, msb As Byte
+            For i As Integer = 0 To NFix - 1
+                Pos = 36 + ((CInt(Fixes(i).x / -clsKoordinaten.resOstWest) - 1) * clsKoordinaten.yPix + CInt(Fixes(i).y / clsKoordinaten.resNordSued) - 1) * 2
+                ' Fixes outside the file get ground height 0, which can pull minHGL down to 0.
+                If Pos < 0 OrElse Pos >= iStream.Length Then
+                    Fixes(i).HoGL = 0
+                Else
+                    iStream.Seek(Pos, IO.SeekOrigin.Begin)
+                    lsb = CByte(iStream.ReadByte)
+                    msb = CByte(iStream.ReadByte)
+                    Fixes(i).HoGL = lsb + msb * 256
+                End If
+                ' minHGL is the lowest ground height, starting from 10000.
+                If Fixes(i).HoGL < dt Then dt = CInt(Fixes(i).HoGL)
+            Next
+            MinMax.minHGL = dt
+        End Using
     End Sub
     Public Structure MiMa
         Public maxBr As Single
@@ -335,20 +335,21 @@ Public Class Track
         If [Global].SpecSect And fa = [Global].NrSS + 1 Then
             aktKarte.BrLa_xy(Fixes([Global].iSS).Br, Fixes([Global].iSS).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
-            gr.FillEllipse(New Pen(Color.White, 1).Brush, xP - 3, yP - 3, 6, 6)
+            gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
         End If
         ' Draws rings at the start of section NrA and of the next section, or the same one again
         ' when NrA is the last column.
         If [Global].ShowSection Then
             aktKarte.BrLa_xy(Fixes(a(0, NrA)).Br, Fixes(a(0, NrA)).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
-            gr.FillEllipse(New Pen(Color.White, 1).Brush, xP - 3, yP - 3, 6, 6)
+            gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
             s = NrA + 1
             If s > UBound(a, 2) Then s = NrA
             aktKarte.BrLa_xy(Fixes(a(0, s)).Br, Fixes(a(0, s)).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
-            gr.FillEllipse(New Pen(Color.White, 1).Brush, xP - 3, yP - 3, 6, 6)
+            gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
         End If
+        stift.Dispose()
         Return Nothing
     End Function
     ''' <summary>
@@ -388,6 +389,7 @@ Public Class Track
             aktkarte.BrLa_xy(Br, La, pt(i - 1).X, pt(i - 1).Y)
         Next
         gr.DrawLines(stift, pt)
+        stift.Dispose()
         Return Nothing
     End Function
     Public Function DrawKurs(ByVal aktKarte As Karte, ByVal gr As Graphics) As Object
@@ -428,6 +430,7 @@ Public Class Track
                 aktKarte.BrLa_xy(Br, La, pt(i - 1).X, pt(i - 1).Y)
             Next
             gr.DrawLines(stift, pt)
+            stift.Dispose()
             stift = New Pen(Color.White, 1)
             With aktKarte
                 BrM = (.BrOL + .BrUL) / 2
@@ -484,6 +487,7 @@ Public Class Track
                 Next
             End With
         End If
+        stift.Dispose()
         Return Nothing
     End Function
     ''' <summary>
@@ -660,11 +664,11 @@ Public Class Track
             ' A time for Nr is kept only if the point before it was reached.
             If WPs(Nr - 1).ti = 0 Then WPs(Nr).ti = 0
             ' If Nr was not reached, the backward search starts at the fix after the last fix with
-            ' nonzero vabs, and that fix's time becomes Ti1.
+            ' nonzero vabs (at the last fix if that one still moves), and that fix's time becomes Ti1.
             If WPs(Nr).ti = 0 Then
                 For iBack = NFix - 1 To 1 Step -1
                     If Fixes(iBack).vabs <> 0 Then
-                        iAnf = iBack + 1
+                        iAnf = Math.Min(iBack + 1, NFix - 1)
                         Ti1 = Fixes(iAnf).Ti
                         Exit For
                     End If
@@ -778,12 +782,12 @@ Public Class Track
         WPs(WPNr).Alt = 0
         WPs(WPNr).ti = 0
         ' An unreached start falls back to fix 1's time. An unreached finish ends the flight one
-        ' fix after the last fix with nonzero vabs.
+        ' fix after the last fix with nonzero vabs, or at the last fix if that one still moves.
         If WPNr = 1 Then Ti0 = Fixes(1).Ti
         If WPNr = iFinish Then
             For ii = NFix - 1 To 1 Step -1
                 If Fixes(ii).vabs <> 0 Then
-                    Ti1 = Fixes(ii + 1).Ti
+                    Ti1 = Fixes(Math.Min(ii + 1, NFix - 1)).Ti
                     Exit For
                 End If
             Next
@@ -1390,7 +1394,7 @@ Public Class Track
                 Return Rho / dr(0)
             End If
         Next
-        Return (dr(9) + ((Ho - Hoe(8)) / (Hoe(9) - Hoe(8))) * (dr(9) - dr(8))) / dr(0)
+        Return (dr(8) + ((Ho - Hoe(8)) / (Hoe(9) - Hoe(8))) * (dr(9) - dr(8))) / dr(0)
 
     End Function
     Public Sub GlobalData()
@@ -1896,7 +1900,7 @@ Public Class Track
                     krmini = bi
                     krmini2 = mi
                     dist2 = dist
-                ElseIf krmin > .W1 Or (.W2 < .W1 And krmin < .W2) Then
+                ElseIf .W2 < .W1 And (krmin >= .W1 Or krmin <= .W2) Then
                     krmini = bi
                     krmini2 = mi
                     dist2 = dist
@@ -1904,7 +1908,8 @@ Public Class Track
             End With
         End If
         'Jetzt die Sektorgrenze W1 untersuchen:
-        dist2 = 40000
+        ' The edges must beat the arc point kept above; start and finish have none.
+        If Nr = iStart Or Nr = iFinish Then dist2 = 40000
         s = AAWPs(Nr).Radius / 1000
         krmin = AAWPs(Nr).W1
         ds = 0.1
@@ -2014,6 +2019,8 @@ Public Class Track
                     WPs(Nr).FixNr = jj
                 End If
             Next
+            ' The sector test below takes the bearing of the chosen point.
+            ex2 = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, miniB, miniL, k)
             If AAWPs(Nr).Angle = 0 Then 'der Sektor ist ein Vollkreis
                 minTan = True
             Else
@@ -2079,8 +2086,7 @@ Public Class Track
                 BrP = Br1
                 LaP = La1
             ElseIf DiLaMi = LaPu Then
-                BrP = BrW1
-                LaP = LaW1
+                PosBrLa(Br1, La1, r, WMi, BrP, LaP)
             Else
                 Dist3 = Math.Sqrt((BrPu ^ 2) - (Dist3 ^ 2))
                 PosBrLa(Br1, La1, Dist3, WMi, BrP, LaP)
