@@ -404,11 +404,26 @@ Public Class FavoritesTests
                                        x.chk247.Checked = True : x.chkPen.Checked = False
                                        x.chkHTM.Checked = True : x.txtHTMComment.Text = "Cup"
                                    End Sub, False)
-        Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
+        Assert.Equal({"1000 p", "333 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
         Assert.Contains("<td>Anna Berg</td>", File.ReadAllText(Path.Combine(w2, "pts.htm")))
         WatchOff()
         Watch("Cup", w2, "pts.csv", Nothing, False)
-        Assert.Equal({"1000 p", "1000 p", "750 p", "250 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
+        Assert.Equal({"1000 p", "333 p"}, Csv(Path.Combine(w2, "pts.csv"), 10))
+        WatchOff()
+        ' Index scoring: landed pilots after a finisher, a plane missing from the index file; then, after a restart,
+        ' the landed Ventus pilot finishes slower than two thirds of the best speed.
+        Dim w3 = Path.Combine(Dir, "idx")
+        Directory.CreateDirectory(w3)
+        File.WriteAllLines(Path.Combine(Dir, "PlaneIndices.txt"), {"LS8,100", "Ventus2,80"})
+        File.AppendAllLines(Path.Combine(Dir, "RegPilots.txt"), {"DE, Dora Ems"})
+        File.WriteAllLines(Path.Combine(w3, "r3.csv"), {h, "1,Finished,Anna Berg,AB,D-AB,LS8,100.0 km,01:00:00,100.0 km/h,0 p,0 p",
+            "2,Landed,Cora Dahl,CD,D-CD,Ventus2,50.0 km,,,0 p,0 p", "3,Landed,Dora Ems,DE,D-DE,Duo,40.0 km,,,0 p,0 p"})
+        Assert.Contains("Duo does not exist in PlaneIndices.txt!", String.Join("|", Watch("CupIndex", w3, "idx.csv", Nothing, False)))
+        Assert.Equal({"1000 p", "486 p", "311 p"}, Csv(Path.Combine(w3, "idx.csv"), 10))
+        WatchOff()
+        File.WriteAllLines(Path.Combine(w3, "r4.csv"), {h, "1,Finished,Cora Dahl,CD,D-CD,Ventus2,100.0 km,03:00:00,33.3 km/h,0 p,0 p"})
+        Watch("CupIndex", w3, "idx.csv", Nothing, False)
+        Assert.Equal({"1000 p", "778 p", "249 p"}, Csv(Path.Combine(w3, "idx.csv"), 10))
         WatchOff()
     End Sub
 

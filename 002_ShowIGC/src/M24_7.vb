@@ -290,7 +290,7 @@ Public Class M24_7
                 e.Speed = Fix(e.Speed * 100 + 0.5) / 100
             End If
             st = CStr(i + 1) & "," & e.Status & "," & e.Na & "," & e.CN & "," & e.RN & "," & e.Plane
-            st = st & "," & String.Format(Str(e.Dist), "0.0") & " km,"
+            st = st & "," & e.Dist.ToString(" 0.0", Globalization.CultureInfo.InvariantCulture) & " km,"
             If e.Status = "Finished" Then
                 st = st & e.TimePenalty & "," & e.Zeit & "," & Str(e.Speed) & " km/h," & e.Tr & " of " & e.TTry & "," & e.Datum
             Else
@@ -336,7 +336,8 @@ Public Class M24_7
             End If
         Next
         MessageBox.Show(Plane & " does not exist in " & DFile & "!")
-        Return 0
+        ' An unknown plane counts with index 100 (factor 1), as the Favorites scoring sets it.
+        Return 100
     End Function
 
     Sub CalculatePoints()
@@ -372,11 +373,22 @@ Public Class M24_7
             Do
                 line = sr.ReadLine()
                 If IsNothing(line) OrElse line = "" Then Exit Do
+                ' Offensive lines are dropped before parsing.
+                If MatchBadLists(line) Then
+                    Continue Do
+                End If
                 zeile = line.Split(",")
+                ' Each line starts from an empty entry, so a non-finisher keeps no speed of the
+                ' line before.
+                entry = New TBest
                 entry.ScorePts = True
                 entry.Status = zeile(1)
                 entry.Na = zeile(2)
                 entry.CN = zeile(3)
+                ' Unregistered pilots are dropped before their flight can count as a try.
+                If Not MatchPilot(entry.CN, entry.Na, line) Then
+                    Continue Do
+                End If
                 entry.RN = zeile(4)
                 entry.Plane = zeile(5)
                 If Watch.Index Then entry.Handikap = 100 / PlaneIndex(entry.Plane) Else entry.Handikap = 1
@@ -441,9 +453,9 @@ Public Class M24_7
                     If arLink(ii) <> -2 Then
                         entry1 = B(arLink(ii))
                         If entry.Status = "Finished" AndAlso entry1.Status <> "Finished" Then
-                            n2 += 1
+                            If entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
                         ElseIf entry.Status = "Finished" AndAlso entry1.Status = "Finished" Then
-                            If entry1.Speed * entry.Handikap <= 2 / 3 * Vmax AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
+                            If entry1.Speed * entry1.Handikap <= 2 / 3 * Vmax AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
                         End If
                     End If
                 End If
@@ -635,6 +647,9 @@ Public Class M24_7
             st = sr.ReadLine()
             If IsNothing(st) OrElse st = "" Then Exit Do
             line = st.Split(",")
+            ' Each row starts from an empty entry, so a non-finisher keeps no speed or time of
+            ' the row before.
+            entry = New TBest
             entry.ScorePts = ScorePoints
             entry.Status = line(1)
             entry.Na = line(2)
@@ -685,7 +700,7 @@ Public Class M24_7
                 e.Speed = Int(e.Speed * 100 + 0.5) / 100
             End If
             st = CStr(i + 1) & "," & e.Status & "," & e.Na & "," & e.CN & "," & e.RN & "," & e.Plane
-            st = st & "," & String.Format(Str(e.Dist), "0.0") & " km,"
+            st = st & "," & e.Dist.ToString(" 0.0", Globalization.CultureInfo.InvariantCulture) & " km,"
             If e.Status = "Finished" Then
                 st = st & e.Zeit & "," & Str(e.Speed) & " km/h,"
             Else
