@@ -178,6 +178,8 @@ Public Class TrackTests
     Public Sub Competition_ReadAllFlightsBuildsRowsAndPoints()
         Dim task = Path.Combine(Application.StartupPath, "Competition", "Cup", "Day1")
         Directory.CreateDirectory(task)
+        ' A second competition without data file; its folder may come first from the file system.
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Competition", "Zed"))
         IgcData.Write(Path.Combine(task, "a.igc"), pilot:="Eva Berg")
         IgcData.Write(Path.Combine(task, "b.igc"), finished:=False, pilot:="Tom Kurz", cn:="TK")
         Try
@@ -195,6 +197,36 @@ Public Class TrackTests
                 f.coTasks.Items.Add("Day2")
                 f.coTasks.Text = "Day2"
                 f.mnuReadTask.PerformClick()
+                ' Sorted by pilot (as a click on its column header sorts), the first grid row is Tom's.
+                f.coTasks.Text = "Day1"
+                CType(f.dgGrid.DataSource, DataView).Sort = "Pilot DESC"
+                f.btnRedSelect.PerformClick()
+                Assert.Equal("b.igc", f.lblTRRed.Text)
+                ' A task of landings under 50 km counts nothing, and its total points show.
+                Directory.CreateDirectory(Path.Combine(task, "..", "Task1"))
+                IgcData.Write(Path.Combine(task, "..", "Task1", "b.igc"), finished:=False)
+                f.coTasks.Items.Add("Task1")
+                f.coTasks.Text = "Task1"
+                f.mnuReadTask.PerformClick()
+                f.chkTPts.Checked = True
+                Assert.Equal(0L, CLng(f.dsFluege.Tables("tbFluege").Select("Task = 'Task1'")(0)("TotPts")))
+                Assert.Equal(0, CType(f.dgTotPoints.DataSource, DataTable).Rows(0)("Tot. Points"))
+                f.Close()
+            End Using
+            ' Back from the competition without data file, Cup shows its saved flights again.
+            Using f As New frmCompetition
+                f.Show()
+                f.coWB.SelectedItem = "Zed"
+                f.coWB.SelectedItem = "Cup"
+                Assert.Equal(2, f.dsFluege.Tables("tbFluege").Select("Task = 'Day1'").Length)
+                f.Close()
+            End Using
+            ' No competition folder at all: the window opens with nothing to choose.
+            Directory.Delete(Path.Combine(task, ".."), True)
+            Directory.Delete(Path.Combine(Application.StartupPath, "Competition", "Zed"), True)
+            Using f As New frmCompetition
+                f.Show()
+                Assert.Empty(f.coWB.Items)
                 f.Close()
             End Using
         Finally

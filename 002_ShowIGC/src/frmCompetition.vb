@@ -33,8 +33,9 @@ Public Class frmCompetition
         MakeTaskFormat()
         Neuds = False
         ' The second call applies the task filter now that dvTask exists. Neuds is False, so
-        ' nothing is saved, and DatenLaden skips a folder it has already loaded.
-        coWB_SelectedIndexChanged(sender, e)
+        ' nothing is saved, and DatenLaden skips a folder it has already loaded. Without a
+        ' competition folder nothing is selected.
+        If coWB.Items.Count > 0 Then coWB_SelectedIndexChanged(sender, e)
         InitdgTotPoints()
     End Sub
 
@@ -87,7 +88,8 @@ Public Class frmCompetition
         Dim i As Integer
 
         If Not IsNothing(dirWB) Then PrevWB = dirWB.FullName
-        dirWB = WBs(coWB.SelectedIndex)
+        ' coWB is sorted, WBs is not: the folder is found by its name.
+        dirWB = New DirectoryInfo(IO.Path.Combine(AktWB, coWB.SelectedItem))
         Tasks = dirWB.GetDirectories()
         coTasks.Items.Clear()
         For i = 0 To Tasks.Length - 1
@@ -98,7 +100,7 @@ Public Class frmCompetition
         End If
         ' The previous competition is saved before DatenLaden clears dsFluege, or its unsaved
         ' changes would be lost.
-        If Neuds AndAlso tb.Rows.Count > 0 AndAlso PrevWB <> "" Then
+        If Neuds AndAlso PrevWB <> "" Then
             DatenSpeichern(PrevWB)
         End If
         DatenLaden(dirWB.FullName)
@@ -159,8 +161,7 @@ Public Class frmCompetition
         ' the filter is skipped until Load calls coWB_SelectedIndexChanged again.
         If Not IsNothing(dvTask) Then
             dvTask.RowFilter = "Task = '" + coTasks.Text + "'"
-            ' Sorting by No makes grid row i show the flight with No = i + 1, which the Select
-            ' buttons rely on.
+            ' Sorting by No lists the flights by place.
             dvTask.Sort = "No ASC"
             ' Selections point to files of the previous task and are cleared.
             lblRed.Text = ""
@@ -319,6 +320,10 @@ Public Class frmCompetition
         If distBasis > 1000 Then
             distBasis = 1000
         End If
+        ' A task too short (under 50 km) or too fast (under half an hour) counts nothing, not less.
+        If distBasis < 0 Then
+            distBasis = 0
+        End If
         ' The share of distBasis given to speed grows with the fraction of pilots at two thirds of
         ' the reference speed or faster. With 6 of 10 pilots and distBasis 750 this is 300,
         ' leaving cPtsMax 450 for distance.
@@ -389,7 +394,7 @@ Public Class frmCompetition
 
     Private Sub DatenLaden(ByVal dirWB As String)
         ' OpenedWB keeps its value between calls. A folder without Datas.dat leaves the table
-        ' empty and does not set OpenedWB, so a later call clears it again.
+        ' empty and is the opened one too, so a return to the previous folder loads it again.
         Static OpenedWB As String
         Dim DataFile As String
         Dim xmlReader As StreamReader
@@ -400,6 +405,7 @@ Public Class frmCompetition
         ' Vorherige Daten löschen
         dsFluege.Clear()
         If Not File.Exists(DataFile) Then
+            OpenedWB = dirWB
             Exit Sub
         End If
         ' Daten laden vom XML-Streaming
@@ -419,10 +425,10 @@ Public Class frmCompetition
             Exit Sub
         End If
         Task = coTasks.Text
-        ' A String plus an Integer is a numeric addition here, not concatenation, so row index "3"
-        ' gives "4".
-        lblRed.Text = dgGrid.CurrentRowIndex.ToString + 1
-        rows = tb.Select("Task = '" + Task + "' and No = " + lblRed.Text)
+        ' The grid shows dvTask, so its current row is dvTask's row of that index, however the
+        ' grid is sorted; No holds the place, which tied pilots share.
+        lblRed.Text = dvTask(dgGrid.CurrentRowIndex)("No")
+        rows = {dvTask(dgGrid.CurrentRowIndex).Row}
         redTrack = dirWB.FullName + "\" + Task + "\" & rows(0).Item("File")
         lblTRRed.Text = rows(0).Item("File")
     End Sub
@@ -470,8 +476,8 @@ Public Class frmCompetition
             Exit Sub
         End If
         Task = coTasks.Text
-        lblBlue.Text = dgGrid.CurrentRowIndex.ToString + 1
-        rows = tb.Select("Task = '" + Task + "' and No = " + lblBlue.Text)
+        lblBlue.Text = dvTask(dgGrid.CurrentRowIndex)("No")
+        rows = {dvTask(dgGrid.CurrentRowIndex).Row}
         blueTrack = dirWB.FullName + "\" + Task + "\" & rows(0).Item("File")
         lblTrBlue.Text = rows(0).Item("File")
     End Sub
@@ -484,8 +490,8 @@ Public Class frmCompetition
             Exit Sub
         End If
         Task = coTasks.Text
-        lblGreen.Text = dgGrid.CurrentRowIndex.ToString + 1
-        rows = tb.Select("Task = '" + Task + "' and No = " + lblGreen.Text)
+        lblGreen.Text = dvTask(dgGrid.CurrentRowIndex)("No")
+        rows = {dvTask(dgGrid.CurrentRowIndex).Row}
         greenTrack = dirWB.FullName + "\" + Task + "\" & rows(0).Item("File")
         lblTrGreen.Text = rows(0).Item("File")
     End Sub
