@@ -90,6 +90,10 @@ Public Class FavoritesTests
         Return If(lv, Fv.lvTab).Items.Cast(Of ListViewItem).Select(Function(x) x.SubItems(i).Text).ToArray()
     End Function
 
+    Private Function Prot() As String
+        Return CStr(GetType(frmFavorites).GetField("LoadProt", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fv))
+    End Function
+
     ''' <summary>Load Folder: the task dialog (Racing) and the folder of a.igc.</summary>
     Private Sub LoadFolder()
         Using d As New Dialogs(Ans("OK", Trk & "/a.igc"))
@@ -113,6 +117,14 @@ Public Class FavoritesTests
         End Using
         Assert.Equal(6, Fv.lvTab.Items.Count)
         Assert.EndsWith("b.igc already exists!" & vbNewLine, CStr(GetType(frmFavorites).GetField("LoadProt", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fv)))
+        ' A file with its fixes first that ends right after its flight plan is reported, not loaded.
+        Dim t = Igc(Dir, "t", True, "Tom Ulm", "TU", "LS4"), tl = File.ReadAllLines(t)
+        File.WriteAllLines(t, tl.Where(Function(x) Not x.StartsWith("LCONF")).Concat(tl.Where(Function(x) x.StartsWith("LCONFPL"))))
+        Using d As New Dialogs(Ans(t))
+            Fv.btnAdd.PerformClick()
+        End Using
+        Assert.EndsWith("t.igc: No FlighInfo found!" & vbNewLine, Prot())
+        Assert.Equal(6, Fv.lvTab.Items.Count)
         Fv.lvTab.Items(0).Selected = True
         Fv.btnRemove.PerformClick()
         Assert.Equal({"Bert Carl", "Cora Dahl", "Dirk Ernst", "Zed", "Gus Hahn"}, Col(1))
@@ -171,6 +183,14 @@ Public Class FavoritesTests
         Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl", "Dirk Ernst", "Zed"}, Col(1))
         Assert.Equal({"out.csv"}, Col(11).Distinct())
         Assert.Equal(before, {Col(19), Col(21)})
+        ' A track of the same pilot that fails to load leaves the csv row in place.
+        Dim bad = Path.Combine(Dir, "x.igc")
+        File.WriteAllLines(bad, File.ReadAllLines(Path.Combine(Trk, "a.igc")).Where(Function(z) Not z.StartsWith("LCONFlightInfo")))
+        Using d As New Dialogs(Ans(bad))
+            Fv.btnAdd.PerformClick()
+        End Using
+        Assert.Equal({"out.csv"}, Col(11).Distinct())
+        Assert.EndsWith("x.igc: No FlighInfo found!" & vbNewLine, Prot())
     End Sub
 
     <Fact>
@@ -209,6 +229,11 @@ Public Class FavoritesTests
         Fv.btnCalc.PerformClick()
         Assert.Equal({"Finished", "Finished", "Finished", "Landed", "Crashed"}, Col(10))
         Assert.Equal({"1000", "1000", "1000", "257", "0"}, Col(9))
+        ' An empty Pmax box leaves Pmax as the day gives it.
+        Fv.txtPmax.Text = ""
+        Fv.btnCalc.PerformClick()
+        Assert.Equal(Fv.txtPm.Text, Col(9)(0))
+        Fv.txtPmax.Text = "1000"
         File.WriteAllLines(Path.Combine(Dir, "PlaneIndices.txt"), {"LS8,100", "ASW28,100", "Ventus2,108", "ASG29,110"})
         Fv.chkIndex.Checked = True
         Using d As New Dialogs(Ans("No", "=104", "Yes", ""))
@@ -262,10 +287,22 @@ Public Class FavoritesTests
         Assert.Equal(8, Fv.lvControl.Columns.Count)
         Assert.Contains("RES.CSV => 4711", Fv.txtFileRaceID.Text)
         Fv.TabControl.SelectedTab = Fv.TabFavControl
+        Fv.lvTab.Items(0).Selected = True : Fv.lvControl.Items(0).Selected = True
         Fv.btnRemoveCSV.PerformClick()
         Assert.Contains("Cora Dahl: CSV and IGC: Distance!", Fv.txtFileRaceID.Text)
         Assert.Contains("Zed: CSV and IGC: Speed!", Fv.txtFileRaceID.Text)
         Assert.Equal({"a.igc", "b.igc", "c.igc", "res.csv", "d.igc", "e.igc", "res.csv"}, Col(11))
+        Assert.Equal(Col(11), Col(5, Fv.lvControl))
+        ' A csv file with no flight of the igc files gets no race ID.
+        Dim other = Path.Combine(Dir, "other.csv")
+        File.WriteAllLines(other, {"Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score", "1,Landed,Ola Nord,ON,D-ON,LS10,60.0 km, , ,0 p,0 p"})
+        Fv.TabControl.SelectedTab = Fv.TabFav
+        Using d As New Dialogs(Ans(other))
+            Fv.btnImport.PerformClick()
+        End Using
+        Fv.mnuSortPilots.PerformClick()
+        Assert.Contains("RES.CSV => 4711", Fv.txtFileRaceID.Text)
+        Assert.Contains("OTHER.CSV => 0" & vbCrLf, Fv.txtFileRaceID.Text)
     End Sub
 
     <Fact>

@@ -198,7 +198,7 @@ Partial Public Class frmFavorites
             If IsNumeric(txtPm.Text) Then Pmax = CSng(txtPm.Text)
         End If
         If chkP1000.Checked Then
-            Pmax = CSng(txtPmax.Text)
+            If IsNumeric(txtPmax.Text) Then Pmax = CSng(txtPmax.Text)
         End If
         Pmax = CSng(Math.Round(Pmax, 0))
         txtPm.Text = CStr(Pmax)
@@ -575,9 +575,9 @@ Partial Public Class frmFavorites
                 ' ----------------------------------------------------------------
                 Dim bFavExists As Boolean = False
 
-                ' Only when appending, an igc flight with the same CN and RN as a loaded csv entry
-                ' replaces that entry in place. It does not add a row.
-                If Hinzu Then
+                ' Only when appending, an igc flight read OK with the same CN and RN as a loaded csv
+                ' entry replaces that entry in place. It does not add a row.
+                If Hinzu AndAlso FavNew.OK Then
                     For nk = 0 To nFav - 1
                         If Favo(nk).Dat.ToLower().IndexOf(".csv") > 0 Then
                             If Favo(nk).CN = FavNew.CN And Favo(nk).RN = FavNew.RN Then

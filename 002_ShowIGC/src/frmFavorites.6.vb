@@ -490,7 +490,8 @@ Partial Public Class frmFavorites
                     Next
                 End If
             Next
-            CSVID(FileNr).ID = IDinF(RaceID, ri)
+            ' A file with no matching IGC entry keeps ID 0.
+            If ri > -1 Then CSVID(FileNr).ID = IDinF(RaceID, ri)
             ri = -1
         Next
         Dim SS2 As String = ""
@@ -608,6 +609,8 @@ Partial Public Class frmFavorites
         ' Working from the highest index down keeps the indices in RM pointing at the same rows in
         ' lvTab and lvControl after each removal.
         For i As Integer = RMi - 1 To 0 Step -1
+            ' Only the marked row may be selected, or the user's selection is removed as well.
+            lvTab.SelectedItems.Clear() : lvControl.SelectedItems.Clear()
             lvTab.Items(RM(i)).Selected = True
             btnRemove_Click(Me, eq)
             lvControl.Items(RM(i)).Selected = True

@@ -92,7 +92,8 @@ Partial Public Class frmFavorites
             Next
             ''Durchschnittlinie
             e = PtoY(CInt(AvgPts))
-            g.DrawLine(New Pen(Color.Red, 2), xa, e, xe, e)
+            Dim penA As New Pen(Color.Red, 2)
+            g.DrawLine(penA, xa, e, xe, e) : penA.Dispose()
             ' A korAvg of 0 means no corrected average line is drawn.
             If korAvg <> 0 Then
                 e = PtoY(korAvg)
@@ -294,14 +295,14 @@ Public Class Favorite
                 End If
                 If s.StartsWith("LCONFPL") Then Exit Do
             Loop
-            Do While s.StartsWith("LCONFPL")
+            Do While Not IsNothing(s) AndAlso s.StartsWith("LCONFPL")
                 If Not IsNothing(FPL) Then se = FPL.Length Else se = 0
                 ReDim Preserve FPL(se)
                 ' Substring(7) drops the "LCONFPL" prefix.
                 FPL(se) = s.Substring(7) : se += 1
                 s = sr.ReadLine()
             Loop
-            If s.StartsWith("LCONFlightInfoRaceID") Then
+            If Not IsNothing(s) AndAlso s.StartsWith("LCONFlightInfoRaceID") Then
                 ReDim Preserve FPL(FPL.Length)
                 ' Substring(14) drops "LCONFlightInfo" and keeps "RaceID…".
                 FPL(FPL.Length - 1) = s.Substring(14)
