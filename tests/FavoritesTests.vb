@@ -392,6 +392,39 @@ Public Class FavoritesTests
         End Using
         Assert.Equal("live.csv", got)
         Assert.True(File.Exists(Path.Combine(w, "a.igc")))
+        ' Saved settings with HTM, plain or with classes, show it, one without it clears it; the folder dialog
+        ' cancelled keeps the folder shown; the dialog opens with the watch's HTM.
+        File.AppendAllLines(Path.Combine(Dir, "SCIWatchSettings.txt"), {"Htm|" & Trk & "|h.csv|30|HTM|Note", "Sky|" & w & "|s.csv|60|Skyrace|HTM|Cup"})
+        [Global].Watch.HTM = True : [Global].Watch.HTMComment = "Run"
+        Dim seen As New List(Of String)
+        Dim pick = Sub(fw As frmWatch, i As Integer)
+                       If i >= 0 Then fw.liSettings.SelectedIndex = i : Run("liSettings_Click", target:=fw)
+                       seen.Add(String.Join("|", fw.lblFolder.Text, fw.txtCSV.Text, fw.chkSkyrace.Checked, fw.chkHTM.Checked, fw.txtHTMComment.Text))
+                   End Sub
+        ' Mono shows the same folder dialog again: the first time it picks Dir, the second time it is cancelled.
+        Dim folder = Function(x As Form)
+                         Dim t As New Timer With {.Interval = 1500}
+                         AddHandler t.Tick, Sub() If x.Visible Then Press(All(x), "Cancel") Else t.Stop()
+                         AddHandler x.VisibleChanged, Sub() If x.Visible Then t.Start()
+                         Return Ans(Dir & "/Dummy")(x)
+                     End Function
+        Using d As New Dialogs(Ans(Function(x As Form)
+                                       Dim fw = CType(x, frmWatch)
+                                       pick(fw, -1) : pick(fw, 1) : pick(fw, 2) : pick(fw, 0)
+                                       fw.SaveFolder.InitialDirectory = Dir
+                                       fw.BeginInvoke(Sub()
+                                                          fw.btnFolder.PerformClick()
+                                                          pick(fw, -1) : pick(fw, 0)
+                                                          fw.btnFolder.PerformClick()
+                                                          pick(fw, -1)
+                                                          Press(All(fw), "Cancel")
+                                                      End Sub)
+                                       Return True
+                                   End Function, folder))
+            Fv.mnuWatch.PerformClick()
+        End Using
+        Assert.Equal({w & "|live.csv|False|True|Run", Trk & "|h.csv|False|True|Note", w & "|s.csv|True|True|Cup", w & "|live.csv|False|False|",
+                      Dir & "|live.csv|False|False|", w & "|live.csv|False|False|", w & "|live.csv|False|False|"}, seen)
     End Sub
 
     <Fact>

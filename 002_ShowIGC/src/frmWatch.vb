@@ -137,11 +137,10 @@ Public Class frmWatch
     ''' part, e.g. "C:\Flights\Dummy" gives "C:\Flights".
     ''' </summary>
     Private Sub btnFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFolder.Click
-        SaveFolder.ShowDialog()
+        ' On cancel FileName keeps its last value, so the folder stays unchanged.
+        If SaveFolder.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim h As String = SaveFolder.FileName
         Dim k As Integer = h.LastIndexOf(IO.Path.DirectorySeparatorChar)
-        ' On cancel FileName keeps its last value. The initial "Dummy" has no path separator, so the
-        ' folder stays unchanged.
         If k < 0 Then Exit Sub
         h = h.Substring(0, k)
         lblFolder.Text = h
@@ -168,6 +167,7 @@ Public Class frmWatch
             txtCSV.Text = Watch.CSV
             chkStartTime.Checked = Watch.StartOn
             chkFinishTime.Checked = Watch.FinishOn
+            chkHTM.Checked = Watch.HTM : txtHTMComment.Text = Watch.HTMComment
         End If
 
         ' No folder means no earlier settings. Start and finish default to the current minute, and
@@ -275,9 +275,9 @@ Public Class frmWatch
         Dim h As String = SettingList(a)
 
         Dim CSVs() As String = h.Split(New Char() {"|"c})
-        ' Only 4, 5, 7 or 9 fields are read. With any other count the entry is ignored and the
+        ' Only 4, 5, 6, 7 or 9 fields are read. With any other count the entry is ignored and the
         ' fields keep their current values.
-        If CSVs.Length <> 4 AndAlso CSVs.Length <> 5 AndAlso CSVs.Length <> 7 AndAlso CSVs.Length <> 9 Then Exit Sub
+        If CSVs.Length <> 4 AndAlso CSVs.Length <> 5 AndAlso CSVs.Length <> 6 AndAlso CSVs.Length <> 7 AndAlso CSVs.Length <> 9 Then Exit Sub
         txtWindowName.Text = CSVs(0)
         lblFolder.Text = CSVs(1)
         txtCSV.Text = CSVs(2)
@@ -319,6 +319,9 @@ Public Class frmWatch
             chkSkyrace.Checked = False
             chk247.Checked = False
         End If
+        ' Any kind of entry may end in "|HTM|Comment".
+        chkHTM.Checked = CSVs.Length > 5 AndAlso CSVs(CSVs.Length - 2) = "HTM"
+        If chkHTM.Checked Then txtHTMComment.Text = CSVs(CSVs.Length - 1) Else txtHTMComment.Text = ""
     End Sub
 
     Private Sub btnChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChange.Click
