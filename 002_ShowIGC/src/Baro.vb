@@ -79,6 +79,7 @@ Public Class Baro
         For tn = 0 To 2
             If Not IsNothing(Tr(tn)) Then
                 If VisibleRedBlueGreen(tn) Then
+                    If Not IsNothing(pen) Then pen.Dispose()
                     Select Case tn
                         Case 0
                             pen = New Pen(Color.Red, 1)
@@ -107,6 +108,7 @@ Public Class Baro
                             If ialt.Length > 1 Then g.DrawLines(pen, ialt)
                             ' The pen is recreated at 1 px because the segment width was changed
                             ' above.
+                            pen.Dispose()
                             Select Case tn
                                 Case 0
                                     pen = New Pen(Color.Red, 1)
@@ -119,13 +121,13 @@ Public Class Baro
                                 x1 = TiToX(Tr(tn).Fixes(iSS).Ti)
                                 y1 = HtoY(Tr(tn).Fixes(iSS).Ho)
                                 g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
-                                g.FillEllipse(New Pen(Color.White, 1).Brush, x1 - 3, y1 - 3, 6, 6)
+                                g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                             End If
                             If ShowSection Then
                                 x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ti)
                                 y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ho)
                                 g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
-                                g.FillEllipse(New Pen(Color.White, 1).Brush, x1 - 3, y1 - 3, 6, 6)
+                                g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                                 lu = Tr(tn).NrA + 1
                                 ' For the last section the end index is clamped, so both marks
                                 ' fall on the same column of a.
@@ -133,7 +135,7 @@ Public Class Baro
                                 x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, lu)).Ti)
                                 y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, lu)).Ho)
                                 g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
-                                g.FillEllipse(New Pen(Color.White, 1).Brush, x1 - 3, y1 - 3, 6, 6)
+                                g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                             End If
                             pen.DashStyle = Drawing2D.DashStyle.Dash
                             For iw = Tr(tn).iStart To Tr(tn).iFinish
@@ -159,7 +161,7 @@ Public Class Baro
                             uip(Tr(tn).NFix + 1).X = TiToX(Tr(tn).Fixes(0).Ti)
                             uip(Tr(tn).NFix + 1).Y = HtoY(minH)
                             brush = New SolidBrush(Color.BurlyWood)
-                            g.FillPolygon(brush, uip)
+                            g.FillPolygon(brush, uip) : brush.Dispose()
                         End If
                     Else
                         ' In relative mode times are shifted by Ti0 so that Ti0 lands at x for
@@ -191,25 +193,25 @@ Public Class Baro
                             uis(ie - ia + 2).X = TiToX(Tr(tn).Fixes(ia).Ti - Tr(tn).Ti0)
                             uis(ie - ia + 2).Y = HtoY(minH)
                             brush2 = New SolidBrush(Color.BurlyWood)
-                            g.FillPolygon(brush2, uis)
+                            g.FillPolygon(brush2, uis) : brush2.Dispose()
                         End If
                         If SpecSect And tn = NrSS Then
                             x1 = TiToX(Tr(tn).Fixes(iSS).Ti - Tr(tn).Ti0)
                             y1 = HtoY(Tr(tn).Fixes(iSS).Ho)
                             g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
-                            g.FillEllipse(New Pen(Color.White, 1).Brush, x1 - 3, y1 - 3, 6, 6)
+                            g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                         End If
                         If ShowSection Then
                             x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ti - Tr(tn).Ti0)
                             y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ho)
                             g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
-                            g.FillEllipse(New Pen(Color.White, 1).Brush, x1 - 3, y1 - 3, 6, 6)
+                            g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                             ipp = Tr(tn).NrA + 1
                             If ipp > UBound(Tr(tn).a, 2) Then ipp = UBound(Tr(tn).a, 2)
                             x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, ipp)).Ti - Tr(tn).Ti0)
                             y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, ipp)).Ho)
                             g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
-                            g.FillEllipse(New Pen(Color.White, 1).Brush, x1 - 3, y1 - 3, 6, 6)
+                            g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                         End If
                         pen.DashStyle = Drawing2D.DashStyle.Dash
                         ' Unlike UTC mode, the start and finish waypoints get no line here.
@@ -230,6 +232,7 @@ Public Class Baro
             If xCurs > xe Then xCurs = xe
             pen.Width = 2
             g.DrawLine(pen, xCurs, ya, xCurs, ye)
+            pen.Dispose()
         End If
     End Sub
 
@@ -321,6 +324,7 @@ Public Class Baro
         For tn = 0 To 2
             If Not IsNothing(Tr(tn)) AndAlso Not IsNothing(Tr(tn).CR) Then
                 If VisibleRedBlueGreen(tn) Then
+                    pen.Dispose()
                     Select Case tn
                         Case 0
                             pen = New Pen(Color.Red, 1)
@@ -359,6 +363,7 @@ Public Class Baro
                 End If 'Visible
             End If
         Next
+        font.Dispose() : pen.Dispose()
     End Sub
     ''' <summary>
     ''' Maps minSt to ye and maxSt to ya, using whichever plot rectangle was set last. It needs
@@ -444,6 +449,7 @@ Public Class Baro
             UTCh -= 1
         Loop
         DrawBaro(g)
+        fontVert.Dispose() : penTimeLine.Dispose()
     End Sub
     ''' <summary>
     ''' Needs maxTi &gt; minTi. For example, with minTi 36000, maxTi 54000, xa 40 and xe 640, a ti
