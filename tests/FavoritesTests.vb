@@ -116,7 +116,7 @@ Public Class FavoritesTests
             Fv.btnAdd.PerformClick()
         End Using
         Assert.Equal(6, Fv.lvTab.Items.Count)
-        Assert.EndsWith("b.igc already exists!" & vbNewLine, CStr(GetType(frmFavorites).GetField("LoadProt", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fv)))
+        Assert.EndsWith("b.igc already exists!" & vbNewLine, Prot())
         ' A file with its fixes first that ends right after its flight plan is reported, not loaded.
         Dim t = Igc(Dir, "t", True, "Tom Ulm", "TU", "LS4"), tl = File.ReadAllLines(t)
         File.WriteAllLines(t, tl.Where(Function(x) Not x.StartsWith("LCONF")).Concat(tl.Where(Function(x) x.StartsWith("LCONFPL"))))
