@@ -1,5 +1,5 @@
 ''' <summary>
-''' Favorites jobs F1-F9 through frmFavorites' own buttons, menus and handlers, on a Condor folder made here:
+''' The Favorites window's work through frmFavorites' own buttons, menus and handlers, on a Condor folder made here:
 ''' FlightTracks with a, b (finished), c (landed), d (crashed), e (finished, other wind, one-word pilot).
 ''' </summary>
 Public Class FavoritesTests
@@ -103,7 +103,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F1_LoadAddRemoveSortSearchViewTask()
+    Public Sub LoadAddRemoveSortSearchViewTask()
         LoadFolder()
         Assert.Equal({"Anna Berg", "Bert Carl", "Cora Dahl", "Dirk Ernst", "Zed"}, Col(1))
         Assert.Equal({"Finished", "Finished", "Landed", "Crashed", "Finished"}, Col(10))
@@ -159,7 +159,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F2_CsvExportImportMns()
+    Public Sub CsvExportImportMns()
         LoadFolder()
         Dim before = {Col(19), Col(21)}
         Dim csv = Path.Combine(Dir, "out.csv"), mns = Path.Combine(Dir, "mns.csv")
@@ -194,7 +194,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F3_ShowIgcGivesRedAndBlueToTheMainWindow()
+    Public Sub ShowIgcGivesRedAndBlueToTheMainWindow()
         Dim w As New frmShowIGC
         w.Show()
         Fv.Dispose()
@@ -218,7 +218,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F4_CalculateWithAndWithoutIndexSheetAndPlot()
+    Public Sub CalculateWithAndWithoutIndexSheetAndPlot()
         Fv.TabControl.SelectedTab = Fv.TabCalc
         ' An empty list: nothing to score, no plot.
         Fv.btnCalc.PerformClick()
@@ -253,7 +253,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F5_FilterAgainstReferenceResetRemove()
+    Public Sub FilterAgainstReferenceResetRemove()
         LoadFolder()
         Fv.TabControl.SelectedTab = Fv.TabFilter
         Fv.coRefFPl.SelectedItem = "a.igc"
@@ -271,7 +271,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F6_ControlCsvRowsAgainstIgcRows()
+    Public Sub ControlCsvRowsAgainstIgcRows()
         LoadFolder()
         Dim csv = Path.Combine(Dir, "res.csv")
         Using d As New Dialogs(Ans("", csv))
@@ -306,7 +306,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F7_SplitInClasses()
+    Public Sub SplitInClasses()
         LoadFolder()
         Dim cls = Path.Combine(Dir, "cls")
         Directory.CreateDirectory(cls)
@@ -359,7 +359,7 @@ Public Class FavoritesTests
     End Function
 
     <Fact>
-    Public Sub F8_WatchNormalWithGroupsRefreshAndSettings()
+    Public Sub WatchNormalWithGroupsRefreshAndSettings()
         Dim w = Path.Combine(Dir, "watch")
         Directory.CreateDirectory(w)
         File.Copy(Path.Combine(Trk, "a.igc"), Path.Combine(w, "a.igc"))
@@ -428,7 +428,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F8_WatchClassesScoresEachClass()
+    Public Sub WatchClassesScoresEachClass()
         Dim w = Path.Combine(Dir, "sky")
         Directory.CreateDirectory(w)
         For Each n In {"a", "b", "c", "d", "e"}
@@ -444,7 +444,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F8_Watch247BestListBadListAndHtm()
+    Public Sub Watch247BestListBadListAndHtm()
         Dim w = Path.Combine(Dir, "w247"), h = "Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score"
         Directory.CreateDirectory(w)
         File.WriteAllLines(Path.Combine(Dir, "RegPilots.txt"), {"AB, Anna Berg", "CD, Cora Dahl"})
@@ -498,7 +498,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub F9_FtrToIgcStartsCoFliCoFromTheCondorFolder()
+    Public Sub FtrToIgcStartsCoFliCoFromTheCondorFolder()
         Using d As New Dialogs()
             Fv.mnuFTRtoIGC.PerformClick()
             Assert.Contains("You must install 'CoFliCo'", String.Join("|", d.Texts))
@@ -511,7 +511,7 @@ Public Class FavoritesTests
     End Sub
 
     <Fact>
-    Public Sub A1_AutoScoreFileStartsTheWatchWithItsTask()
+    Public Sub AutoScoreFileStartsTheWatchWithItsTask()
         Dim w = Path.Combine(Dir, "auto"), f = Path.Combine(Dir, "auto.txt")
         Directory.CreateDirectory(w)
         File.Copy(Path.Combine(Trk, "a.igc"), Path.Combine(w, "a.igc"))
@@ -530,9 +530,9 @@ Public Class FavoritesTests
         WatchOff()
     End Sub
 
-    ' Faults in the rules the jobs rest on (the others show in the job tests: one-word pilot, mixed-case groups).
+    ' Faults in the rules the window rests on (the others show in the tests above: one-word pilot, mixed-case groups).
     <Fact>
-    Public Sub F6_IgcWithoutRaceIdDoesNotConfirmItsCsvRow()
+    Public Sub IgcWithoutRaceIdDoesNotConfirmItsCsvRow()
         Dim a = Path.Combine(Trk, "a.igc"), csv = Path.Combine(Dir, "res.csv")
         File.WriteAllLines(a, File.ReadAllLines(a).Where(Function(l) Not l.StartsWith("LCONFlightInfoRaceID")))
         LoadFolder()

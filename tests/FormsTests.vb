@@ -26,7 +26,7 @@ Public Class FormsTests
     End Function
 
     <Fact>
-    Public Sub M14_TeamFlightListsDistancesAndHeightsPerSample()
+    Public Sub TeamFlightListsDistancesAndHeightsPerSample()
         Dim a As String = Igc("A1", 43200, 14.0F, 1500, -60), b As String = Igc("B2", 43260, 14.01F, 1000, 0)
         ' clsIGC samples every Interval seconds from the task start up to its end, at the stamped time.
         frmTeamFlight.Interval = 45
@@ -65,7 +65,7 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub M13_FlightDatasShowTheChosenTrackAndPoint()
+    Public Sub FlightDatasShowTheChosenTrackAndPoint()
         [Global].FromFav = False : [Global].TaskType = "Racing" : [Global].IGCCorrupt = False
         Dim r As New Track(IgcData.Write(Path.Combine(Dir, "r.igc")), Nothing, 0)
         Tr(0) = r

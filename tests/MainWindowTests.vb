@@ -1,4 +1,4 @@
-''' <summary>The main window's jobs through its own menus and controls, on a landscape and IGC files made here.</summary>
+''' <summary>The main window through its own menus and controls, on a landscape and IGC files made here.</summary>
 Public Class MainWindowTests
     Implements IDisposable
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "mw" & Guid.NewGuid.ToString("N"))
@@ -75,7 +75,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M0_MainWindowOpensWithItsMenusAndPanels()
+    Public Sub MainWindowOpensWithItsMenusAndPanels()
         Fenster()
         Assert.True(f.Visible)
         Assert.True(f.mnuHaupt.MenuItems.Count > 5)
@@ -86,7 +86,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M1_FoldersKeptBesideTheProgramForTheNextStart()
+    Public Sub FoldersKeptBesideTheProgramForTheNextStart()
         Dim ini = Path.Combine(Application.StartupPath, "Paths.ini")
         Fenster()
         Try
@@ -116,7 +116,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M2_MapLoadsAndShowsPositionAndGround_WrongFilesGiveKartesMessages()
+    Public Sub MapLoadsAndShowsPositionAndGround_WrongFilesGiveKartesMessages()
         Fenster()
         ' A first start: no folders kept yet.
         CondorPath = Nothing : TrackPath = Nothing
@@ -147,7 +147,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M3_ZoomIsCappedByMaxSize()
+    Public Sub ZoomIsCappedByMaxSize()
         Fenster()
         MitKarte()
         ' 256 x 256 pixels: 25 Mio allow a zoom of sqrt(25e6 / 65536) = 19.5, in tenths 195.
@@ -162,7 +162,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M4_M10_TracksLoadIntoTheirColours_CorruptFileMessage_DeleteAll()
+    Public Sub TracksLoadIntoTheirColours_CorruptFileMessage_DeleteAll()
         Fenster()
         MitKarte()
         CondorPath = Nothing : TrackPath = Nothing
@@ -196,7 +196,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M5_M6_ViewOptionsAndBarogramTimeDriveTheReport()
+    Public Sub ViewOptionsAndBarogramTimeDriveTheReport()
         Fenster()
         Lade(f.mnuLoadRedTrack, Igc("R1"))
         Lade(f.mnuLoadBlueTrack, Igc("B2"))
@@ -240,7 +240,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M7_TimeCompareShowsBlueLossAgainstRed()
+    Public Sub TimeCompareShowsBlueLossAgainstRed()
         Fenster()
         Lade(f.mnuLoadRedTrack, Igc("R1"))
         ' Blue flies the same course 4 minutes later.
@@ -262,7 +262,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M8_AnimationStepsTheTime()
+    Public Sub AnimationStepsTheTime()
         Fenster()
         Lade(f.mnuLoadRedTrack, Igc("R1"))
         f.mnuAniSpeed4.PerformClick()
@@ -277,7 +277,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M9_EnergyAndTurnpointEvaluation()
+    Public Sub EnergyAndTurnpointEvaluation()
         Fenster()
         Lade(f.mnuLoadRedTrack, Igc("R1"))
         f.mnuEnergy.PerformClick()
@@ -290,7 +290,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M11_TimeIntervalShowsTheFiguresBetween_BadTimeMessage()
+    Public Sub TimeIntervalShowsTheFiguresBetween_BadTimeMessage()
         Fenster()
         Lade(f.mnuLoadRedTrack, Igc("R1"))
         Assert.Contains(": Wrong format (hh:mm:ss)!", Lade(f.mnuTimeInterval, "12:7x:00"))
@@ -302,7 +302,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M12_TaskDataReadsTheTracksAgainAsMinimumTimeTask()
+    Public Sub TaskDataReadsTheTracksAgainAsMinimumTimeTask()
         Fenster()
         Lade(f.mnuLoadRedTrack, Igc("R1"))
         Using d As New Dialogs(Function(t)
@@ -320,7 +320,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M13_M14_FlightDatasAndTeamflightOpen()
+    Public Sub FlightDatasAndTeamflightOpen()
         Fenster()
         f.mnuFlightDatasRed.PerformClick()
         Assert.Empty(Application.OpenForms.OfType(Of frmFlightDat))
@@ -343,7 +343,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M15_FTRtoIGCStartsTheConverter_RenameToCompetitionId()
+    Public Sub FTRtoIGCStartsTheConverter_RenameToCompetitionId()
         Fenster()
         Assert.Contains(": You must install 'CoFliCo' a program of Tom Becker into the Condor2 folder!", Lade(f.mnuFTRtoIGC))
         File.Copy(Path.Combine(TestData.Bin, "CoFliCo.exe"), Path.Combine(Dir, "CoFliCo.exe"))
@@ -354,14 +354,14 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M16_ManualMissingIsSaid_InfoShowsTheTitle()
+    Public Sub ManualMissingIsSaid_InfoShowsTheTitle()
         Fenster()
         Assert.Contains(": File not found. 'Manual.pdf' must exist in the program directory!", Lade(f.mnuManual))
         Assert.Contains("Info: " & f.Text, Lade(f.mnuInfo))
     End Sub
 
     <Fact>
-    Public Sub M17_CompetitionShowsTheSelectedFlights_NoSelectionMessage()
+    Public Sub CompetitionShowsTheSelectedFlights_NoSelectionMessage()
         Dim task = Path.Combine(Application.StartupPath, "Competition", "Cup", "Task1")
         Directory.CreateDirectory(task)
         Try
@@ -388,7 +388,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub F3_FavoritesOpenOnce_ShowIGCLoadsTheirTracks()
+    Public Sub FavoritesOpenOnce_ShowIGCLoadsTheirTracks()
         Fenster()
         f.mnuFavorites.PerformClick()
         Dim fav = Application.OpenForms.OfType(Of frmFavorites).Single

@@ -21,7 +21,7 @@ Public Class SCI64Tests
     End Function
 
     <Fact>
-    Public Sub S1_CornerLineOnTheClipboardAsShowIGCComputesIt()
+    Public Sub CornerLineOnTheClipboardAsShowIGCComputesIt()
         Dim trn = MakeTrn(Path.Combine(Path.GetTempPath(), "sci64test"), "Sc")
         clsKoordinaten.InitKoordinaten(trn)
         Dim mx = clsKoordinaten.GetMaxX, my = clsKoordinaten.GetMaxY
@@ -37,7 +37,7 @@ Public Class SCI64Tests
     <Theory>
     <InlineData("", "No Commandlineargument!")>
     <InlineData("nofile.trn", "'nofile.trn' makes trouble!")>
-    Public Sub S1_FormsOwnMessages(args As String, message As String)
+    Public Sub FormsOwnMessages(args As String, message As String)
         Assert.Contains(":" & message & "]", Run("System.Windows.Forms.MessageBox:Show", args))
     End Sub
 End Class
