@@ -18,7 +18,7 @@ Public Class Favorite
     Public Data As TData
     Private Declare Ansi Function Vali Lib "ValiCon.dll" Alias "Validate" (ByRef Datei As String) As Byte
     Public Sub New(ByVal PfadDatei As String)
-        Dim inf As New FileInfo(PfadDatei), s, ss() As String, sePos, se, sk, sd2, sg, se2, si, se3 As Integer
+        Dim inf As New FileInfo(PfadDatei), s, ss() As String, KeyPos, nFPL, TimePos, StartPos, StatusPos, DistPos, PenalPos, ValPos As Integer
         ' OK stays False on every early exit and becomes True only after the whole file has been
         ' read.
         OK = False
@@ -31,13 +31,13 @@ Public Class Favorite
         FromFav = True
         IGCCorrupt = False
 
-        Dim f As New Track(PfadDatei, winIGC, -1)
+        Dim Trk As New Track(PfadDatei, winIGC, -1)
         If IGCCorrupt Then
             MessageBox.Show("'" & inf.Name & "' is corrupt or not a CondorIGC!")
             Exit Sub
         End If
-        With f
-            With f.GlDat
+        With Trk
+            With Trk.GlDat
                 Data.Dist = .Dist : Data.Time = .Time : Data.Speed = .speed
                 Data.mCR = .mCR : Data.mGN = .mGN : Data.mIAS = .mIAS : Data.Vmet = .Vmet
                 Data.DeltaGN = .DeltaGN : Data.AltLift = .AltLift : Data.nLift = .nLift
@@ -60,12 +60,12 @@ Public Class Favorite
                     sr.Close() : Remark &= "No Header information (Pilot, Glider, CN) found!" : Exit Sub
                 End If
                 If s.StartsWith("H") Then
-                    sePos = s.IndexOf("PILOT:") : If sePos <> -1 Then Pilot = s.Substring(sePos + 6)
-                    sePos = s.IndexOf("GLIDERTYPE:") : If sePos <> -1 Then Plane = s.Substring(sePos + 11)
-                    sePos = s.IndexOf("GLIDERID:") : If sePos <> -1 Then RN = s.Substring(sePos + 9)
+                    KeyPos = s.IndexOf("PILOT:") : If KeyPos <> -1 Then Pilot = s.Substring(KeyPos + 6)
+                    KeyPos = s.IndexOf("GLIDERTYPE:") : If KeyPos <> -1 Then Plane = s.Substring(KeyPos + 11)
+                    KeyPos = s.IndexOf("GLIDERID:") : If KeyPos <> -1 Then RN = s.Substring(KeyPos + 9)
                     ' The header scan stops at COMPETITIONID, so PILOT, GLIDERTYPE and GLIDERID
                     ' must come before it.
-                    sePos = s.IndexOf("COMPETITIONID:") : If sePos <> -1 Then CN = s.Substring(sePos + 14) : Exit Do
+                    KeyPos = s.IndexOf("COMPETITIONID:") : If KeyPos <> -1 Then CN = s.Substring(KeyPos + 14) : Exit Do
                 End If
             Loop
             Do
@@ -78,10 +78,10 @@ Public Class Favorite
                 If s.StartsWith("LCONFPL") Then Exit Do
             Loop
             Do While Not IsNothing(s) AndAlso s.StartsWith("LCONFPL")
-                If Not IsNothing(FPL) Then se = FPL.Length Else se = 0
-                ReDim Preserve FPL(se)
+                If Not IsNothing(FPL) Then nFPL = FPL.Length Else nFPL = 0
+                ReDim Preserve FPL(nFPL)
                 ' Substring(7) drops the "LCONFPL" prefix.
-                FPL(se) = s.Substring(7) : se += 1
+                FPL(nFPL) = s.Substring(7) : nFPL += 1
                 s = sr.ReadLine()
             Loop
             If Not IsNothing(s) AndAlso s.StartsWith("LCONFlightInfoRaceID") Then
@@ -98,22 +98,22 @@ Public Class Favorite
             Loop
             Do
                 If s.StartsWith("LCONFlightInfoTaskTime=") Then
-                    sk = s.IndexOf("=") + 1 : Zeit = s.Substring(sk)
+                    TimePos = s.IndexOf("=") + 1 : Zeit = s.Substring(TimePos)
 
-                    ' For MAT with MAType 2 the task time is recomputed from f.Ti1. This relies on
+                    ' For MAT with MAType 2 the task time is recomputed from Trk.Ti1. This relies on
                     ' the TaskStart line coming before TaskTime.
-                    If FavTask = "MAT" AndAlso f.MAType = 2 Then
-                        Zeit = SekToHHMMSS(f.Ti1 - HHMMSStoSek(TaskStart))
+                    If FavTask = "MAT" AndAlso Trk.MAType = 2 Then
+                        Zeit = SekToHHMMSS(Trk.Ti1 - HHMMSStoSek(TaskStart))
                     End If
                 ElseIf s.StartsWith("LCONFlightInfoTaskStart=") Then
-                    sd2 = s.IndexOf("=") + 1 : TaskStart = s.Substring(sd2)
+                    StartPos = s.IndexOf("=") + 1 : TaskStart = s.Substring(StartPos)
                 ElseIf s.StartsWith("LCONFlightInfoPlayerStatus=") Then
-                    sg = s.IndexOf("=") + 1 : Status = s.Substring(sg)
+                    StatusPos = s.IndexOf("=") + 1 : Status = s.Substring(StatusPos)
 
                     ' For MAT with MAType 2 the status follows the track, not the file: Ti1 = 0
                     ' gives "Landed", otherwise "Finished". "Crashed" is kept.
-                    If FavTask = "MAT" AndAlso f.MAType = 2 AndAlso Status <> "Crashed" Then
-                        If f.Ti1 = 0 Then
+                    If FavTask = "MAT" AndAlso Trk.MAType = 2 AndAlso Status <> "Crashed" Then
+                        If Trk.Ti1 = 0 Then
                             Status = "Landed"
                         Else
                             Status = "Finished"
@@ -126,8 +126,8 @@ Public Class Favorite
                         Finish = False
                     End If
                 ElseIf s.StartsWith("LCONFlightInfoDistanceFlown=") Then
-                    se2 = s.IndexOf("=") + 1
-                    ss = s.Substring(se2).Split : Dist = Val(ss(0))
+                    DistPos = s.IndexOf("=") + 1
+                    ss = s.Substring(DistPos).Split : Dist = Val(ss(0))
                     ' 1.851996 converts nautical miles to km. For example, 100 nm becomes 185.2.
                     If ss.Length > 1 Then If ss(1) = "nm" Then Dist = Math.Round(Dist * 1.851996, 2)
                     ' The file's distance is stored before Dist may be replaced by the track
@@ -140,8 +140,8 @@ Public Class Favorite
 
                     If FavTask = "AAT" Or FavTask = "MAT" Then Dist = Math.Round(Data.Dist, 2)
                 ElseIf s.StartsWith("LCONFlightInfoAverageSpeed=") Then
-                    se3 = s.IndexOf("=") + 1
-                    ss = s.Substring(se3).Split : Speed = Val(ss(0))
+                    ValPos = s.IndexOf("=") + 1
+                    ss = s.Substring(ValPos).Split : Speed = Val(ss(0))
                     If ss.Length > 1 Then If ss(1) = "kts" Then Speed = Math.Round(Speed * 1.851996, 2)
                     ReDim Preserve FPL(FPL.Length)
                     FPL(FPL.Length - 1) = "AverageSpeed=" & Speed
@@ -158,10 +158,10 @@ Public Class Favorite
                     End If
 
                 ElseIf s.StartsWith("LCONFlightInfoPenaltyPoints=") Then
-                    si = s.IndexOf("=") + 1 : Penal = Val(s.Substring(si))
+                    PenalPos = s.IndexOf("=") + 1 : Penal = Val(s.Substring(PenalPos))
                 ElseIf s.StartsWith("LCONFlightInfoFinished=") Then
-                    se3 = s.IndexOf("=") + 1
-                    If CDbl(s.Substring(se3)) = 1 Then
+                    ValPos = s.IndexOf("=") + 1
+                    If CDbl(s.Substring(ValPos)) = 1 Then
                         Finish = True
                     Else
                         Finish = False
