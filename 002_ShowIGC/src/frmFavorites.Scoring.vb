@@ -24,45 +24,45 @@ Partial Public Class frmFavorites
         'Initial calculation to set the parameters for the first calculation
         Dim IMin As Double
         Dim Ai, n As Single
-        Dim nL, nF, i As Integer
-        Dim ind As Boolean
+        Dim nL, nF, CommaPos As Integer
+        Dim Found As Boolean
         Dim IndexFileName As String
         Dim nk As Integer
         Dim BIndices As Boolean = False
         IndexFileName = CondorPath & "\PlaneIndices.txt"
         PlaneIndices = Nothing ' Deklaration des neuen String-Arrays
-        Dim Pmax, Pdm, Vo, Pvm, D0, Fin As Single
+        Dim Pmax, Pdm, Vo, Pvm, D0, T0 As Single
         Dim Dm, F, n2n As Single
         Dim NoLand As Integer
         Dim u As String
         Dim FavCalc As Favorite
-        Dim ns As String
+        Dim Msg As String
         If chkIndex.Checked = True Then
             ' Index-Tabelle einlesen
-            ns = "Do you want to use IGC Index (Press 'Yes')" & vbNewLine &
+            Msg = "Do you want to use IGC Index (Press 'Yes')" & vbNewLine &
                 "If you press 'No' Condor Index will be used!)"
-            If MessageBox.Show(ns, " ", MessageBoxButtons.YesNo) = DialogResult.Yes Then
+            If MessageBox.Show(Msg, " ", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 IndexFileName = CondorPath & "\IGC_Indices.txt"
             End If
 
             IMin = 1000 ' Mindestindex
             LoadPlaneIndices(IndexFileName)
             For nk = 0 To nFav - 1
-                ind = False
+                Found = False
                 If Not IsNothing(PlaneIndices) Then
                     For ni = 0 To UBound(PlaneIndices)
                         ' Index lines are "plane,index". The plane is the text before the first
                         ' comma and is compared with the trimmed plane name.
-                        i = PlaneIndices(ni).IndexOf(",")
-                        If Favo(nk).Plane.Trim() = PlaneIndices(ni).Substring(0, i) Then
-                            u = PlaneIndices(ni).Substring(i + 1, PlaneIndices(ni).Length - i - 1)
+                        CommaPos = PlaneIndices(ni).IndexOf(",")
+                        If Favo(nk).Plane.Trim() = PlaneIndices(ni).Substring(0, CommaPos) Then
+                            u = PlaneIndices(ni).Substring(CommaPos + 1, PlaneIndices(ni).Length - CommaPos - 1)
                             Favo(nk).Index = u
-                            ind = True
+                            Found = True
                             Exit For
                         End If
                     Next
                 End If
-                If Not ind Then
+                If Not Found Then
                     u = ""
                     ' Repeats until the input is numeric. Empty input becomes 100, and a decimal
                     ' comma is turned into a dot before the check.
@@ -133,11 +133,11 @@ Partial Public Class frmFavorites
             End If
             ' Counts pilots whose handicapped distance reaches Dm, which defaults to 100.
             If (FavCalc.Dist * Ai >= Dm) Then nF = nF + 1
-            ' Vo is the best handicapped finisher speed. Fin is Dist / Speed of that same
+            ' Vo is the best handicapped finisher speed. T0 is Dist / Speed of that same
             ' finisher, without the handicap.
             If FavCalc.Finish AndAlso FavCalc.Speed * Ai > Vo Then
                 Vo = FavCalc.Speed * Ai
-                Fin = FavCalc.Dist / FavCalc.Speed
+                T0 = FavCalc.Dist / FavCalc.Speed
             End If
             If FavCalc.Dist * Ai > D0 Then D0 = FavCalc.Dist * Ai
         Next
@@ -182,15 +182,15 @@ Partial Public Class frmFavorites
         End If
         txtDo.Text = CStr(D0)
 
-        ' Pmax = min(1000, 5*D0 - 250, 400*Fin - 200), never below 0. Example: D0 150 and Fin 2
-        ' give min(1000, 500, 600) = 500. With no finisher Fin stays 0, so Pmax becomes 0 unless
+        ' Pmax = min(1000, 5*D0 - 250, 400*T0 - 200), never below 0. Example: D0 150 and T0 2
+        ' give min(1000, 500, 600) = 500. With no finisher T0 stays 0, so Pmax becomes 0 unless
         ' it is overridden.
         Pmax = 1000
         If 5 * D0 - 250 < Pmax Then
             Pmax = 5 * D0 - 250
         End If
-        If 400 * Fin - 200 < Pmax Then
-            Pmax = 400 * Fin - 200
+        If 400 * T0 - 200 < Pmax Then
+            Pmax = 400 * T0 - 200
         End If
         If Pmax < 0 Then Pmax = 0
 
@@ -239,7 +239,7 @@ Partial Public Class frmFavorites
     Private Sub CalculateAll()
         ' Calculate scores of all gliders in fav list
         Dim Pvm, Pdm, Vo, D0, IMin, Ai, Vi As Single
-        Dim PenSpeed, DiffScore, BasicScore As Single
+        Dim SpeedScore, DistScore, BasicScore As Single
         Dim FavCalc As Favorite
         Pvm = Calcu.Pvm
         Pdm = Calcu.Pdm
@@ -255,29 +255,29 @@ Partial Public Class frmFavorites
                 If Vi > 2 / 3 * Calcu.Vo Then
                     ' Speed points rise linearly from 0 at 2/3 Vo to Pvm at Vo. Example: Vi = 5/6
                     ' Vo gives Pvm / 2.
-                    PenSpeed = CSng(Pvm * (Vi - 2 / 3 * Vo) / (1 / 3 * Vo))
+                    SpeedScore = CSng(Pvm * (Vi - 2 / 3 * Vo) / (1 / 3 * Vo))
                     ' Every finisher receives the full distance share Pdm.
-                    DiffScore = Pdm
+                    DistScore = Pdm
                 Else
-                    PenSpeed = 0
-                    DiffScore = Pdm
+                    SpeedScore = 0
+                    DistScore = Pdm
                 End If
             Else
                 ' Landed pilots, and crashed ones only when chkCrashPoints is checked, get Pdm
                 ' scaled by handicapped distance over D0. Any other status scores 0.
                 If FavCalc.Status = "Landed" Or
                     (FavCalc.Status = "Crashed" AndAlso chkCrashPoints.Checked) Then
-                    PenSpeed = 0
-                    DiffScore = CSng(Pdm * (FavCalc.Dist * Ai / D0))
+                    SpeedScore = 0
+                    DistScore = CSng(Pdm * (FavCalc.Dist * Ai / D0))
                 Else
-                    PenSpeed = 0
-                    DiffScore = 0
+                    SpeedScore = 0
+                    DistScore = 0
                 End If
             End If
 
             ' The day factor scales speed and distance points before Penal is subtracted. CInt
             ' then rounds, and negative results are raised to 0.
-            BasicScore = CSng(Calcu.F * (PenSpeed + DiffScore) - FavCalc.Penal)
+            BasicScore = CSng(Calcu.F * (SpeedScore + DistScore) - FavCalc.Penal)
             FavCalc.Points = CInt(BasicScore)
             If FavCalc.Points < 0 Then FavCalc.Points = 0
             ' The crash penalty is subtracted after the clamp to 0, so a crashed pilot can end
@@ -419,13 +419,13 @@ Partial Public Class frmFavorites
     ''' Selection sort. "Points" sorts descending, and "Pilots", "Planes" and "Files" sort ascending
     ''' by string. Any other value leaves the order unchanged.
     ''' </summary>
-    Private Sub SortFavPoints(ByVal p As String)
+    Private Sub SortFavPoints(ByVal SortBy As String)
         Dim Fav0 As Favorite
         Dim pos As Integer
         For a As Integer = 0 To nFav - 1
             pos = a
             For j As Integer = a + 1 To nFav - 1
-                If p = "Points" Then
+                If SortBy = "Points" Then
                     ' On equal points, two finishers are ordered by higher speed and all others by
                     ' higher distance.
                     If Favo(pos).Points < Favo(j).Points Then
@@ -440,11 +440,11 @@ Partial Public Class frmFavorites
                             If Favo(j).Dist > Favo(pos).Dist Then pos = j
                         End If
                     End If
-                ElseIf p = "Pilots" Then
+                ElseIf SortBy = "Pilots" Then
                     If Favo(pos).Pilot > Favo(j).Pilot Then pos = j
-                ElseIf p = "Planes" Then
+                ElseIf SortBy = "Planes" Then
                     If Favo(pos).Plane > Favo(j).Plane Then pos = j
-                ElseIf p = "Files" Then
+                ElseIf SortBy = "Files" Then
                     If Favo(pos).Dat > Favo(j).Dat Then pos = j
                 End If
             Next
@@ -455,27 +455,27 @@ Partial Public Class frmFavorites
             End If
         Next
         MakeTab(0, True)
-        If p = "Pilots" Then
-            Dim ColumnColorName As Color
-            ColumnColorName = Color.Cyan
+        If SortBy = "Pilots" Then
+            Dim RowColor As Color
+            RowColor = Color.Cyan
             Dim colName As String = "Cyan"
-            Dim nmAn As Boolean = False
+            Dim SameCN As Boolean = False
             For ni As Integer = 1 To nFav - 1
                 ' Adjacent rows with the same CN share a colour. Cyan and yellow alternate between
                 ' such groups, which relies on the table rows matching the Favo order set by
                 ' MakeTab.
                 If Favo(ni).CN = Favo(ni - 1).CN Then
-                    lvTab.Items(ni).BackColor = ColumnColorName
-                    lvTab.Items(ni - 1).BackColor = ColumnColorName
-                    nmAn = True
+                    lvTab.Items(ni).BackColor = RowColor
+                    lvTab.Items(ni - 1).BackColor = RowColor
+                    SameCN = True
                 Else
-                    If nmAn Then
-                        nmAn = False
+                    If SameCN Then
+                        SameCN = False
                         If colName = "Cyan" Then
-                            ColumnColorName = Color.Yellow
+                            RowColor = Color.Yellow
                             colName = ""
                         Else
-                            ColumnColorName = Color.Cyan
+                            RowColor = Color.Cyan
                             colName = "Cyan"
                         End If
                     End If
@@ -558,17 +558,17 @@ Partial Public Class frmFavorites
         ' nF keeps the count before loading and serves as the base offset into FileNames.
         Dim nF As Integer = nFav
         For ni = nF To nF + FileNames.Length - 1
-            Dim False_Found As Boolean = False
+            Dim AlreadyLoaded As Boolean = False
             ' Matches on full path. nFav grows within this loop, so the check also covers files
             ' added earlier in the same batch.
             For ns = 0 To nFav - 1
                 If FileNames(ni - nF) = Favo(ns).PfadDat Then
-                    False_Found = True
+                    AlreadyLoaded = True
                     LoadProt = LoadProt & FileNames(ni - nF) & " already exists!" & vbNewLine
                     Exit For
                 End If
             Next ns
-            If Not False_Found Then
+            If Not AlreadyLoaded Then
                 Dim FavNew As New Favorite(FileNames(ni - nF))
                 ' ----------------------------------------------------------------
                 '  CHECK IF igc file can replace csv file with identical flight
