@@ -372,7 +372,7 @@ Partial Public Class frmFavorites
     Private Sub lvIGC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvIGC.Click
         Dim iTab As Integer
         Dim DatNameTab As String
-        Dim a As Integer
+        Dim Slot As Integer
 
         If lvTab.SelectedIndices.Count = 0 Then
             MessageBox.Show("No item selected!")
@@ -392,15 +392,15 @@ Partial Public Class frmFavorites
         End If
         ' Slots are filled without gaps: a click on a later row moves down to the first empty
         ' slot. btnShowIGC relies on this, because it stops at the first empty slot.
-        a = lvIGC.SelectedIndices(0)
-        While a > 0 AndAlso IGCNr(a - 1) = -1
-            a = a - 1
+        Slot = lvIGC.SelectedIndices(0)
+        While Slot > 0 AndAlso IGCNr(Slot - 1) = -1
+            Slot = Slot - 1
         End While
         ' A log can occupy only one track slot.
         For j As Integer = 0 To 2      ' darf nicht schon belegt sein
             If iTab = IGCNr(j) Then Exit Sub
         Next
-        MakeIGC(iTab, a)
+        MakeIGC(iTab, Slot)
     End Sub
 
     Private Sub btnDeleteIGC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteIGC.Click
@@ -516,7 +516,7 @@ Partial Public Class frmFavorites
         liFile.Items.Clear()
         ' Without checked reference lines, only the cleared list remains.
         If chkRef.CheckedIndices.Count = 0 Then Exit Sub 'noch keine Referenz da
-        Dim notfound As Integer = 0
+        Dim nFound As Integer = 0
         Dim s As String
         Dim pos As Integer
         Dim find As String
@@ -531,13 +531,13 @@ Partial Public Class frmFavorites
                     ' The search starts at the count of keys matched so far, not at the line after
                     ' the last match. Keys are therefore expected in roughly the reference's
                     ' order.
-                    Dim j As Integer = notfound
+                    Dim j As Integer = nFound
                     Do While j < .FPL.Length
                         ' Requiring "=" at the same position means the keys have the same length,
                         ' so "Water=" cannot match a longer key that merely starts with it.
                         If .FPL(j).IndexOf("=") = pos AndAlso .FPL(j).Length > pos AndAlso _
                         find = .FPL(j).Substring(0, pos + 1) Then
-                            notfound = notfound + 1
+                            nFound = nFound + 1
                             ' On an equal value the scan goes on, so later lines with the same key
                             ' are also counted and compared. The first differing value is listed
                             ' and ends the search for this key.
@@ -584,7 +584,7 @@ Partial Public Class frmFavorites
         Dim s As String
         Dim pos As Integer
         Dim find As String
-        Dim match As Boolean
+        Dim Mismatch As Boolean
 
 
         coNotFilt.Items.Clear()
@@ -602,7 +602,7 @@ Partial Public Class frmFavorites
                 s = RefFpl(chkRef.CheckedIndices(jR))
                 pos = s.IndexOf("=")
                 find = s.Substring(0, pos + 1)
-                match = False
+                Mismatch = False
                 If pos > -1 Then
                     ' ixStart moves past every line scanned, so the next reference key is looked
                     ' for only after the line found for this one. A key that comes earlier in the
@@ -610,7 +610,7 @@ Partial Public Class frmFavorites
                     For ixR = ixStart To Favo(ix).FPL.Length - 1
                         If Favo(ix).FPL(ixR).StartsWith(find) Then
                             If Favo(ix).FPL(ixR) <> s Then
-                                match = True
+                                Mismatch = True
                                 Exit For
                             Else
                                 ixStart = ixStart + 1
@@ -622,7 +622,7 @@ Partial Public Class frmFavorites
                 End If
                 ' Only the first differing line per file is recorded; ixR still points at it for
                 ' the protocol below.
-                If match Then Exit For
+                If Mismatch Then Exit For
             Next
 
             ' The validity label is cleared for each file while chkValiCon is unchecked.
@@ -630,7 +630,7 @@ Partial Public Class frmFavorites
                 lblValiCon.Text = ""
             End If
 
-            If match Then
+            If Mismatch Then
                 LoadProt = LoadProt & Favo(ix).Dat & ":  " & Favo(ix).FPL(ixR) & vbCrLf
                 coNotFilt.Items.Add(Favo(ix).Dat)
                 Favo(ix).CheckPassed = False
@@ -648,10 +648,10 @@ Partial Public Class frmFavorites
     End Sub
     Private Sub coNotFilt_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles coNotFilt.SelectedIndexChanged
         Dim ix As Integer
-        Dim df_s As String = coNotFilt.SelectedItem
+        Dim SelDat As String = coNotFilt.SelectedItem
         ' If no entry has the selected name, ix stays 0 and the first entry is compared.
         For i As Integer = 0 To nFav - 1
-            If df_s = Favo(i).Dat Then
+            If SelDat = Favo(i).Dat Then
                 ix = i
                 Exit For
             End If
