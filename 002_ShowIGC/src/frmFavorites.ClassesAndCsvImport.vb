@@ -77,7 +77,7 @@ Partial Public Class frmFavorites
     '####################  Calculate Button   #################################
     Private Sub btnCalc_Click(sender As System.Object, e As System.EventArgs) Handles btnCalc.Click
         Dim j As Integer
-        Dim hold As String
+        Dim Entry As String
         InitCalc()
         CalculateAll()
         ' Sorting must follow CalculateAll, and the list below is built from the sorted Favo so
@@ -86,9 +86,9 @@ Partial Public Class frmFavorites
         coComp.Items.Clear()
 
         For j = 0 To nFav - 1
-            hold = Favo(j).CN & ", " & Favo(j).Pilot & ", " & Favo(j).Plane
-            hold = hold & ", " & Favo(j).Dat
-            coComp.Items.Add(hold)
+            Entry = Favo(j).CN & ", " & Favo(j).Pilot & ", " & Favo(j).Plane
+            Entry = Entry & ", " & Favo(j).Dat
+            coComp.Items.Add(Entry)
         Next
         If coComp.Items.Count > 0 Then
             ' Selecting the first entry raises SelectedIndexChanged and draws that pilot's score
@@ -207,7 +207,7 @@ Partial Public Class frmFavorites
             Exit Sub
         End If
         Dim f As StreamReader = New StreamReader(Pfad & "\" & Rennen)
-        Dim hold As String
+        Dim Klasse As String
         Dim lines() As String
 
         ' The first line is the header and is skipped.
@@ -220,9 +220,9 @@ Partial Public Class frmFavorites
             lines = line.Split(",")
             ' Column 5 holds the plane type. A type GetKlasse does not know returns "", and the
             ' Select Case drops that line.
-            hold = GetKlasse(lines(5))
+            Klasse = GetKlasse(lines(5))
 
-            Select Case hold
+            Select Case Klasse
                 Case "Open"
                     ' ReDim Preserve creates a new array, which reaches the caller only because
                     ' the class arrays are passed ByRef.
@@ -262,8 +262,8 @@ Partial Public Class frmFavorites
                 Exit Sub
             End Try
             Ge.WriteLine(Ueber)
-            For str As Integer = 1 To Li.GetUpperBound(0)
-                Ge.WriteLine(Li(str))
+            For i As Integer = 1 To Li.GetUpperBound(0)
+                Ge.WriteLine(Li(i))
             Next
             Ge.Close()
         End If
@@ -315,8 +315,8 @@ Partial Public Class frmFavorites
         Dim Dev As String
         Dim Statu As String
 
-        For str As Integer = 1 To Klasse.GetUpperBound(0)
-            zeile = Klasse(str)
+        For i As Integer = 1 To Klasse.GetUpperBound(0)
+            zeile = Klasse(i)
             lines = zeile.Split(",")
             CN = lines(3)
             Dev = lines(4)
@@ -442,15 +442,15 @@ Partial Public Class frmFavorites
             Dim Dev As String
             Dim Status As String
             Dim e As EventArgs = Nothing
-            Dim di As FileInfo
+            Dim fi As FileInfo
 
             Dim RowType As Boolean
             Dim enc As System.Text.Encoding
             btnCloseFavControl_Click(Me, e)
             For i As Integer = 0 To Nam.GetLength(0) - 1
-                di = New FileInfo(Nam(i))
+                fi = New FileInfo(Nam(i))
                 enc = System.Text.Encoding.GetEncoding(1252)
-                Dim f As StreamReader = New StreamReader(di.FullName, enc)
+                Dim f As StreamReader = New StreamReader(fi.FullName, enc)
                 RowType = True
 
                 Do
@@ -499,7 +499,7 @@ Partial Public Class frmFavorites
                     Fav = New Favorite(CN, Dev, Pilot, Agl, Dist, Time, PSpeed, Team, Points, Status, Grp, Penal)
                     Fav.Finish = Finish
 
-                    Fav.Dat = di.Name
+                    Fav.Dat = fi.Name
                     Dim rr As String
                     Dim index As Integer
                     ' Columns 13 onward hold optional analysis values. Each is stored only if it
