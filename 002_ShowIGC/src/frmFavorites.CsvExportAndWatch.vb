@@ -17,7 +17,7 @@ Partial Public Class frmFavorites
         Dim modus As Boolean
         Dim ioFile As IO.FileInfo
         Dim zl As Integer
-        Dim label As String
+        Dim zeile As String
         Dim OK As Boolean
         Dim lNr As Integer
         Dim teamscore As Integer
@@ -39,11 +39,11 @@ Partial Public Class frmFavorites
             ' Header lines are skipped up to the column row starting with "Rank". If the file ends
             ' first, nothing is loaded.
             Do
-                label = reader.ReadLine
-                If Not IsNothing(label) AndAlso label.Length >= 4 Then
-                    If label.Substring(0, 4) = "Rank" Then Exit Do
+                zeile = reader.ReadLine
+                If Not IsNothing(zeile) AndAlso zeile.Length >= 4 Then
+                    If zeile.Substring(0, 4) = "Rank" Then Exit Do
                 End If
-                If IsNothing(label) Then
+                If IsNothing(zeile) Then
                     MessageBox.Show("Unvalid list fomat!")
                     reader.Close()
                     Exit Sub
@@ -51,16 +51,16 @@ Partial Public Class frmFavorites
             Loop
             lNr = 0
             Do
-                label = reader.ReadLine
+                zeile = reader.ReadLine
                 lNr = lNr + 1
                 If lNr = 79 Then
                     lNr = 79
                 End If
-                If IsNothing(label) Then Exit Do
+                If IsNothing(zeile) Then Exit Do
 
                 ' The fields are tab-separated and read by position. Index 11 is always read for
                 ' unfinished flights, so such rows need at least 12 fields.
-                entry = label.Split(vbTab)
+                entry = zeile.Split(vbTab)
                 RN = entry(1)
                 cn = entry(2)
                 player = entry(4)
@@ -341,7 +341,7 @@ e As System.EventArgs) Handles btnSucheNext.Click
 e As System.EventArgs) Handles mnuWatch.Click
         ' The watch state is read before the dialog. A new run starts only when watching changes
         ' from off to on.
-        Dim nl As Boolean = Watch.WatchOn
+        Dim WasOn As Boolean = Watch.WatchOn
         frmW = New frmWatch
         frmW.ShowDialog()
 
@@ -382,7 +382,7 @@ e As System.EventArgs) Handles mnuWatch.Click
             DatFi(i).MoveTo(ss)
         Next
 
-        If nl OrElse Not Watch.WatchOn Then
+        If WasOn OrElse Not Watch.WatchOn Then
             lv247.Visible = False
             lvTab.Visible = True
             Exit Sub
@@ -535,19 +535,19 @@ e As System.EventArgs) Handles mnuWatch.Click
 
         Dim FileD As String = Watch.Folder & "\" & Watch.CSV
         OnlineFile = New FileInfo(FileD)
-        Dim onErr As Boolean
+        Dim Opened As Boolean
         Dim FF As Favorite
         Dim Output As StreamWriter = Nothing
         ' This retries until the live file can be opened, for example while another program holds
         ' it. The loop has no limit and no delay.
         Do
-            onErr = True
+            Opened = True
             Try
                 Output = New StreamWriter(OnlineFile.FullName)
             Catch exx As Exception
-                onErr = False
+                Opened = False
             End Try
-        Loop Until onErr
+        Loop Until Opened
         z1 = "Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score,TeamScore,Team"
         ToCSV = True
         If ToCSV Then z1 = z1 & ",mCR,mGN,mIAS,nLift,AltLift,DGN_Dist%,Start,RTime,File"
@@ -582,21 +582,21 @@ e As System.EventArgs) Handles mnuWatch.Click
 
     Private Sub SplitInClasses()
         Dim output As String = ""
-        Dim di As String
+        Dim Folder As String
         With SaveFileDialog
             .Title = "Select Folder!"
             .FileName = "Dummy"
             .CheckFileExists = False
             If .ShowDialog = DialogResult.Cancel Then Exit Sub
-            di = .FileName
+            Folder = .FileName
         End With
         ' The save dialog is only used to pick a folder. The dummy file name is cut off at the
         ' last path separator.
-        di = di.Substring(0, di.LastIndexOf(IO.Path.DirectorySeparatorChar))
+        Folder = Folder.Substring(0, Folder.LastIndexOf(IO.Path.DirectorySeparatorChar))
         Dim alterS As String = Watch.Folder
         ' ScoreClass writes into Watch.Folder, so it is switched to the chosen folder and restored
         ' afterwards.
-        Watch.Folder = di
+        Watch.Folder = Folder
 
         ' The full list is kept in oFav/onFav while Favo holds one class at a time. It must be
         ' restored before MakeTab, or only the last class stays on screen.
