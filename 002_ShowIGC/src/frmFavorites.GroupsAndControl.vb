@@ -38,7 +38,7 @@ Partial Public Class frmFavorites
     End Sub
     Private Sub SplitInGroups(ByVal Pfad As String)
         Dim PfadDat As String = Pfad & "\" & "Group.txt"
-        Dim Points, MaxPts As Integer
+        Dim GroupNr, MaxGroup As Integer
         If Not File.Exists(PfadDat) Then Exit Sub
         oFav = Favo : onFav = nFav
         Dim Tabg() As String
@@ -58,30 +58,30 @@ Partial Public Class frmFavorites
         sr.Close()
         ' Sorted ordinally, as SearchInGroup compares, so it can search it by halving.
         Array.Sort(Tabg, StringComparer.Ordinal)
-        Dim Group As String
-        Dim aaa, bbb As String
-        MaxPts = 0
+        Dim Header As String
+        Dim DistText, SpeedText As String
+        MaxGroup = 0
         For FavoNr = 0 To nFav - 1
             s = Favo(FavoNr).CN & "," & Favo(FavoNr).RN
-            Points = SearchInGroup(s, Tabg)
-            If Points > MaxPts Then MaxPts = Points
+            GroupNr = SearchInGroup(s, Tabg)
+            If GroupNr > MaxGroup Then MaxGroup = GroupNr
             ' Points carries the group number here and is recalculated when each group is scored
             ' below.
-            Favo(FavoNr).Points = Points
+            Favo(FavoNr).Points = GroupNr
         Next
-        Group = "Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score,TeamScore,Team"
+        Header = "Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score,TeamScore,Team"
         ' One file per group number from 0 to the highest found. A number with no pilots gives a
         ' file holding only the header.
-        For i = 0 To MaxPts
+        For i = 0 To MaxGroup
             PfadDat = Pfad & "\" & "Group" & i.ToString & ".tmp"
             Dim sw As StreamWriter = New StreamWriter(PfadDat)
-            sw.WriteLine(Group)
+            sw.WriteLine(Header)
             For FavoNr = 0 To nFav - 1
                 If Favo(FavoNr).Points = i Then
                     ' Str adds a leading space to non-negative numbers.
-                    aaa = Str(Favo(FavoNr).Dist) & " km"
-                    bbb = Str(Favo(FavoNr).Speed) & " km/h"
-                    s = "1," & Favo(FavoNr).Status & "," & Favo(FavoNr).Pilot & "," & Favo(FavoNr).CN & "," & Favo(FavoNr).RN & "," & Favo(FavoNr).Plane & "," & aaa & "," & Favo(FavoNr).Zeit & "," & bbb
+                    DistText = Str(Favo(FavoNr).Dist) & " km"
+                    SpeedText = Str(Favo(FavoNr).Speed) & " km/h"
+                    s = "1," & Favo(FavoNr).Status & "," & Favo(FavoNr).Pilot & "," & Favo(FavoNr).CN & "," & Favo(FavoNr).RN & "," & Favo(FavoNr).Plane & "," & DistText & "," & Favo(FavoNr).Zeit & "," & SpeedText
                     ' The Points column holds the group number; the trailing ",," leaves TeamScore
                     ' and Team empty.
                     s = s & "," & Favo(FavoNr).Penal & "," & Favo(FavoNr).Points & ",,"
@@ -92,7 +92,7 @@ Partial Public Class frmFavorites
         Next
         ' Each group is reloaded into an empty Favo and scored on its own. The temporary file is
         ' deleted once GroupN.csv is written.
-        For j = 0 To MaxPts
+        For j = 0 To MaxGroup
             PfadDat = Pfad & "\" & "Group" & j.ToString & ".tmp"
             nFav = 0
             ReDim Favo(0)
@@ -116,29 +116,29 @@ Partial Public Class frmFavorites
     ''' </summary>
     Private Function SearchInGroup(ByVal s As String, ByVal ligr() As String) As Integer
         Dim SearchInd As String
-        Dim ix, ig, ik, il As Integer
+        Dim ix, iLo, iMid, iHi As Integer
         Dim g As Integer = s.Length
-        ig = 0
-        il = ligr.Length - 1
+        iLo = 0
+        iHi = ligr.Length - 1
         While True
-            ik = (ig + il) \ 2
+            iMid = (iLo + iHi) \ 2
             ' Unused array slots are Nothing and sort to the front, so the search moves right past
             ' them.
-            If IsNothing(ligr(ik)) Then
-                ig = ik + 1
+            If IsNothing(ligr(iMid)) Then
+                iLo = iMid + 1
             Else
-                ix = ligr(ik).LastIndexOf(",")
-                SearchInd = ligr(ik).Substring(0, ix)
+                ix = ligr(iMid).LastIndexOf(",")
+                SearchInd = ligr(iMid).Substring(0, ix)
                 If s > SearchInd Then
-                    ig = ik + 1
+                    iLo = iMid + 1
                 Else
-                    il = ik - 1
+                    iHi = iMid - 1
                 End If
                 If s = SearchInd Then
-                    Return CInt(ligr(ik).Substring(ix + 1))
+                    Return CInt(ligr(iMid).Substring(ix + 1))
                 End If
             End If
-            If ig > il Then Return 0
+            If iLo > iHi Then Return 0
         End While
         Return 0
     End Function
@@ -320,11 +320,11 @@ Partial Public Class frmFavorites
             W = .Width
             h = .Height
         End With
-        Dim Temp As Single
-        If chkAvg.Checked Then Temp = CSng(CDbl(txtAvg.Text)) Else Temp = 0
+        Dim KorAvg As Single
+        If chkAvg.Checked Then KorAvg = CSng(CDbl(txtAvg.Text)) Else KorAvg = 0
         ' The drawing is done inside the ShowPoints constructor. The average is 0 when chkAvg is
         ' off.
-        Dim Show As New frmFavorites.ShowPoints(e.Graphics, W, h, OrigPts, Pts, CSng(CDbl(txtAvgPts.Text)), Temp)
+        Dim Show As New frmFavorites.ShowPoints(e.Graphics, W, h, OrigPts, Pts, CSng(CDbl(txtAvgPts.Text)), KorAvg)
     End Sub
     Private Sub TabControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl.Click
         If TabCalc.Visible Then
@@ -494,11 +494,11 @@ Partial Public Class frmFavorites
             If ri > -1 Then CSVID(FileNr).ID = IDinF(RaceID, ri)
             ri = -1
         Next
-        Dim SS2 As String = ""
+        Dim Report As String = ""
         For j As Integer = 0 To CSVID.Length - 1
-            SS2 = SS2 & CSVID(j).Dat & " => " & CSVID(j).ID & vbCrLf
+            Report = Report & CSVID(j).Dat & " => " & CSVID(j).ID & vbCrLf
         Next
-        txtFileRaceID.Text = SS2
+        txtFileRaceID.Text = Report
         ' Writes the file's ID to every row from that file. Column 6 is the RaceID column set up
         ' in InitFavControl.
         For i As Integer = 0 To CSVID.Length - 1
@@ -634,18 +634,18 @@ Partial Public Class frmFavorites
     ''' the list must be in an order where such entries sit together.
     ''' </summary>
     Private Function MultiplePilot(ByVal i As Integer) As Boolean
-        Dim Zeichen As Integer = 1
+        Dim nSame As Integer = 1
         Dim j As Integer = i + 1
         While j <= nFav - 1 AndAlso FavCheck(i).CN = FavCheck(j).CN AndAlso FavCheck(i).RN = FavCheck(j).RN
-            Zeichen = Zeichen + 1
+            nSame = nSame + 1
             j = j + 1
         End While
         j = i - 1
         While j >= 0 AndAlso FavCheck(i).CN = FavCheck(j).CN AndAlso FavCheck(i).RN = FavCheck(j).RN
-            Zeichen = Zeichen + 1
+            nSame = nSame + 1
             j = j - 1
         End While
-        If Zeichen > 2 Then
+        If nSame > 2 Then
             Return True
         Else
             Return False
