@@ -138,7 +138,7 @@ Partial Public Class frmFavorites
             End If
         End If
         lblSpeed.Text = Pilot.Speed
-        lblvh.Text = CDbl(Math.Round(Vh, 2))
+        lblvh.Text = Math.Round(Vh, 2)
         ' The points labels show values after factor F, the same scaling the total uses.
         lblFPV.Text = Math.Round(PFPV * Calcu.F, 2)
         lblFPd.Text = Math.Round(PFPd * Calcu.F, 2)
@@ -151,8 +151,8 @@ Partial Public Class frmFavorites
             'Test if the penalty is entered if not put it to zero 
             If Not IsNumeric(txtCrashPenalty.Text) Then txtCrashPenalty.Text = "0"
             Total = Math.Round(Total - CDbl(txtCrashPenalty.Text))
-            lblTotal.Text = CDbl(Total)
-        Else : lblTotal.Text = CDbl(Math.Round(Total))
+            lblTotal.Text = Total
+        Else : lblTotal.Text = Math.Round(Total)
         End If
     End Sub
     '####################   Button LoadList   #################################

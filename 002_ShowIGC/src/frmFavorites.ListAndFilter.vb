@@ -136,7 +136,7 @@ Partial Public Class frmFavorites
         Dim fname(files.Length - 1) As String
         For i As Integer = 0 To files.Length - 1
             ' Full paths are returned, not bare file names.
-            fname(i) = dir.FullName.ToString & IO.Path.DirectorySeparatorChar & files(i).Name
+            fname(i) = dir.FullName & IO.Path.DirectorySeparatorChar & files(i).Name
         Next
         Return fname
     End Function

@@ -268,7 +268,7 @@ Partial Public Class frmFavorites
                 If FavCalc.Status = "Landed" Or
                     (FavCalc.Status = "Crashed" AndAlso chkCrashPoints.Checked) Then
                     SpeedScore = 0
-                    DistScore = CSng(Pdm * (FavCalc.Dist * Ai / D0))
+                    DistScore = Pdm * (FavCalc.Dist * Ai / D0)
                 Else
                     SpeedScore = 0
                     DistScore = 0
@@ -277,7 +277,7 @@ Partial Public Class frmFavorites
 
             ' The day factor scales speed and distance points before Penal is subtracted. CInt
             ' then rounds, and negative results are raised to 0.
-            BasicScore = CSng(Calcu.F * (SpeedScore + DistScore) - FavCalc.Penal)
+            BasicScore = Calcu.F * (SpeedScore + DistScore) - FavCalc.Penal
             FavCalc.Points = CInt(BasicScore)
             If FavCalc.Points < 0 Then FavCalc.Points = 0
             ' The crash penalty is subtracted after the clamp to 0, so a crashed pilot can end
