@@ -371,9 +371,8 @@ Partial Public Class frmFavorites
         Dim Fav As Favorite
         Dim Dev As String
         Dim Status As String
-        Dim e As EventArgs = Nothing
 
-        btnCloseFavControl_Click(Me, e)
+        btnCloseFavControl_Click(Me, Nothing)
 
         Do
             zeile = f.ReadLine()
@@ -441,12 +440,11 @@ Partial Public Class frmFavorites
             Dim Fav As Favorite
             Dim Dev As String
             Dim Status As String
-            Dim e As EventArgs = Nothing
             Dim fi As FileInfo
 
             Dim RowType As Boolean
             Dim enc As System.Text.Encoding
-            btnCloseFavControl_Click(Me, e)
+            btnCloseFavControl_Click(Me, Nothing)
             For i As Integer = 0 To Nam.GetLength(0) - 1
                 fi = New FileInfo(Nam(i))
                 enc = System.Text.Encoding.GetEncoding(1252)

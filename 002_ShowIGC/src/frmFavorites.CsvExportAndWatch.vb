@@ -5,7 +5,6 @@ Partial Public Class frmFavorites
     Inherits System.Windows.Forms.Form
 
     Private Sub LoadList()
-        Dim a As String
         Dim RN As String
         Dim cn As String
         Dim player As String
@@ -28,9 +27,8 @@ Partial Public Class frmFavorites
         Dim reader As StreamReader
 
         If diaOpenFile.ShowDialog = DialogResult.OK Then
-            a = diaOpenFile.FileName
 
-            ioFile = New FileInfo(a)
+            ioFile = New FileInfo(diaOpenFile.FileName)
             reader = New StreamReader(ioFile.FullName)
             OK = True
             xDAT = ""
@@ -179,13 +177,12 @@ Partial Public Class frmFavorites
         diaSaveFile.FilterIndex = 1
 
         If diaSaveFile.ShowDialog = DialogResult.OK Then
-            Dim a As String = diaSaveFile.FileName
             Dim xOut As StreamWriter
             Dim Line As String
             Dim fio As FileInfo
             ' Written as Windows-1252 rather than the StreamWriter default of UTF-8.
             Dim ecd As Encoding = Encoding.GetEncoding(1252)
-            fio = New FileInfo(a)
+            fio = New FileInfo(diaSaveFile.FileName)
             xOut = New StreamWriter(fio.FullName, False, ecd)
             Line = "Rank,Status,Player,CN,RN,Plane,Dist,Time,Speed,Penalty,Score,TeamScore,Team"
             If rundendaten Then Line = Line & ",mCR,mGN,mIAS,Vmet,DeltaGN,nLift,AltLift,Detour%,Start,RTime,File"
@@ -533,8 +530,7 @@ e As System.EventArgs) Handles mnuWatch.Click
 
         ToCSV = False
 
-        Dim FileD As String = Watch.Folder & "\" & Watch.CSV
-        OnlineFile = New FileInfo(FileD)
+        OnlineFile = New FileInfo(Watch.Folder & "\" & Watch.CSV)
         Dim Opened As Boolean
         Dim FF As Favorite
         Dim Output As StreamWriter = Nothing

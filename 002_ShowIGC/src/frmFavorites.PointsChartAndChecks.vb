@@ -169,7 +169,7 @@ Partial Public Class frmFavorites
         ' Substring(13) skips "AverageSpeed=".
         For a As Integer = Favo(j).FPL.Length - 1 To 0 Step -1
             If Favo(j).FPL(a).StartsWith("AverageSpeed=") Then
-                Dim Ss As String = Favo(j).FPL(a).Substring(13) : Speed1 = CDbl(Ss) : Exit For
+                Speed1 = CDbl(Favo(j).FPL(a).Substring(13)) : Exit For
             End If
         Next
         Speed2 = Favo(i).Speed
@@ -183,7 +183,7 @@ Partial Public Class frmFavorites
         ' The last DistanceFlown= line wins. Substring(14) skips "DistanceFlown=".
         For a As Integer = Favo(j).FPL.Length - 1 To 0 Step -1
             If Favo(j).FPL(a).StartsWith("DistanceFlown=") Then
-                Dim Ds As String = Favo(j).FPL(a).Substring(14) : Dist1 = CDbl(Ds) : Exit For
+                Dist1 = CDbl(Favo(j).FPL(a).Substring(14)) : Exit For
             End If
         Next
         Dist2 = Favo(i).Dist
