@@ -88,48 +88,48 @@ Public Class Ausgabe
     Private Function ComputeGeneral() As Integer
         'FIXES: Ermittelt welchen Fix die Zeit am nähesten kommt
         Dim t As Track, ih As Integer, i As Integer, Vlu As Single, Cr As Single, dCr As Single
-        Dim Gam As Single, dGam As Single, k As Integer, n As Integer, x As Single, dHoGL As Integer
+        Dim Gam As Single, dGam As Single, k As Integer, n As Integer, x As Single, tAbs As Integer
         For ih = 0 To nTr - 1
             If VisibleRedBlueGreen(ih) Then
                 t = Tr(ih)
                 If UTC Then
-                    dHoGL = ti
+                    tAbs = ti
                 Else 'lokale Zeit
-                    dHoGL = ti + t.Ti0
+                    tAbs = ti + t.Ti0
                 End If
-                i = t.FindeIx(dHoGL)
+                i = t.FindeIx(tAbs)
                 ' Row 12 holds the fix index unless the Condor branch below overwrites it with the
                 ' motor state, so outside Condor mode the Motor row shows this index.
                 e(12, ih) = i
-                e(0, ih) = SekToHHMMSS(dHoGL)
+                e(0, ih) = SekToHHMMSS(tAbs)
                 ' Task time is 0 before Ti0. It is frozen at Ti1 - Ti0 after Ti1 when Ti1 is set,
                 ' or at Ti2 - Ti0 after Ti2.
-                If dHoGL - t.Ti0 < 0 Then
+                If tAbs - t.Ti0 < 0 Then
                     e(1, ih) = SekToHHMMSS(0)
-                ElseIf t.Ti1 <> 0 AndAlso dHoGL > t.Ti1 Then
+                ElseIf t.Ti1 <> 0 AndAlso tAbs > t.Ti1 Then
                     e(1, ih) = SekToHHMMSS(t.Ti1 - t.Ti0)
-                ElseIf t.Ti2 > 0 AndAlso dHoGL > t.Ti2 Then
+                ElseIf t.Ti2 > 0 AndAlso tAbs > t.Ti2 Then
                     e(1, ih) = SekToHHMMSS(t.Ti2 - t.Ti0)
                 Else
-                    e(1, ih) = SekToHHMMSS(dHoGL - t.Ti0)
+                    e(1, ih) = SekToHHMMSS(tAbs - t.Ti0)
                 End If
                 e(2, ih) = t.Fixes(i).Ho
                 ' vabs is in m/s; multiplying by 3.6 gives km/h, so 25 m/s becomes 90 km/h.
                 e(3, ih) = Math.Round(t.Fixes(i).vabs * 3.6, 2)
                 e(4, ih) = Math.Round(t.Fixes(i).Stabs, 2)
                 e(5, ih) = Math.Round(Convert.ToDecimal(t.Fixes(i).Kurs))
-                e(6, ih) = totDistanz(ih, dHoGL, i)
+                e(6, ih) = totDistanz(ih, tAbs, i)
                 ' Divides by the cumulative distance at the finish waypoint, which is the full
                 ' task length.
                 e(7, ih) = Math.Round(e(6, ih) / t.WPs(t.iFinish).e * 100, 2) & "%"
-                If dHoGL - t.Ti0 <= 0 Then
+                If tAbs - t.Ti0 <= 0 Then
                     e(8, ih) = 0
-                ElseIf t.Ti1 <> 0 AndAlso dHoGL > t.Ti1 Then 'nach t.Ti1:
+                ElseIf t.Ti1 <> 0 AndAlso tAbs > t.Ti1 Then 'nach t.Ti1:
                     ' Average task speed in km/h from km and seconds. Example: 50 km after 1800 s
                     ' gives 100 km/h.
                     e(8, ih) = Math.Round(e(6, ih) / (t.Ti1 - t.Ti0) * 3600, 2)
                 Else
-                    e(8, ih) = Math.Round(e(6, ih) / (dHoGL - t.Ti0) * 3600, 2)
+                    e(8, ih) = Math.Round(e(6, ih) / (tAbs - t.Ti0) * 3600, 2)
                 End If
                 'Condor:
                 If Condor Then
