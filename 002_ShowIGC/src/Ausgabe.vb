@@ -87,7 +87,7 @@ Public Class Ausgabe
     ''' </summary>
     Private Function ComputeGeneral() As Integer
         'FIXES: Ermittelt welchen Fix die Zeit am nähesten kommt
-        Dim t As Track, ih As Integer, i As Integer, Vlu As Single, Cr As Single, dCr As Single
+        Dim t As Track, ih As Integer, i As Integer, Vgnd As Single, TAS2 As Single, r As Single
         Dim Gam As Single, dGam As Single, k As Integer, n As Integer, x As Single, tAbs As Integer
         For ih = 0 To nTr - 1
             If VisibleRedBlueGreen(ih) Then
@@ -134,7 +134,7 @@ Public Class Ausgabe
                 'Condor:
                 If Condor Then
                     'Vco:
-                    Vlu = t.Fixes(i).vabs
+                    Vgnd = t.Fixes(i).vabs
                     Gam = t.Fixes(i).Kurs
                     ' Wi.dir is the direction the wind comes from, so adding 180 gives the
                     ' direction it blows towards.
@@ -142,22 +142,22 @@ Public Class Ausgabe
                     If dGam > 360 Then dGam -= 360
                     x = Gam - dGam
                     ' Airspeed is ground speed minus the wind vector, found with the law of
-                    ' cosines; Cr is the squared airspeed. Example: 30 m/s ground speed with a 5
+                    ' cosines; TAS2 is the squared airspeed. Example: 30 m/s ground speed with a 5
                     ' m/s wind blowing along the track gives sqrt(25 + 900 - 300) = 25 m/s, which
                     ' is 90 km/h.
-                    Cr = Track.Wi.wi ^ 2 + Vlu ^ 2 - 2 * Vlu * Track.Wi.wi * Math.Cos(x * 3.14159265 / 180)
-                    e(9, ih) = Math.Round(Math.Sqrt(Cr) * 3.6, 2) 'Vko in km/h
+                    TAS2 = Track.Wi.wi ^ 2 + Vgnd ^ 2 - 2 * Vgnd * Track.Wi.wi * Math.Cos(x * 3.14159265 / 180)
+                    e(9, ih) = Math.Round(Math.Sqrt(TAS2) * 3.6, 2) 'Vko in km/h
                     'Radius:
                     k = 0
                     k = BerechneTK(i, ih)
                     If k <> 0 Then 'ist gCircle, Tendenz nach unten wird verneint:
                         ' Circle radius r = v·k/(2π), taking k as the circle time. Example: 25 m/s
                         ' and k = 30 gives about 119 m.
-                        dCr = (k * (Math.Sqrt(Cr)) / 2 / 3.14159265)
-                        ' Bank angle from tan φ = v²/(r·g), where Cr is already v². Example: 625 /
+                        r = (k * (Math.Sqrt(TAS2)) / 2 / 3.14159265)
+                        ' Bank angle from tan φ = v²/(r·g), where TAS2 is already v². Example: 625 /
                         ' 119 / 9.81 gives about 0.535, which is about 28°.
-                        n = (Math.Atan(Cr / dCr / 9.81)) * 180 / 3.14159265
-                        e(10, ih) = dCr.ToString("0")
+                        n = (Math.Atan(TAS2 / r / 9.81)) * 180 / 3.14159265
+                        e(10, ih) = r.ToString("0")
                         e(11, ih) = n
                     Else
                         e(10, ih) = ""
