@@ -406,7 +406,7 @@ Public Class Ausgabe
     ''' </summary>
     Sub GetWindDatas(ByVal zeit As Integer)
         Dim dTi As Integer, zti As Integer, DeltaZ As String, Dist As Single, Delta As Single
-        Dim ws As String, Wi As String, Wz As String, w100 As String, dGND As String, dCr As Single, sCr As String
+        Dim ws As String, Wi As String, sDist As String, Vkmh As String, CR As String, gl As Single, sGl As String
         If UTC Then
             zti = zeit
         Else
@@ -425,18 +425,18 @@ Public Class Ausgabe
             Wi = Math.Round(Delta, 0) - 180
             If Wi < 0 Then Wi += 360
             Track.Wi.dir = Wi
-            Wz = Math.Round(Dist, 3)
-            dGND = Math.Round(DeltaZ / dTi, 2)
-            w100 = Math.Round(Dist * 3600 / dTi, 2)
+            sDist = Math.Round(Dist, 3)
+            CR = Math.Round(DeltaZ / dTi, 2)
+            Vkmh = Math.Round(Dist * 3600 / dTi, 2)
             ' km over seconds times 3600 gives km/h, and dividing by 3.6 gives m/s. Example: 0.5
             ' km in 120 s gives 15 km/h, about 4.17 m/s.
-            Track.Wi.wi = Math.Round(w100 / 3.6, 2)
+            Track.Wi.wi = Math.Round(Vkmh / 3.6, 2)
             If DeltaZ <> 0 Then
-                dCr = -Dist * 1000 / DeltaZ
+                gl = -Dist * 1000 / DeltaZ
             Else
-                dCr = 0
+                gl = 0
             End If
-            sCr = Math.Round(dCr, 2)
+            sGl = Math.Round(gl, 2)
         End With
     End Sub
 
@@ -445,9 +445,9 @@ Public Class Ausgabe
     ''' same time handling as GetWindDatas.
     ''' </summary>
     Private Sub SpecialSector(ByVal tb As TextBox, zeit As Integer)
-        Dim dTi As Integer, zti As Integer, DeltaZ As String, DistZ As Single, Dist As Single, s As String
-        Dim ws As String, Wz As String, w100 As String, CR As String, gl As Single
-        Dim DeltaS As String, vg As String, NW As String, NWE As String, Rich As String
+        Dim dTi As Integer, zti As Integer, DeltaZ As String, Ku As Single, Dist As Single, s As String
+        Dim ws As String, sDist As String, Vkmh As String, CR As String, gl As Single
+        Dim DeltaS As String, CRe As String, NW As String, NWE As String, Rich As String
         If UTC Then
             zti = zeit
         Else
@@ -461,14 +461,14 @@ Public Class Ausgabe
             DeltaS = .HEnergie(ix) - .HEnergie(iSS)
             ' The bearing runs from the current fix back to iSS. Subtracting 180 gives the
             ' direction of travel from iSS.
-            DistZ = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, .Fixes(iSS).Br, .Fixes(iSS).La, Dist)
-            Rich = Math.Round(DistZ, 0) - 180
+            Ku = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, .Fixes(iSS).Br, .Fixes(iSS).La, Dist)
+            Rich = Math.Round(Ku, 0) - 180
             If Rich < 0 Then Rich += 360
-            Wz = Math.Round(Dist, 3)
-            ' Climb rates are in m/s; the energy-based value vg uses HEnergie instead of altitude.
+            sDist = Math.Round(Dist, 3)
+            ' Climb rates are in m/s; the energy-based value CRe uses HEnergie instead of altitude.
             CR = Math.Round(DeltaZ / dTi, 2)
-            vg = Math.Round(DeltaS / dTi, 2)
-            w100 = Math.Round(Dist * 3600 / dTi, 2)
+            CRe = Math.Round(DeltaS / dTi, 2)
+            Vkmh = Math.Round(Dist * 3600 / dTi, 2)
             If DeltaZ <> 0 Then
                 ' Glide ratio is metres covered per metre lost. Example: 2 km while losing 50 m
                 ' gives 40. A climb gives a negative value, and no height change shows 0 instead
@@ -488,10 +488,10 @@ Public Class Ausgabe
         s = "Special Sector: " & fa(NrSS) & vbCrLf & vbCrLf
         s &= Eintrag("dTime:", 0, 0) & Eintrag(ws, 1, 2) & vbCrLf
         s &= Eintrag("dAlt:", 0, 0) & Eintrag(DeltaZ, 1, 2) & vbCrLf
-        s &= Eintrag("dDist:", 0, 0) & Eintrag(Wz, 1, 2) & vbCrLf & vbCrLf
+        s &= Eintrag("dDist:", 0, 0) & Eintrag(sDist, 1, 2) & vbCrLf & vbCrLf
         s &= Eintrag("CR:", 0, 0) & Eintrag(CR, 1, 2) & vbCrLf  'steigen:
-        s &= Eintrag("CRe:", 0, 0) & Eintrag(vg, 1, 2) & vbCrLf
-        s &= Eintrag("V:", 0, 0) & Eintrag(w100, 1, 2) & vbCrLf
+        s &= Eintrag("CRe:", 0, 0) & Eintrag(CRe, 1, 2) & vbCrLf
+        s &= Eintrag("V:", 0, 0) & Eintrag(Vkmh, 1, 2) & vbCrLf
         s &= Eintrag("GN:", 0, 0) & Eintrag(NW, 1, 2) & vbCrLf
         s &= Eintrag("GNe:", 0, 0) & Eintrag(NWE, 1, 2) & vbCrLf
         s &= Eintrag("Direct.:", 0, 0) & Eintrag(Rich, 1, 2) & vbCrLf
