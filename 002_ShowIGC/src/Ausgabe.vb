@@ -199,14 +199,14 @@ Public Class Ausgabe
             If Tr(p).DeltaFix = 0 Then Tr(p).DeltaFix = 1
             ' Assigning to an Integer rounds the result. Example: DeltaFix = 4 gives 15 steps on
             ' each side.
-            Dim sekundenproFix As Integer = 60 / Tr(p).DeltaFix
-            For i = 1 To sekundenproFix
+            Dim FixesProMinute As Integer = 60 / Tr(p).DeltaFix
+            For i = 1 To FixesProMinute
                 ALb = .Fixes(ix - i).dKu
                 ARe = .Fixes(ix + i).dKu
                 b = Math.Abs(ARe - ALb)
                 If b > 355 Then
                     r = i * 2 * .DeltaFix
-                    If i > sekundenproFix Then ti = 0 'Abbruch beim Verändern der Auswahl
+                    If i > FixesProMinute Then ti = 0 'Abbruch beim Verändern der Auswahl
                     BerechneTK = r
                     Exit Function
                 End If
@@ -221,7 +221,7 @@ Public Class Ausgabe
     ''' gives 105.
     ''' </summary>
     Private Function totDistanz(ByVal p As Integer, t As Integer, ix As Integer) As Single
-        Dim i As Integer, Da As Single, Delta As Single, wko As Single, xLa As Single, xBr As Single
+        Dim i As Integer, Da As Single, Delta As Single, DistRest As Single, xLa As Single, xBr As Single
         With Tr(p)
             If t <= .Ti0 Then
                 Return Math.Round(0, 2)
@@ -252,9 +252,9 @@ Public Class Ausgabe
                             xLa = Track.GradToDez(.WPs(i).La)
                         End If
                         ' Kurs returns the bearing; the distance between the two points comes back
-                        ' through the last argument, wko.
-                        Delta = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, xBr, xLa, wko)
-                        Da = Math.Round(.WPs(i).e - wko, 2)
+                        ' through the last argument, DistRest.
+                        Delta = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, xBr, xLa, DistRest)
+                        Da = Math.Round(.WPs(i).e - DistRest, 2)
                         Return Da
                     End If
                 Next
@@ -270,7 +270,7 @@ Public Class Ausgabe
     ''' </summary>
     Sub c(ByRef tb As TextBox, zeit As Integer)
         Dim s As String, n, i As Integer
-        Dim di As Double, CR10 As String
+        Dim di As Double, sIAS As String
         If SpecSect Then
             SpecialSector(tb, zeit)
         Else
@@ -331,8 +331,8 @@ Public Class Ausgabe
                                 ' sqrt(1.007/1.225), about 0.907, so about 90.7 km/h.
                                 di = e(9, i)
                                 di *= Math.Sqrt(Rho_Rho0(e(2, i)))
-                                CR10 = di.ToString("0.00")
-                                Te(1) += Eintrag(CR10, i + 1, 2)
+                                sIAS = di.ToString("0.00")
+                                Te(1) += Eintrag(sIAS, i + 1, 2)
                             End If
                         Next
                         Te(1) += vbCrLf
@@ -504,7 +504,7 @@ Public Class Ausgabe
     ''' finish waypoint show "0" in the leg blocks.
     ''' </summary>
     Sub MakeSummary()
-        Dim j, i, si(2) As Integer, rg As Int64
+        Dim j, i, si(2) As Integer, dTi As Int64
         Dim w, deltaW As String, x As Single
         Te(2) = ""
         If nTr = 0 Then Exit Sub
@@ -564,19 +564,19 @@ Public Class Ausgabe
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
                 ' Speed is computed only when Ti2 is 0; otherwise the cell stays blank.
                 If Tr(i).Ti2 = 0 Then
-                    rg = Tr(i).Ti1 - Tr(i).Ti00
+                    dTi = Tr(i).Ti1 - Tr(i).Ti00
                 Else
-                    rg = 0
+                    dTi = 0
                 End If
                 ' For AAT and MAT the divisor is never shorter than the minimum task time.
                 ' Example: 300 km in 9000 s against a 10800 s minimum gives 300 / 10800 · 3600 =
                 ' 100 km/h.
-                If Tr(i).AATask And rg > 0 Then
-                    If rg < Tr(i).AATime Then rg = Tr(i).AATime
-                ElseIf MATask And rg > 0 Then
-                    If rg < Tr(i).MATime Then rg = Tr(i).MATime
+                If Tr(i).AATask And dTi > 0 Then
+                    If dTi < Tr(i).AATime Then dTi = Tr(i).AATime
+                ElseIf MATask And dTi > 0 Then
+                    If dTi < Tr(i).MATime Then dTi = Tr(i).MATime
                 End If
-                If rg > 0 Then deltaW = Math.Round(Tr(i).Strecke / rg * 3600, 2) Else deltaW = ""
+                If dTi > 0 Then deltaW = Math.Round(Tr(i).Strecke / dTi * 3600, 2) Else deltaW = ""
                 w &= Eintrag(deltaW, i + 1, 2)
             End If
         Next
@@ -1162,7 +1162,7 @@ Public Class Ausgabe
     ''' A track whose leg cannot be evaluated gets zeros.
     ''' </summary>
     Private Sub ComputeLeg(ByVal j As Integer)
-        Dim i As Integer, ixx As Single, Delta As Integer, Dist As Single, Da As Single, distl As Single
+        Dim i As Integer, dtClimb As Single, Delta As Integer, Dist As Single, Da As Single, distl As Single
         Dim xLa As Single, xBr As Single, ixe As Integer
         For i = 0 To nTr - 1
             If j <= Tr(i).iFinish Then
@@ -1179,21 +1179,21 @@ Public Class Ausgabe
                         e(2, i) = Tr(i).WPs(j).ti - Tr(i).WPs(j - 1).ti 'Zeit in s
                         e(3, i) = Math.Round(distl / e(2, i) * 3600, 2) 'Geschwindigkeit in km/h
                         e(4, i) = Tr(i).WPs(j).Alt - Tr(i).WPs(j - 1).Alt
-                        ' ixx is the climbing time that makes up the leg's height difference,
+                        ' dtClimb is the climbing time that makes up the leg's height difference,
                         ' including a wind correction. Example without wind: losing 300 m at mCR
                         ' 1.5 gives -200 s, so 40 km in 1800 s becomes 40 · 3600 / 2000 = 72 km/h
                         ' instead of 80.
                         If Single.IsNaN(Tr(i).WPs(j).mCR) Then
-                            ixx = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                            dtClimb = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
                         ElseIf Tr(i).WPs(j).AltCircle > 0 And e(4, i) < 0 And Tr(i).WPs(j).AltCircle / -e(4, i) < 0.5 Then
-                            ixx = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
-                        Else : ixx = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                            dtClimb = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                        Else : dtClimb = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
                         End If
-                        ' When time minus ixx is under 1 s, Vco is set to 0 rather than divided by
+                        ' When time minus dtClimb is under 1 s, Vco is set to 0 rather than divided by
                         ' almost nothing.
-                        If Math.Abs(e(2, i) - ixx) < 1 Then
+                        If Math.Abs(e(2, i) - dtClimb) < 1 Then
                             e(5, i) = 0
-                        Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - ixx)).ToString("0.00")  'Optimale Geschwindigkeit in km/h    
+                        Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - dtClimb)).ToString("0.00")  'Optimale Geschwindigkeit in km/h    
                         End If
                     Else
                         ' A leg that was started but not finished is measured up to Ti2. For AAT
@@ -1224,12 +1224,12 @@ Public Class Ausgabe
                             e(3, i) = Math.Round(distl / e(2, i) * 3600, 2)  'Geschwindigkeit in km/h
                             e(4, i) = Tr(i).Fixes(ixe).Ho - Tr(i).WPs(j - 1).Alt
                             If Single.IsNaN(Tr(i).WPs(j).mCR) Then
-                                ixx = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
-                            Else : ixx = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                                dtClimb = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                            Else : dtClimb = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
                             End If
-                            If Math.Abs(e(2, i) - ixx) < 1 Then
+                            If Math.Abs(e(2, i) - dtClimb) < 1 Then
                                 e(5, i) = 0
-                            Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - ixx)).ToString("0.00") 'Optimale Geschwindigkeit in km/h    
+                            Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - dtClimb)).ToString("0.00") 'Optimale Geschwindigkeit in km/h    
                             End If
                         Else
                             e(0, i) = 0
@@ -1320,15 +1320,15 @@ Public Class Ausgabe
         ' The wind component along the leg course is +wi when the course equals Wi.dir. This is
         ' the opposite sign to VwT in ComputeLeg.
         Dim Vwi As Single = Track.Wi.wi * Math.Cos((Delta - Track.Wi.dir) * Math.PI / 180)
-        Dim DistRot(2) As Single, TiDiff(2) As Int64
+        Dim hTr(2) As Single, TiDiff(2) As Int64
         TiDiff(0) = ti - Tr(0).Ti0
         For i = 1 To 2
             If Not IsNothing(Tr(i)) Then
-                TiDiff(i) = TbeiS(i, DistRed, DistRot(i)) - Tr(i).Ti0  'Zeitdifferenz nach Vorfahren bis distRed
+                TiDiff(i) = TbeiS(i, DistRed, hTr(i)) - Tr(i).Ti0  'Zeitdifferenz nach Vorfahren bis distRed
                 ' Adds the time the track would need to climb the energy-height gap to Red; the
                 ' gap is positive when the track is lower. Example: 150 m at 1.5 m/s without wind
                 ' adds 100 s.
-                TiDiff(i) += TClimb(i, dhred - DistRot(i), iz, Vwi) 'Zeitdifferenz nach TakeOffCorrection
+                TiDiff(i) += TClimb(i, dhred - hTr(i), iz, Vwi) 'Zeitdifferenz nach TakeOffCorrection
                 ' Example: Red at 3600 s, and the other track reaching the same distance at 3500 s
                 ' plus 60 s of climbing, gives +40 s.
                 TiDiff(i) = TiDiff(0) - TiDiff(i)
@@ -1368,18 +1368,18 @@ Public Class Ausgabe
     ''' </summary>
     Private Function Rho_Rho0(ByVal Ho As Integer) As Single
         'rho(z)/rho0
-        Dim N() As Integer = New Int32() {0, 500, 1000, 1500, 2000, 2500, 3000, 4000, 5000, 8000}
+        Dim z() As Integer = New Int32() {0, 500, 1000, 1500, 2000, 2500, 3000, 4000, 5000, 8000}
         Dim rho() As Single = New Single() {1.225, 1.167, 1.112, 1.056, 1.007, 0.957, 0.909, 0.819, 0.736, 0.525}
         Dim i As Integer, d As Single
         For i = 1 To 9
-            If Ho <= N(i) Then
+            If Ho <= z(i) Then
                 ' Example: Ho = 1250 gives 1.112 + 250/500 · (1.056 - 1.112) = 1.084, and 1.084 /
                 ' 1.225 is about 0.885.
-                d = rho(i - 1) + (Ho - N(i - 1)) / (N(i) - N(i - 1)) * (rho(i) - rho(i - 1))
+                d = rho(i - 1) + (Ho - z(i - 1)) / (z(i) - z(i - 1)) * (rho(i) - rho(i - 1))
                 Return d / rho(0)
             End If
         Next
-        Return (rho(9) + (Ho - N(9)) / (N(9) - N(8)) * (rho(9) - rho(8))) / rho(0)
+        Return (rho(9) + (Ho - z(9)) / (z(9) - z(8)) * (rho(9) - rho(8))) / rho(0)
     End Function
 
 End Class
