@@ -221,7 +221,7 @@ Public Class Ausgabe
     ''' gives 105.
     ''' </summary>
     Private Function totDistanz(ByVal p As Integer, t As Integer, ix As Integer) As Single
-        Dim i As Integer, Da As Single, Delta As Single, DistRest As Single, xLa As Single, xBr As Single
+        Dim i As Integer, Delta As Single, DistRest As Single, xLa As Single, xBr As Single
         With Tr(p)
             If t <= .Ti0 Then
                 Return Math.Round(0, 2)
@@ -254,8 +254,7 @@ Public Class Ausgabe
                         ' Kurs returns the bearing; the distance between the two points comes back
                         ' through the last argument, DistRest.
                         Delta = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, xBr, xLa, DistRest)
-                        Da = Math.Round(.WPs(i).e - DistRest, 2)
-                        Return Da
+                        Return Math.Round(.WPs(i).e - DistRest, 2)
                     End If
                 Next
             End If
@@ -1343,7 +1342,7 @@ Public Class Ausgabe
     ''' the leg's height-loss slope.
     ''' </summary>
     Private Function TClimb(ByVal p As Integer, h As Single, ByVal nr As Integer, w As Single) As Int64
-        Dim d, Vg As Single, dtw As Int64, s, Cr As Single
+        Dim d, Vg As Single, s, Cr As Single
         Dim t As Track = Tr(p)
         d = (t.WPs(nr).e - t.WPs(nr - 1).e) * 1000 'distance in m
         Vg = d / (t.WPs(nr).ti - t.WPs(nr - 1).ti)  'speed in m/s
@@ -1358,8 +1357,7 @@ Public Class Ausgabe
             Cr = Tr(p).mCR
         End If
         t = Nothing
-        dtw = h / (Cr - w * s) * (1 + w / Vg)
-        TClimb = dtw
+        TClimb = h / (Cr - w * s) * (1 + w / Vg)
     End Function
 
     ''' <summary>
