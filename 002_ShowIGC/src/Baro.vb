@@ -71,11 +71,11 @@ Public Class Baro
         Dim cnt2 As Integer
         Dim brush2 As Brush
         Dim tn As Integer
-        Dim b As Boolean
+        Dim FillGnd As Boolean
         Dim lu, ipp As Integer
-        ' b is True only when track 0 is loaded and track 1 is not. The terrain is then filled
+        ' FillGnd is True only when track 0 is loaded and track 1 is not. The terrain is then filled
         ' even if several tracks are visible.
-        If IsNothing(Tr(0)) OrElse Not IsNothing(Tr(1)) Then b = False Else b = True
+        If IsNothing(Tr(0)) OrElse Not IsNothing(Tr(1)) Then FillGnd = False Else FillGnd = True
         For tn = 0 To 2
             If Not IsNothing(Tr(tn)) Then
                 If VisibleRedBlueGreen(tn) Then
@@ -92,16 +92,16 @@ Public Class Baro
                         ' Motor holds fix indices of segment boundaries. Segment k runs from
                         ' Motor(k) to one fix before Motor(k+1), and odd-numbered segments are
                         ' drawn 3 px wide.
-                        For side = 0 To Tr(tn).Motor.GetUpperBound(0) - 1
-                            If side Mod 2 = 0 Then
+                        For k = 0 To Tr(tn).Motor.GetUpperBound(0) - 1
+                            If k Mod 2 = 0 Then
                                 pen.Width = 1
                             Else
                                 pen.Width = 3
                             End If
-                            ReDim ialt(Tr(tn).Motor(side + 1) - 1 - Tr(tn).Motor(side))
-                            For i = Tr(tn).Motor(side) To Tr(tn).Motor(side + 1) - 1
-                                ialt(i - Tr(tn).Motor(side)).X = TiToX(Tr(tn).Fixes(i).Ti)
-                                ialt(i - Tr(tn).Motor(side)).Y = HtoY(Tr(tn).Fixes(i).Ho)
+                            ReDim ialt(Tr(tn).Motor(k + 1) - 1 - Tr(tn).Motor(k))
+                            For i = Tr(tn).Motor(k) To Tr(tn).Motor(k + 1) - 1
+                                ialt(i - Tr(tn).Motor(k)).X = TiToX(Tr(tn).Fixes(i).Ti)
+                                ialt(i - Tr(tn).Motor(k)).Y = HtoY(Tr(tn).Fixes(i).Ho)
                             Next
                             ' DrawLines needs at least two points. A segment with equal boundaries
                             ' gives an empty array.
@@ -148,7 +148,7 @@ Public Class Baro
                         For i = 0 To 2
                             If VisibleRedBlueGreen(i) Then cnt = cnt + 1
                         Next
-                        If cnt = 1 OrElse b Then
+                        If cnt = 1 OrElse FillGnd Then
                             ' Two extra points at minH under the last and first fix close the
                             ' terrain polygon down to the bottom of the axis.
                             ReDim uip(Tr(tn).NFix + 1)
@@ -182,7 +182,7 @@ Public Class Baro
                         For i = 0 To 2
                             If VisibleRedBlueGreen(i) Then cnt2 = cnt2 + 1
                         Next
-                        If cnt2 = 1 OrElse b Then
+                        If cnt2 = 1 OrElse FillGnd Then
                             ReDim uis(ie - ia + 2)
                             For c = 0 To ie - ia
                                 uis(c).X = TiToX(Tr(tn).Fixes(c + ia).Ti - Tr(tn).Ti0)
@@ -240,15 +240,15 @@ Public Class Baro
         Dim x1, y1, i As Integer
         Dim font As Font
         Dim FontSize As SizeF
-        Dim brushRed As Brush
-        Dim brushBlue As Brush
+        Dim brushCol As Brush
+        Dim brushWhite As Brush
         Dim pen As Pen
         Dim ss As String
         Dim tn As Integer
         Dim m As Single
         font = New Font("Sans Serif", 8.25)
-        brushRed = Brushes.Gray
-        brushBlue = Brushes.White
+        brushCol = Brushes.Gray
+        brushWhite = Brushes.White
         pen = New Pen(Color.Gray, 1)
         FontSize = g.MeasureString("-5  ", font)
         ' Each redraw clears the point selection.
@@ -287,7 +287,7 @@ Public Class Baro
                 pen.DashStyle = Drawing2D.DashStyle.Solid
                 ss = m.ToString & " "
                 FontSize = g.MeasureString(ss, font)
-                g.DrawString(ss, font, brushRed, xa - FontSize.Width, y1 - FontSize.Height / 2.0)
+                g.DrawString(ss, font, brushCol, xa - FontSize.Width, y1 - FontSize.Height / 2.0)
             Else
                 pen.DashStyle = Drawing2D.DashStyle.Dot
             End If
@@ -307,7 +307,7 @@ Public Class Baro
                 pen.DashStyle = Drawing2D.DashStyle.Solid
                 ss = " " & i.ToString & "%"
                 FontSize = g.MeasureString(ss, font)
-                g.DrawString(ss, font, brushRed, x1 - FontSize.Width / 2.0, ye + 1)
+                g.DrawString(ss, font, brushCol, x1 - FontSize.Width / 2.0, ye + 1)
             End If
             g.DrawLine(pen, x1, ya, x1, ye)
         Next
@@ -328,13 +328,13 @@ Public Class Baro
                     Select Case tn
                         Case 0
                             pen = New Pen(Color.Red, 1)
-                            brushRed = Brushes.Red
+                            brushCol = Brushes.Red
                         Case 1
                             pen = New Pen(Color.Blue, 1)
-                            brushRed = Brushes.Blue
+                            brushCol = Brushes.Blue
                         Case 2
                             pen = New Pen(Color.DarkGreen, 1)
-                            brushRed = Brushes.DarkGreen
+                            brushCol = Brushes.DarkGreen
                     End Select
                     With Tr(tn)
                         ' Point 0 anchors the profile at the left edge. SelectPoint only tests
@@ -347,14 +347,14 @@ Public Class Baro
                         Next
                         For i = 1 To nCR(tn)
                             If .CR(i - 1) >= 0.0 Then
-                                g.FillEllipse(brushRed, pu(tn, i).X - 4, pu(tn, i).Y - 4, 8, 8)
+                                g.FillEllipse(brushCol, pu(tn, i).X - 4, pu(tn, i).Y - 4, 8, 8)
                             Else
                                 ' Negative rates are plotted at their absolute value with a white
                                 ' centre. pu stores the mirrored Y so that SelectPoint hits the
                                 ' dot where it is drawn.
                                 pu(tn, i).Y = SttoY(-1 * .CR(i - 1))
-                                g.FillEllipse(brushRed, pu(tn, i).X - 4, pu(tn, i).Y - 4, 8, 8)
-                                g.FillEllipse(brushBlue, pu(tn, i).X - 2, pu(tn, i).Y - 2, 4, 4)
+                                g.FillEllipse(brushCol, pu(tn, i).X - 4, pu(tn, i).Y - 4, 8, 8)
+                                g.FillEllipse(brushWhite, pu(tn, i).X - 2, pu(tn, i).Y - 2, 4, 4)
                             End If
                         Next
                         pen.Width = 2
@@ -398,15 +398,15 @@ Public Class Baro
 
     Public Shared Sub Barogramm(ByVal pic As PictureBox, ByVal g As Graphics)
         Dim x, y As Integer
-        Dim brushRed As Brush
+        Dim brushGray As Brush
         Dim fontVert As Font
         Dim strFVert As SizeF
         Dim lauf As Integer
-        Dim UTCh As Integer
+        Dim Viertel As Integer
         Dim penTimeLine As Pen
 
         fontVert = New Font("Sans Serif", 8.25)
-        brushRed = Brushes.Gray
+        brushGray = Brushes.Gray
         penTimeLine = New Pen(Color.Gray, 1)
         Aktiv = True
         MinMaxH()
@@ -427,26 +427,26 @@ Public Class Baro
                 penTimeLine.DashStyle = Drawing2D.DashStyle.Solid
                 Dim s As String = lauf.ToString & " "
                 strFVert = g.MeasureString(s, fontVert)
-                g.DrawString(s, fontVert, brushRed, xa - strFVert.Width, y - strFVert.Height / 2.0)
+                g.DrawString(s, fontVert, brushGray, xa - strFVert.Width, y - strFVert.Height / 2.0)
             End If
             g.DrawLine(penTimeLine, xa, y, xe, y)
         Next
         'Zeitachse
-        UTCh = maxTi \ 900 'In viertelstunden
+        Viertel = maxTi \ 900 'In viertelstunden
         Do While True
-            x = TiToX(UTCh * 900)
-            If UTCh * 900 < minTi Then Exit Do
-            If UTCh Mod 4 = 0 Then
+            x = TiToX(Viertel * 900)
+            If Viertel * 900 < minTi Then Exit Do
+            If Viertel Mod 4 = 0 Then
                 penTimeLine.DashStyle = Drawing2D.DashStyle.Solid
-                Dim s As String = (UTCh \ 4).ToString & ":00"
+                Dim s As String = (Viertel \ 4).ToString & ":00"
                 strFVert = g.MeasureString(s, fontVert)
-                g.DrawString(s, fontVert, brushRed, x - strFVert.Width / 2.0, ya - strFVert.Height)
+                g.DrawString(s, fontVert, brushGray, x - strFVert.Width / 2.0, ya - strFVert.Height)
                 g.DrawLine(penTimeLine, x, ya, x, ye)
             Else
                 penTimeLine.DashStyle = Drawing2D.DashStyle.Dot
                 g.DrawLine(penTimeLine, x, ya, x, ye)
             End If
-            UTCh -= 1
+            Viertel -= 1
         Loop
         DrawBaro(g)
         fontVert.Dispose() : penTimeLine.Dispose()
