@@ -456,22 +456,16 @@ Public Class Baro
     ''' of 45000 gives 40 + 600 * 9000 / 18000 = 340.
     ''' </summary>
     Public Shared Function TiToX(ByVal ti As Integer) As Integer
-        Dim x As Integer
-        x = CInt(xa + (xe - xa) * (ti - minTi) / (maxTi - minTi))
-        Return x
+        Return CInt(xa + (xe - xa) * (ti - minTi) / (maxTi - minTi))
     End Function
     Public Shared Function XToTi(ByVal x As Integer) As Integer
-        Dim ti As Integer
-        ti = CInt(minTi + (maxTi - minTi) * (x - xa) / (xe - xa))
-        Return ti
+        Return CInt(minTi + (maxTi - minTi) * (x - xa) / (xe - xa))
     End Function
     ''' <summary>
     ''' maxH maps to the top edge ya and minH to the bottom ye. It needs maxH &gt; minH.
     ''' </summary>
     Public Shared Function HtoY(ByVal h As Single) As Integer
-        Dim y As Integer
-        y = CInt(ya + (ye - ya) * (maxH - h) / (maxH - minH))
-        Return y
+        Return CInt(ya + (ye - ya) * (maxH - h) / (maxH - minH))
     End Function
 
 End Class
