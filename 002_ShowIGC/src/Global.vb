@@ -180,7 +180,7 @@ Public Class [Global]
         Dim r As Single = WPs(i).Radius
         Dim d, mB, mL, dB, dL As Single
         Dim j, jj, dj As Integer
-        Dim tr As Boolean
+        Dim better As Boolean
         Dim Start As Integer = 1
 
         ' Index 1 is taken as the start. n is the last array index.
@@ -216,11 +216,11 @@ Public Class [Global]
                     e += WPs(i - 1).e
                 End If
                 If Min Then
-                    tr = e < d
+                    better = e < d
                 Else
-                    tr = e > d
+                    better = e > d
                 End If
-                If tr Then
+                If better Then
                     d = e
                     dB = mB
                     dL = mL
@@ -254,11 +254,11 @@ Public Class [Global]
                     Track.Kurs(mB, mL, WPs(i - 1).Br, WPs(i - 1).La, ee)
                     e += ee
                     If Min Then
-                        tr = e < d
+                        better = e < d
                     Else
-                        tr = e > d
+                        better = e > d
                     End If
-                    If tr Then
+                    If better Then
                         d = e
                         dB = mB
                         dL = mL
@@ -428,9 +428,9 @@ Public Class [Global]
         Dim text As String
         ' Metres per pixel, adjusted for zoom. A zoom of 0 is treated as 1. The result is kept as
         ' an Integer.
-        Dim x As Integer = CInt(clsKoordinaten.resNordSued)        ' Meter
+        Dim mProPix As Integer = CInt(clsKoordinaten.resNordSued)        ' Meter
         If zoom = 0 Then zoom = 1
-        x = x / zoom                                ' zoom aktualisieren
+        mProPix = mProPix / zoom                                ' zoom aktualisieren
         Dim hbr As Drawing2D.HatchBrush = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DiagonalCross, System.Drawing.Color.Yellow, System.Drawing.Color.FromArgb(0))
         Dim p As New System.Drawing.Pen(Color.Yellow, CType(2, Single))
         Dim f As New Font("Arial", 10, FontStyle.Bold)
@@ -441,8 +441,8 @@ Public Class [Global]
             For i = 0 To 3
                 ' Zone positions are measured back from xN and yN, the right and bottom edges of
                 ' the map.
-                Pts(i).X = aktKarte.xN - PenZone(j).PosX(i) / x
-                Pts(i).Y = aktKarte.yN - PenZone(j).PosY(i) / x
+                Pts(i).X = aktKarte.xN - PenZone(j).PosX(i) / mProPix
+                Pts(i).Y = aktKarte.yN - PenZone(j).PosY(i) / mProPix
             Next
             gr.FillPolygon(hbr, Pts)
             gr.DrawLines(p, Pts)
@@ -470,13 +470,13 @@ Public Class [Global]
     ''' Returns the centre of the bounding box, not the centroid of the polygon.
     ''' </summary>
     Private Shared Function CalcMitte(ByVal pts() As Point) As Point
-        Dim pt1 As Integer = MinOf(pts(0).X, pts(1).X, pts(2).X, pts(3).X)
-        Dim pt2 As Integer = MaxOf(pts(0).X, pts(1).X, pts(2).X, pts(3).X)
-        Dim pt3 As Integer = MinOf(pts(0).Y, pts(1).Y, pts(2).Y, pts(3).Y)
-        Dim pt4 As Integer = MaxOf(pts(0).Y, pts(1).Y, pts(2).Y, pts(3).Y)
+        Dim xMin As Integer = MinOf(pts(0).X, pts(1).X, pts(2).X, pts(3).X)
+        Dim xMax As Integer = MaxOf(pts(0).X, pts(1).X, pts(2).X, pts(3).X)
+        Dim yMin As Integer = MinOf(pts(0).Y, pts(1).Y, pts(2).Y, pts(3).Y)
+        Dim yMax As Integer = MaxOf(pts(0).Y, pts(1).Y, pts(2).Y, pts(3).Y)
         Dim p0 As Point
-        p0.X = (pt1 + pt2) / 2
-        p0.Y = (pt3 + pt4) / 2
+        p0.X = (xMin + xMax) / 2
+        p0.Y = (yMin + yMax) / 2
         Return p0
     End Function
 
