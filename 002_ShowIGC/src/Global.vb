@@ -314,7 +314,6 @@ Public Class [Global]
     ''' </summary>
     Public Shared Function SekToHHMMSS(ByVal t As Integer) As String
         Dim Std, Min, Sek As Integer
-        Dim s As String
         If t < 0 Then Return "00:00:00"
         If t > 86400 Then t -= 86400
         Std = t \ 3600
@@ -322,8 +321,7 @@ Public Class [Global]
         Min = t \ 60
         t -= Min * 60
         Sek = t
-        s = Format(Std, "00:") & Format(Min, "00:") + Format(Sek, "00")
-        Return s
+        Return Format(Std, "00:") & Format(Min, "00:") + Format(Sek, "00")
     End Function
 
     ''' <summary>
@@ -331,13 +329,11 @@ Public Class [Global]
     ''' </summary>
     Public Shared Function SekToMMSS(ByVal t As Integer) As String
         Dim Min, Sek As Integer
-        Dim s As String
         If t > 86400 Then t -= 86400
         Min = t \ 60
         t -= Min * 60
         Sek = t
-        s = Format(Min, "00:") + Format(Sek, "00")
-        Return s
+        Return Format(Min, "00:") + Format(Sek, "00")
     End Function
 
     ''' <summary>

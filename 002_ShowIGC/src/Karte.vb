@@ -33,9 +33,7 @@ Public Class Karte
     ''' Linear interpolation from range a1..a2 onto w1..w2. Requires a1 &lt;&gt; a2.
     ''' </summary>
     Private Function Interpol(ByVal a1 As Double, ByVal a2 As Double, ByVal a As Double, ByVal w1 As Double, ByVal w2 As Double) As Double
-        Dim w As Double
-        w = w1 + (w2 - w1) * (a - a1) / (a2 - a1)
-        Interpol = w
+        Interpol = w1 + (w2 - w1) * (a - a1) / (a2 - a1)
     End Function
 
     ''' <summary>
@@ -213,8 +211,6 @@ Public Class Karte
     ''' 4000000 and a 1000 x 1000 map give 2.
     ''' </summary>
     Public Function GetfMax() As Single
-        Dim fMax As New Single
-        fMax = Math.Sqrt([Global].MaxPix / xOrig / yOrig)
-        Return fMax
+        Return Math.Sqrt([Global].MaxPix / xOrig / yOrig)
     End Function
 End Class

@@ -263,14 +263,8 @@ Public Class clsKoordinaten
         Dim lon As Double
         Dim Lat As Double
 
-        Dim xLoc As Double
-        Dim yLoc As Double
-
-        xLoc = x1
-        yLoc = y1
-
         ' UP aufrufen
-        XYtoLatLon(xLoc, yLoc, Lat, lon)
+        XYtoLatLon(x1, y1, Lat, lon)
 
         ' UP aufrufen
         Return deltaN(x1, y1, Lat, lon)
