@@ -349,24 +349,24 @@ Public Class Map
 
         'x, y Entsteht aus Lanck, Bm, me, mi
 
-        Dim a, b, d, e, f, g, h, i, j, k As Double
+        Dim a, b, d, e, f, g, xM, xN, yM, yN As Double
 
-        i = MapDat.xyN.x
-        k = MapDat.xyN.y
+        xN = MapDat.xyN.x
+        yN = MapDat.xyN.y
 
-        f = Interpol(MapDat.SW.La, MapDat.SE.La, MapDat.NW.La, 0.0, i)                'Geraden senk von i
-        g = Interpol(MapDat.SW.La, MapDat.SE.La, MapDat.NE.La, 0.0, i)
-        d = k / f
-        e = k / (g - i)
+        f = Interpol(MapDat.SW.La, MapDat.SE.La, MapDat.NW.La, 0.0, xN)                'Geraden senk von xN
+        g = Interpol(MapDat.SW.La, MapDat.SE.La, MapDat.NE.La, 0.0, xN)
+        d = yN / f
+        e = yN / (g - xN)
         a = 0
-        b = -e * i
-        h = -b / (e - d)
-        j = d * h
+        b = -e * xN
+        xM = -b / (e - d)
+        yM = d * xM
 
-        MapDat.xyM.x = h
-        MapDat.xyM.y = j
-        MapDat.R0 = Math.Sqrt(h ^ 2 + j ^ 2)
-        MapDat.RN = Math.Sqrt((i - h) ^ 2 + (k - j) ^ 2)
+        MapDat.xyM.x = xM
+        MapDat.xyM.y = yM
+        MapDat.R0 = Math.Sqrt(xM ^ 2 + yM ^ 2)
+        MapDat.RN = Math.Sqrt((xN - xM) ^ 2 + (yN - yM) ^ 2)
 
     End Sub
 
@@ -382,16 +382,16 @@ Public Class Map
 
         'Aus x, y entstehen Lanck, Bm
 
-        Dim a, b, d, e, f, g, h As Double
+        Dim a, b, R, xM, f, yM, h As Double
 
-        e = MapDat.xyM.x
-        g = MapDat.xyM.y
-        d = Math.Sqrt((x - e) ^ 2 + (y - g) ^ 2)
+        xM = MapDat.xyM.x
+        yM = MapDat.xyM.y
+        R = Math.Sqrt((x - xM) ^ 2 + (y - yM) ^ 2)
         ' Latitude comes from the radius to xyM, scaled between R0 and RN.
-        Br = Interpol(MapDat.R0, MapDat.RN, d, MapDat.NE.Br, MapDat.SE.Br)
-        b = (y - g) / (x - e)
+        Br = Interpol(MapDat.R0, MapDat.RN, R, MapDat.NE.Br, MapDat.SE.Br)
+        b = (y - yM) / (x - xM)
         a = y - b * x
-        f = -a / b                                                                    'Senkrechte von g, e
+        f = -a / b                                                                    'Senkrechte von yM, xM
         La = Interpol(0, MapDat.xyN.x, f, MapDat.NW.La, MapDat.NE.La)
 
     End Sub
@@ -400,13 +400,13 @@ Public Class Map
 
         'x, y Entsteht aus Lanck, Bm, rne
 
-        Dim d, e, a As Double
+        Dim d, R, a As Double
 
-        e = Interpol(MapDat.NW.Br, MapDat.SE.Br, Br, MapDat.R0, MapDat.RN)
+        R = Interpol(MapDat.NW.Br, MapDat.SE.Br, Br, MapDat.R0, MapDat.RN)
         d = Interpol(MapDat.NW.La, MapDat.NE.La, La, 0.0, MapDat.xyN.x)
         a = Math.Atan((d - MapDat.xyM.x) / -MapDat.xyM.y)                             '-? Kompas negativ nach links
-        x = MapDat.xyM.x + e * Math.Sin(a)
-        y = MapDat.xyM.y + e * Math.Cos(a)
+        x = MapDat.xyM.x + R * Math.Sin(a)
+        y = MapDat.xyM.y + R * Math.Cos(a)
 
     End Sub
 
