@@ -15,7 +15,7 @@ Public Class clsIGC
     Public Fixes() As strucFix
     Sub New(ByVal Filename As String)
         Dim u As Integer = -1
-        Dim s As Integer = frmTeamFlight.Interval
+        Dim dTi As Integer = frmTeamFlight.Interval
 
         'Einlesen des Einzel-IGC in strucFix
         IGCFile = Filename
@@ -43,7 +43,7 @@ Public Class clsIGC
         Dim sEnde As String = oStreamReader.ReadLine.Substring(23)
         ' The task end line must directly follow TaskStart; its value is added to Start as a
         ' duration, less one interval.
-        Finish = Start + frmTeamFlight.ToSecond(sEnde) - s
+        Finish = Start + frmTeamFlight.ToSecond(sEnde) - dTi
         oStreamReader.Close()
         sBegin = frmTeamFlight.Tohhmmss(Start)
         sEnde = frmTeamFlight.Tohhmmss(Finish)
@@ -60,11 +60,11 @@ Public Class clsIGC
         Do
             u += 1
             ReDim Preserve Fixes(u)
-            Fixes(u).Time = Start + u * s
+            Fixes(u).Time = Start + u * dTi
             ReadBRLA(r, Fixes(u))
-            If Start + u * s >= Finish Then Exit Do
+            If Start + u * dTi >= Finish Then Exit Do
             ' The next sample is the B record at or just after the next stamped time.
-            Do Until (r.StartsWith("B") AndAlso r.Substring(1, 6) >= frmTeamFlight.Tohhmmss(Start + (u + 1) * s)) OrElse oStreamReader.EndOfStream
+            Do Until (r.StartsWith("B") AndAlso r.Substring(1, 6) >= frmTeamFlight.Tohhmmss(Start + (u + 1) * dTi)) OrElse oStreamReader.EndOfStream
                 r = oStreamReader.ReadLine
             Loop
         Loop Until oStreamReader.EndOfStream
