@@ -1294,13 +1294,13 @@ Public Class Ausgabe
     ''' needed less time. Tracks that are Nothing keep 0.
     ''' </summary>
     Private Sub CalculateTimeDiff(ByVal ti As Int64, ByVal tb As TextBox)
-        Dim DistRed As Single, dhred As Single, i, iz As Integer, Delta As Single, Wk As Single
+        Dim DistRed As Single, hRed As Single, i, iz As Integer, Delta As Single, Wk As Single
         If Not UTC Then ti += Tr(0).Ti0
         ' After Red's Ti1 there is nothing left to compare, and the parent form is not updated.
         If ti > Tr(0).Ti1 Then Exit Sub 'am Ende des Fluges
         Dim ixf As Int64 = Tr(0).FindeIx(ti)
         DistRed = totDistanz(0, ti, ixf)
-        dhred = Tr(0).HEnergie(ixf)
+        hRed = Tr(0).HEnergie(ixf)
         'Ermittlung des Kurses am ZW momentanen Wegpunkt: (Fixes nicht in WP-Nähe ungenau)
         With Tr(0)
             ' iz is Red's current leg: the first waypoint whose time lies after ti, or the first
@@ -1327,7 +1327,7 @@ Public Class Ausgabe
                 ' Adds the time the track would need to climb the energy-height gap to Red; the
                 ' gap is positive when the track is lower. Example: 150 m at 1.5 m/s without wind
                 ' adds 100 s.
-                TiDiff(i) += TClimb(i, dhred - hTr(i), iz, Vwi) 'Zeitdifferenz nach TakeOffCorrection
+                TiDiff(i) += TClimb(i, hRed - hTr(i), iz, Vwi) 'Zeitdifferenz nach TakeOffCorrection
                 ' Example: Red at 3600 s, and the other track reaching the same distance at 3500 s
                 ' plus 60 s of climbing, gives +40 s.
                 TiDiff(i) = TiDiff(0) - TiDiff(i)
