@@ -87,54 +87,54 @@ Public Class Ausgabe
     ''' </summary>
     Private Function ComputeGeneral() As Integer
         'FIXES: Ermittelt welchen Fix die Zeit am nähesten kommt
-        Dim t As Track, ih As Integer, i As Integer, Vlu As Single, Cr As Single, dCr As Single
-        Dim Gam As Single, dGam As Single, k As Integer, n As Integer, x As Single, dHoGL As Integer
+        Dim t As Track, ih As Integer, i As Integer, Vgnd As Single, TAS2 As Single, r As Single
+        Dim Gam As Single, dGam As Single, k As Integer, n As Integer, x As Single, tAbs As Integer
         For ih = 0 To nTr - 1
             If VisibleRedBlueGreen(ih) Then
                 t = Tr(ih)
                 If UTC Then
-                    dHoGL = ti
+                    tAbs = ti
                 Else 'lokale Zeit
-                    dHoGL = ti + t.Ti0
+                    tAbs = ti + t.Ti0
                 End If
-                i = t.FindeIx(dHoGL)
+                i = t.FindeIx(tAbs)
                 ' Row 12 holds the fix index unless the Condor branch below overwrites it with the
                 ' motor state, so outside Condor mode the Motor row shows this index.
                 e(12, ih) = i
-                e(0, ih) = SekToHHMMSS(dHoGL)
+                e(0, ih) = SekToHHMMSS(tAbs)
                 ' Task time is 0 before Ti0. It is frozen at Ti1 - Ti0 after Ti1 when Ti1 is set,
                 ' or at Ti2 - Ti0 after Ti2.
-                If dHoGL - t.Ti0 < 0 Then
+                If tAbs - t.Ti0 < 0 Then
                     e(1, ih) = SekToHHMMSS(0)
-                ElseIf t.Ti1 <> 0 AndAlso dHoGL > t.Ti1 Then
+                ElseIf t.Ti1 <> 0 AndAlso tAbs > t.Ti1 Then
                     e(1, ih) = SekToHHMMSS(t.Ti1 - t.Ti0)
-                ElseIf t.Ti2 > 0 AndAlso dHoGL > t.Ti2 Then
+                ElseIf t.Ti2 > 0 AndAlso tAbs > t.Ti2 Then
                     e(1, ih) = SekToHHMMSS(t.Ti2 - t.Ti0)
                 Else
-                    e(1, ih) = SekToHHMMSS(dHoGL - t.Ti0)
+                    e(1, ih) = SekToHHMMSS(tAbs - t.Ti0)
                 End If
                 e(2, ih) = t.Fixes(i).Ho
                 ' vabs is in m/s; multiplying by 3.6 gives km/h, so 25 m/s becomes 90 km/h.
                 e(3, ih) = Math.Round(t.Fixes(i).vabs * 3.6, 2)
                 e(4, ih) = Math.Round(t.Fixes(i).Stabs, 2)
                 e(5, ih) = Math.Round(Convert.ToDecimal(t.Fixes(i).Kurs))
-                e(6, ih) = totDistanz(ih, dHoGL, i)
+                e(6, ih) = totDistanz(ih, tAbs, i)
                 ' Divides by the cumulative distance at the finish waypoint, which is the full
                 ' task length.
                 e(7, ih) = Math.Round(e(6, ih) / t.WPs(t.iFinish).e * 100, 2) & "%"
-                If dHoGL - t.Ti0 <= 0 Then
+                If tAbs - t.Ti0 <= 0 Then
                     e(8, ih) = 0
-                ElseIf t.Ti1 <> 0 AndAlso dHoGL > t.Ti1 Then 'nach t.Ti1:
+                ElseIf t.Ti1 <> 0 AndAlso tAbs > t.Ti1 Then 'nach t.Ti1:
                     ' Average task speed in km/h from km and seconds. Example: 50 km after 1800 s
                     ' gives 100 km/h.
                     e(8, ih) = Math.Round(e(6, ih) / (t.Ti1 - t.Ti0) * 3600, 2)
                 Else
-                    e(8, ih) = Math.Round(e(6, ih) / (dHoGL - t.Ti0) * 3600, 2)
+                    e(8, ih) = Math.Round(e(6, ih) / (tAbs - t.Ti0) * 3600, 2)
                 End If
                 'Condor:
                 If Condor Then
                     'Vco:
-                    Vlu = t.Fixes(i).vabs
+                    Vgnd = t.Fixes(i).vabs
                     Gam = t.Fixes(i).Kurs
                     ' Wi.dir is the direction the wind comes from, so adding 180 gives the
                     ' direction it blows towards.
@@ -142,22 +142,22 @@ Public Class Ausgabe
                     If dGam > 360 Then dGam -= 360
                     x = Gam - dGam
                     ' Airspeed is ground speed minus the wind vector, found with the law of
-                    ' cosines; Cr is the squared airspeed. Example: 30 m/s ground speed with a 5
+                    ' cosines; TAS2 is the squared airspeed. Example: 30 m/s ground speed with a 5
                     ' m/s wind blowing along the track gives sqrt(25 + 900 - 300) = 25 m/s, which
                     ' is 90 km/h.
-                    Cr = Track.Wi.wi ^ 2 + Vlu ^ 2 - 2 * Vlu * Track.Wi.wi * Math.Cos(x * 3.14159265 / 180)
-                    e(9, ih) = Math.Round(Math.Sqrt(Cr) * 3.6, 2) 'Vko in km/h
+                    TAS2 = Track.Wi.wi ^ 2 + Vgnd ^ 2 - 2 * Vgnd * Track.Wi.wi * Math.Cos(x * 3.14159265 / 180)
+                    e(9, ih) = Math.Round(Math.Sqrt(TAS2) * 3.6, 2) 'Vko in km/h
                     'Radius:
                     k = 0
                     k = BerechneTK(i, ih)
                     If k <> 0 Then 'ist gCircle, Tendenz nach unten wird verneint:
                         ' Circle radius r = v·k/(2π), taking k as the circle time. Example: 25 m/s
                         ' and k = 30 gives about 119 m.
-                        dCr = (k * (Math.Sqrt(Cr)) / 2 / 3.14159265)
-                        ' Bank angle from tan φ = v²/(r·g), where Cr is already v². Example: 625 /
+                        r = (k * (Math.Sqrt(TAS2)) / 2 / 3.14159265)
+                        ' Bank angle from tan φ = v²/(r·g), where TAS2 is already v². Example: 625 /
                         ' 119 / 9.81 gives about 0.535, which is about 28°.
-                        n = (Math.Atan(Cr / dCr / 9.81)) * 180 / 3.14159265
-                        e(10, ih) = dCr.ToString("0")
+                        n = (Math.Atan(TAS2 / r / 9.81)) * 180 / 3.14159265
+                        e(10, ih) = r.ToString("0")
                         e(11, ih) = n
                     Else
                         e(10, ih) = ""
@@ -199,14 +199,14 @@ Public Class Ausgabe
             If Tr(p).DeltaFix = 0 Then Tr(p).DeltaFix = 1
             ' Assigning to an Integer rounds the result. Example: DeltaFix = 4 gives 15 steps on
             ' each side.
-            Dim sekundenproFix As Integer = 60 / Tr(p).DeltaFix
-            For i = 1 To sekundenproFix
+            Dim FixesProMinute As Integer = 60 / Tr(p).DeltaFix
+            For i = 1 To FixesProMinute
                 ALb = .Fixes(ix - i).dKu
                 ARe = .Fixes(ix + i).dKu
                 b = Math.Abs(ARe - ALb)
                 If b > 355 Then
                     r = i * 2 * .DeltaFix
-                    If i > sekundenproFix Then ti = 0 'Abbruch beim Verändern der Auswahl
+                    If i > FixesProMinute Then ti = 0 'Abbruch beim Verändern der Auswahl
                     BerechneTK = r
                     Exit Function
                 End If
@@ -221,7 +221,7 @@ Public Class Ausgabe
     ''' gives 105.
     ''' </summary>
     Private Function totDistanz(ByVal p As Integer, t As Integer, ix As Integer) As Single
-        Dim i As Integer, Da As Single, Delta As Single, wko As Single, xLa As Single, xBr As Single
+        Dim i As Integer, Delta As Single, DistRest As Single, xLa As Single, xBr As Single
         With Tr(p)
             If t <= .Ti0 Then
                 Return Math.Round(0, 2)
@@ -252,10 +252,9 @@ Public Class Ausgabe
                             xLa = Track.GradToDez(.WPs(i).La)
                         End If
                         ' Kurs returns the bearing; the distance between the two points comes back
-                        ' through the last argument, wko.
-                        Delta = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, xBr, xLa, wko)
-                        Da = Math.Round(.WPs(i).e - wko, 2)
-                        Return Da
+                        ' through the last argument, DistRest.
+                        Delta = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, xBr, xLa, DistRest)
+                        Return Math.Round(.WPs(i).e - DistRest, 2)
                     End If
                 Next
             End If
@@ -270,7 +269,7 @@ Public Class Ausgabe
     ''' </summary>
     Sub c(ByRef tb As TextBox, zeit As Integer)
         Dim s As String, n, i As Integer
-        Dim di As Double, CR10 As String
+        Dim di As Double, sIAS As String
         If SpecSect Then
             SpecialSector(tb, zeit)
         Else
@@ -331,8 +330,8 @@ Public Class Ausgabe
                                 ' sqrt(1.007/1.225), about 0.907, so about 90.7 km/h.
                                 di = e(9, i)
                                 di *= Math.Sqrt(Rho_Rho0(e(2, i)))
-                                CR10 = di.ToString("0.00")
-                                Te(1) += Eintrag(CR10, i + 1, 2)
+                                sIAS = di.ToString("0.00")
+                                Te(1) += Eintrag(sIAS, i + 1, 2)
                             End If
                         Next
                         Te(1) += vbCrLf
@@ -406,7 +405,7 @@ Public Class Ausgabe
     ''' </summary>
     Sub GetWindDatas(ByVal zeit As Integer)
         Dim dTi As Integer, zti As Integer, DeltaZ As String, Dist As Single, Delta As Single
-        Dim ws As String, Wi As String, Wz As String, w100 As String, dGND As String, dCr As Single, sCr As String
+        Dim ws As String, Wi As String, sDist As String, Vkmh As String, CR As String, gl As Single, sGl As String
         If UTC Then
             zti = zeit
         Else
@@ -425,18 +424,18 @@ Public Class Ausgabe
             Wi = Math.Round(Delta, 0) - 180
             If Wi < 0 Then Wi += 360
             Track.Wi.dir = Wi
-            Wz = Math.Round(Dist, 3)
-            dGND = Math.Round(DeltaZ / dTi, 2)
-            w100 = Math.Round(Dist * 3600 / dTi, 2)
+            sDist = Math.Round(Dist, 3)
+            CR = Math.Round(DeltaZ / dTi, 2)
+            Vkmh = Math.Round(Dist * 3600 / dTi, 2)
             ' km over seconds times 3600 gives km/h, and dividing by 3.6 gives m/s. Example: 0.5
             ' km in 120 s gives 15 km/h, about 4.17 m/s.
-            Track.Wi.wi = Math.Round(w100 / 3.6, 2)
+            Track.Wi.wi = Math.Round(Vkmh / 3.6, 2)
             If DeltaZ <> 0 Then
-                dCr = -Dist * 1000 / DeltaZ
+                gl = -Dist * 1000 / DeltaZ
             Else
-                dCr = 0
+                gl = 0
             End If
-            sCr = Math.Round(dCr, 2)
+            sGl = Math.Round(gl, 2)
         End With
     End Sub
 
@@ -445,9 +444,9 @@ Public Class Ausgabe
     ''' same time handling as GetWindDatas.
     ''' </summary>
     Private Sub SpecialSector(ByVal tb As TextBox, zeit As Integer)
-        Dim dTi As Integer, zti As Integer, DeltaZ As String, DistZ As Single, Dist As Single, s As String
-        Dim ws As String, Wz As String, w100 As String, CR As String, gl As Single
-        Dim DeltaS As String, vg As String, NW As String, NWE As String, Rich As String
+        Dim dTi As Integer, zti As Integer, DeltaZ As String, Ku As Single, Dist As Single, s As String
+        Dim ws As String, sDist As String, Vkmh As String, CR As String, gl As Single
+        Dim DeltaS As String, CRe As String, NW As String, NWE As String, Rich As String
         If UTC Then
             zti = zeit
         Else
@@ -461,14 +460,14 @@ Public Class Ausgabe
             DeltaS = .HEnergie(ix) - .HEnergie(iSS)
             ' The bearing runs from the current fix back to iSS. Subtracting 180 gives the
             ' direction of travel from iSS.
-            DistZ = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, .Fixes(iSS).Br, .Fixes(iSS).La, Dist)
-            Rich = Math.Round(DistZ, 0) - 180
+            Ku = Track.Kurs(.Fixes(ix).Br, .Fixes(ix).La, .Fixes(iSS).Br, .Fixes(iSS).La, Dist)
+            Rich = Math.Round(Ku, 0) - 180
             If Rich < 0 Then Rich += 360
-            Wz = Math.Round(Dist, 3)
-            ' Climb rates are in m/s; the energy-based value vg uses HEnergie instead of altitude.
+            sDist = Math.Round(Dist, 3)
+            ' Climb rates are in m/s; the energy-based value CRe uses HEnergie instead of altitude.
             CR = Math.Round(DeltaZ / dTi, 2)
-            vg = Math.Round(DeltaS / dTi, 2)
-            w100 = Math.Round(Dist * 3600 / dTi, 2)
+            CRe = Math.Round(DeltaS / dTi, 2)
+            Vkmh = Math.Round(Dist * 3600 / dTi, 2)
             If DeltaZ <> 0 Then
                 ' Glide ratio is metres covered per metre lost. Example: 2 km while losing 50 m
                 ' gives 40. A climb gives a negative value, and no height change shows 0 instead
@@ -488,10 +487,10 @@ Public Class Ausgabe
         s = "Special Sector: " & fa(NrSS) & vbCrLf & vbCrLf
         s &= Eintrag("dTime:", 0, 0) & Eintrag(ws, 1, 2) & vbCrLf
         s &= Eintrag("dAlt:", 0, 0) & Eintrag(DeltaZ, 1, 2) & vbCrLf
-        s &= Eintrag("dDist:", 0, 0) & Eintrag(Wz, 1, 2) & vbCrLf & vbCrLf
+        s &= Eintrag("dDist:", 0, 0) & Eintrag(sDist, 1, 2) & vbCrLf & vbCrLf
         s &= Eintrag("CR:", 0, 0) & Eintrag(CR, 1, 2) & vbCrLf  'steigen:
-        s &= Eintrag("CRe:", 0, 0) & Eintrag(vg, 1, 2) & vbCrLf
-        s &= Eintrag("V:", 0, 0) & Eintrag(w100, 1, 2) & vbCrLf
+        s &= Eintrag("CRe:", 0, 0) & Eintrag(CRe, 1, 2) & vbCrLf
+        s &= Eintrag("V:", 0, 0) & Eintrag(Vkmh, 1, 2) & vbCrLf
         s &= Eintrag("GN:", 0, 0) & Eintrag(NW, 1, 2) & vbCrLf
         s &= Eintrag("GNe:", 0, 0) & Eintrag(NWE, 1, 2) & vbCrLf
         s &= Eintrag("Direct.:", 0, 0) & Eintrag(Rich, 1, 2) & vbCrLf
@@ -504,7 +503,7 @@ Public Class Ausgabe
     ''' finish waypoint show "0" in the leg blocks.
     ''' </summary>
     Sub MakeSummary()
-        Dim j, i, si(2) As Integer, rg As Int64
+        Dim j, i, si(2) As Integer, dTi As Int64
         Dim w, deltaW As String, x As Single
         Te(2) = ""
         If nTr = 0 Then Exit Sub
@@ -564,19 +563,19 @@ Public Class Ausgabe
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
                 ' Speed is computed only when Ti2 is 0; otherwise the cell stays blank.
                 If Tr(i).Ti2 = 0 Then
-                    rg = Tr(i).Ti1 - Tr(i).Ti00
+                    dTi = Tr(i).Ti1 - Tr(i).Ti00
                 Else
-                    rg = 0
+                    dTi = 0
                 End If
                 ' For AAT and MAT the divisor is never shorter than the minimum task time.
                 ' Example: 300 km in 9000 s against a 10800 s minimum gives 300 / 10800 · 3600 =
                 ' 100 km/h.
-                If Tr(i).AATask And rg > 0 Then
-                    If rg < Tr(i).AATime Then rg = Tr(i).AATime
-                ElseIf MATask And rg > 0 Then
-                    If rg < Tr(i).MATime Then rg = Tr(i).MATime
+                If Tr(i).AATask And dTi > 0 Then
+                    If dTi < Tr(i).AATime Then dTi = Tr(i).AATime
+                ElseIf MATask And dTi > 0 Then
+                    If dTi < Tr(i).MATime Then dTi = Tr(i).MATime
                 End If
-                If rg > 0 Then deltaW = Math.Round(Tr(i).Strecke / rg * 3600, 2) Else deltaW = ""
+                If dTi > 0 Then deltaW = Math.Round(Tr(i).Strecke / dTi * 3600, 2) Else deltaW = ""
                 w &= Eintrag(deltaW, i + 1, 2)
             End If
         Next
@@ -1162,7 +1161,7 @@ Public Class Ausgabe
     ''' A track whose leg cannot be evaluated gets zeros.
     ''' </summary>
     Private Sub ComputeLeg(ByVal j As Integer)
-        Dim i As Integer, ixx As Single, Delta As Integer, Dist As Single, Da As Single, distl As Single
+        Dim i As Integer, dtClimb As Single, Delta As Integer, Dist As Single, Da As Single, distl As Single
         Dim xLa As Single, xBr As Single, ixe As Integer
         For i = 0 To nTr - 1
             If j <= Tr(i).iFinish Then
@@ -1179,21 +1178,21 @@ Public Class Ausgabe
                         e(2, i) = Tr(i).WPs(j).ti - Tr(i).WPs(j - 1).ti 'Zeit in s
                         e(3, i) = Math.Round(distl / e(2, i) * 3600, 2) 'Geschwindigkeit in km/h
                         e(4, i) = Tr(i).WPs(j).Alt - Tr(i).WPs(j - 1).Alt
-                        ' ixx is the climbing time that makes up the leg's height difference,
+                        ' dtClimb is the climbing time that makes up the leg's height difference,
                         ' including a wind correction. Example without wind: losing 300 m at mCR
                         ' 1.5 gives -200 s, so 40 km in 1800 s becomes 40 · 3600 / 2000 = 72 km/h
                         ' instead of 80.
                         If Single.IsNaN(Tr(i).WPs(j).mCR) Then
-                            ixx = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                            dtClimb = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
                         ElseIf Tr(i).WPs(j).AltCircle > 0 And e(4, i) < 0 And Tr(i).WPs(j).AltCircle / -e(4, i) < 0.5 Then
-                            ixx = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
-                        Else : ixx = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                            dtClimb = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                        Else : dtClimb = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
                         End If
-                        ' When time minus ixx is under 1 s, Vco is set to 0 rather than divided by
+                        ' When time minus dtClimb is under 1 s, Vco is set to 0 rather than divided by
                         ' almost nothing.
-                        If Math.Abs(e(2, i) - ixx) < 1 Then
+                        If Math.Abs(e(2, i) - dtClimb) < 1 Then
                             e(5, i) = 0
-                        Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - ixx)).ToString("0.00")  'Optimale Geschwindigkeit in km/h    
+                        Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - dtClimb)).ToString("0.00")  'Optimale Geschwindigkeit in km/h    
                         End If
                     Else
                         ' A leg that was started but not finished is measured up to Ti2. For AAT
@@ -1224,12 +1223,12 @@ Public Class Ausgabe
                             e(3, i) = Math.Round(distl / e(2, i) * 3600, 2)  'Geschwindigkeit in km/h
                             e(4, i) = Tr(i).Fixes(ixe).Ho - Tr(i).WPs(j - 1).Alt
                             If Single.IsNaN(Tr(i).WPs(j).mCR) Then
-                                ixx = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
-                            Else : ixx = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                                dtClimb = (e(4, i)) / (Tr(i).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
+                            Else : dtClimb = (e(4, i)) / (Tr(i).WPs(j).mCR - VwT * e(4, i) / distl / 1000) * (1 - VwT * 3.6 / e(3, i))
                             End If
-                            If Math.Abs(e(2, i) - ixx) < 1 Then
+                            If Math.Abs(e(2, i) - dtClimb) < 1 Then
                                 e(5, i) = 0
-                            Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - ixx)).ToString("0.00") 'Optimale Geschwindigkeit in km/h    
+                            Else : e(5, i) = (e(0, i) * 3600 / (e(2, i) - dtClimb)).ToString("0.00") 'Optimale Geschwindigkeit in km/h    
                             End If
                         Else
                             e(0, i) = 0
@@ -1295,13 +1294,13 @@ Public Class Ausgabe
     ''' needed less time. Tracks that are Nothing keep 0.
     ''' </summary>
     Private Sub CalculateTimeDiff(ByVal ti As Int64, ByVal tb As TextBox)
-        Dim DistRed As Single, dhred As Single, i, iz As Integer, Delta As Single, Wk As Single
+        Dim DistRed As Single, hRed As Single, i, iz As Integer, Delta As Single, Wk As Single
         If Not UTC Then ti += Tr(0).Ti0
         ' After Red's Ti1 there is nothing left to compare, and the parent form is not updated.
         If ti > Tr(0).Ti1 Then Exit Sub 'am Ende des Fluges
         Dim ixf As Int64 = Tr(0).FindeIx(ti)
         DistRed = totDistanz(0, ti, ixf)
-        dhred = Tr(0).HEnergie(ixf)
+        hRed = Tr(0).HEnergie(ixf)
         'Ermittlung des Kurses am ZW momentanen Wegpunkt: (Fixes nicht in WP-Nähe ungenau)
         With Tr(0)
             ' iz is Red's current leg: the first waypoint whose time lies after ti, or the first
@@ -1320,15 +1319,15 @@ Public Class Ausgabe
         ' The wind component along the leg course is +wi when the course equals Wi.dir. This is
         ' the opposite sign to VwT in ComputeLeg.
         Dim Vwi As Single = Track.Wi.wi * Math.Cos((Delta - Track.Wi.dir) * Math.PI / 180)
-        Dim DistRot(2) As Single, TiDiff(2) As Int64
+        Dim hTr(2) As Single, TiDiff(2) As Int64
         TiDiff(0) = ti - Tr(0).Ti0
         For i = 1 To 2
             If Not IsNothing(Tr(i)) Then
-                TiDiff(i) = TbeiS(i, DistRed, DistRot(i)) - Tr(i).Ti0  'Zeitdifferenz nach Vorfahren bis distRed
+                TiDiff(i) = TbeiS(i, DistRed, hTr(i)) - Tr(i).Ti0  'Zeitdifferenz nach Vorfahren bis distRed
                 ' Adds the time the track would need to climb the energy-height gap to Red; the
                 ' gap is positive when the track is lower. Example: 150 m at 1.5 m/s without wind
                 ' adds 100 s.
-                TiDiff(i) += TClimb(i, dhred - DistRot(i), iz, Vwi) 'Zeitdifferenz nach TakeOffCorrection
+                TiDiff(i) += TClimb(i, hRed - hTr(i), iz, Vwi) 'Zeitdifferenz nach TakeOffCorrection
                 ' Example: Red at 3600 s, and the other track reaching the same distance at 3500 s
                 ' plus 60 s of climbing, gives +40 s.
                 TiDiff(i) = TiDiff(0) - TiDiff(i)
@@ -1343,7 +1342,7 @@ Public Class Ausgabe
     ''' the leg's height-loss slope.
     ''' </summary>
     Private Function TClimb(ByVal p As Integer, h As Single, ByVal nr As Integer, w As Single) As Int64
-        Dim d, Vg As Single, dtw As Int64, s, Cr As Single
+        Dim d, Vg As Single, s, Cr As Single
         Dim t As Track = Tr(p)
         d = (t.WPs(nr).e - t.WPs(nr - 1).e) * 1000 'distance in m
         Vg = d / (t.WPs(nr).ti - t.WPs(nr - 1).ti)  'speed in m/s
@@ -1358,8 +1357,7 @@ Public Class Ausgabe
             Cr = Tr(p).mCR
         End If
         t = Nothing
-        dtw = h / (Cr - w * s) * (1 + w / Vg)
-        TClimb = dtw
+        TClimb = h / (Cr - w * s) * (1 + w / Vg)
     End Function
 
     ''' <summary>
@@ -1368,18 +1366,18 @@ Public Class Ausgabe
     ''' </summary>
     Private Function Rho_Rho0(ByVal Ho As Integer) As Single
         'rho(z)/rho0
-        Dim N() As Integer = New Int32() {0, 500, 1000, 1500, 2000, 2500, 3000, 4000, 5000, 8000}
+        Dim z() As Integer = New Int32() {0, 500, 1000, 1500, 2000, 2500, 3000, 4000, 5000, 8000}
         Dim rho() As Single = New Single() {1.225, 1.167, 1.112, 1.056, 1.007, 0.957, 0.909, 0.819, 0.736, 0.525}
         Dim i As Integer, d As Single
         For i = 1 To 9
-            If Ho <= N(i) Then
+            If Ho <= z(i) Then
                 ' Example: Ho = 1250 gives 1.112 + 250/500 · (1.056 - 1.112) = 1.084, and 1.084 /
                 ' 1.225 is about 0.885.
-                d = rho(i - 1) + (Ho - N(i - 1)) / (N(i) - N(i - 1)) * (rho(i) - rho(i - 1))
+                d = rho(i - 1) + (Ho - z(i - 1)) / (z(i) - z(i - 1)) * (rho(i) - rho(i - 1))
                 Return d / rho(0)
             End If
         Next
-        Return (rho(9) + (Ho - N(9)) / (N(9) - N(8)) * (rho(9) - rho(8))) / rho(0)
+        Return (rho(9) + (Ho - z(9)) / (z(9) - z(8)) * (rho(9) - rho(8))) / rho(0)
     End Function
 
 End Class
