@@ -110,7 +110,7 @@ Partial Public Class frmShowIGC
             If z.Length > 0 Then CondorPath = z(0)
             If z.Length > 1 Then TrackPath = z(1)
         End If
-        ' A1: an AutoScore file as argument starts Favorites, which starts the watch.
+        ' An AutoScore file as argument starts Favorites, which starts the watch.
         Dim args() As String = Environment.GetCommandLineArgs()
         If args.Length > 1 Then
             Dim a As New AutoScore(args(1))
