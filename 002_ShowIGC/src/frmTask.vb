@@ -6,15 +6,13 @@ Public Class frmTask
     Public Active As Boolean
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim temp As String
         Dim lngSek As Long
 
         ' Favourites store the race type as "Race" but the current flight stores "Racing".
         ' frmTask_Load checks each against its own spelling.
         If FromFav = True Then
             If optAAT.Checked = True Then
-                temp = txtAATminTime.Text
-                lngSek = HHMMSStoSek(temp)
+                lngSek = HHMMSStoSek(txtAATminTime.Text)
                 ' A time that yields zero seconds clears FavTask and skips the Close in this
                 ' branch.
                 If lngSek = 0 Then
@@ -26,8 +24,7 @@ Public Class frmTask
                     Me.Close()
                 End If
             ElseIf optMAT.Checked = True Then
-                temp = txtMATminTime.Text
-                lngSek = HHMMSStoSek(temp)
+                lngSek = HHMMSStoSek(txtMATminTime.Text)
                 If lngSek = 0 Then
                     FavTask = Nothing
                 Else
