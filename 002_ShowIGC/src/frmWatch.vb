@@ -272,9 +272,8 @@ Public Class frmWatch
     Private Sub GetSettings()
         Dim a As Integer = liSettings.SelectedIndex
         If a < 0 Then Exit Sub
-        Dim h As String = SettingList(a)
 
-        Dim CSVs() As String = h.Split(New Char() {"|"c})
+        Dim CSVs() As String = SettingList(a).Split(New Char() {"|"c})
         ' Only 4, 5, 6, 7 or 9 fields are read. With any other count the entry is ignored and the
         ' fields keep their current values.
         If CSVs.Length <> 4 AndAlso CSVs.Length <> 5 AndAlso CSVs.Length <> 6 AndAlso CSVs.Length <> 7 AndAlso CSVs.Length <> 9 Then Exit Sub
@@ -451,11 +450,9 @@ Public Class frmWatch
         End While
         sr.Close()
         liSettings.Items.Clear()
-        Dim o As String
         For c As Integer = 0 To i
             ' The list shows only the text before the first "|", which is the window name.
-            o = SettingList(c).Substring(0, SettingList(c).IndexOf("|")).Trim
-            liSettings.Items.Add(o)
+            liSettings.Items.Add(SettingList(c).Substring(0, SettingList(c).IndexOf("|")).Trim)
         Next
     End Sub
 
