@@ -220,7 +220,7 @@ Public Class frmWatch
             Exit Sub
         End If
         d = o
-        Dim z As String = o
+        Dim WinName As String = o
         o = lblFolder.Text.Trim
         If o <> "" Then
             d &= "|" & o
@@ -261,7 +261,7 @@ Public Class frmWatch
         ' next.
         ReDim Preserve SettingList(liSettings.Items.Count)
         SettingList(liSettings.Items.Count) = d
-        liSettings.Items.Add(z)
+        liSettings.Items.Add(WinName)
         liSettings.SelectedIndex = liSettings.Items.Count - 1
     End Sub
 
@@ -348,7 +348,7 @@ Public Class frmWatch
             Exit Sub
         End If
         d = o
-        Dim z As String = o
+        Dim WinName As String = o
         o = lblFolder.Text.Trim
         If o <> "" Then
             d &= "|" & o
@@ -384,7 +384,7 @@ Public Class frmWatch
         If chkHTM.Checked Then
             d &= "|HTM|" & txtHTMComment.Text
         End If
-        liSettings.Items(i) = z
+        liSettings.Items(i) = WinName
         SettingList(i) = d
     End Sub
 
