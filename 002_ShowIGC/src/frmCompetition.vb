@@ -273,13 +273,13 @@ Public Class frmCompetition
         Const distFak As Single = 5
         Const sitMin As Single = 250  'Distance up to which point decline is flat
         Const sitMax As Single = 400  '''Distance from which on points are zero
-        Dim tPts, MaxDist, mPts, mAsp, tAspPct, aAspPctExact As Single
+        Dim RefSpeed, MaxDist, mDist, mSpeed, tHours, aAspPctExact As Single
         Dim distBasis, cPtsMax, aAspPct, aPts, cPts, tPtsSum, i, j, k, n As Integer
         Dim rowTask As DataRow
         Dim aPtsSum() As Integer
-        ' 24 marks "no finisher found". When it stays 24, k is 0, and the 400 * AspPct - 200 cap
+        ' 24 marks "no finisher found". When it stays 24, k is 0, and the 400 * MinHours - 200 cap
         ' of 9400 is never lower than the 1000 cap.
-        Dim AspPct As Single = 24
+        Dim MinHours As Single = 24
 
         '''Findet max. Weite und Min. Aspect ration
         For Each rowTask In tb.Rows
@@ -289,9 +289,9 @@ Public Class frmCompetition
                     MaxDist = rowTask.Item(4)
                 End If
                 If rowTask.Item(5) = 100 Then
-                    tAspPct = rowTask.Item(4) / rowTask.Item(6)
-                    If tAspPct < AspPct Then
-                        AspPct = tAspPct
+                    tHours = rowTask.Item(4) / rowTask.Item(6)
+                    If tHours < MinHours Then
+                        MinHours = tHours
                     End If
                 End If
             End If
@@ -299,14 +299,14 @@ Public Class frmCompetition
         ' A task without flights has nothing to score.
         If j = 0 Then Exit Sub
 
-        If AspPct = 24 Then
+        If MinHours = 24 Then
             k = 0
         Else
             '''Find minimum points for Landing:
-            tPts = MaxDist / AspPct
+            RefSpeed = MaxDist / MinHours
             For Each rowTask In tb.Rows
                 If rowTask.Item(1) = Task Then
-                    If rowTask.Item(6) >= tPts * 2 / 3 Then
+                    If rowTask.Item(6) >= RefSpeed * 2 / 3 Then
                         k += 1
                     End If
                 End If
@@ -314,8 +314,8 @@ Public Class frmCompetition
         End If
         '''Calculate max points from distance:
         distBasis = distFak * MaxDist - sitMin
-        If sitMax * AspPct - 200 < distBasis Then
-            distBasis = sitMax * AspPct - 200
+        If sitMax * MinHours - 200 < distBasis Then
+            distBasis = sitMax * MinHours - 200
         End If
         If distBasis > 1000 Then
             distBasis = 1000
@@ -341,18 +341,18 @@ Public Class frmCompetition
         For Each rowTask In tb.Rows
             If rowTask.Item(1) = Task Then
 
-                mPts = rowTask.Item(4)
-                mAsp = rowTask.Item(6)
+                mDist = rowTask.Item(4)
+                mSpeed = rowTask.Item(6)
 
                 ' Speed points grow linearly from 0 at two thirds of the reference speed to the
                 ' full aAspPct at the reference speed. Example: aAspPct 300, reference 80 km/h,
                 ' flown 70 km/h gives 300 * 3 * (0.875 - 0.667) = 188.
-                If mAsp / tPts > 2 / 3 Then
-                    aPts = aAspPct * 3 * (mAsp / tPts - 2 / 3)
+                If mSpeed / RefSpeed > 2 / 3 Then
+                    aPts = aAspPct * 3 * (mSpeed / RefSpeed - 2 / 3)
                 Else
                     aPts = 0
                 End If
-                cPts = cPtsMax * mPts / MaxDist
+                cPts = cPtsMax * mDist / MaxDist
                 rowTask.BeginEdit()
                 rowTask.Item(7) = cPts
                 rowTask.Item(8) = aPts
