@@ -537,7 +537,6 @@ Public Class frmCompetition
 
     Private Sub chkTPts_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkTPts.CheckedChanged
         Dim task As String
-        Dim check As Boolean
         Dim i As Integer
 
 
@@ -553,8 +552,7 @@ Public Class frmCompetition
             For i = 0 To coTasks.Items.Count - 1
                 ' Task names are taken to be Task1 to TaskN, matching the number of entries in
                 ' coTasks.
-                check = CheckMultipleOK("Task" & i + 1)
-                If check = False Then
+                If CheckMultipleOK("Task" & i + 1) = False Then
                     MessageBox.Show("Pilot and plane more than one times in Task" & i + 1 & "!")
                     ' Unchecking raises this handler again, which restores the per-task view.
                     chkTPts.Checked = False
