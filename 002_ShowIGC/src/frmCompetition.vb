@@ -144,7 +144,7 @@ Public Class frmCompetition
         Catch ex As Exception
             ' A row that breaks a table constraint is dropped without a message. Any other error
             ' is shown, and that flight is skipped.
-            If ex.GetType.ToString <> "System.Data.ConstraintException" Then MessageBox.Show(ex.Message.ToString)
+            If ex.GetType.ToString <> "System.Data.ConstraintException" Then MessageBox.Show(ex.Message)
         End Try
     End Sub
 
