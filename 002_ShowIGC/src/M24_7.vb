@@ -149,9 +149,9 @@ Public Class M24_7
             MessageBox.Show(Folder & " doesn't exist!")
             Exit Sub
         End If
-        Dim igcs() As String = Directory.GetFiles(Folder, "*.csv")
+        Dim csvFiles() As String = Directory.GetFiles(Folder, "*.csv")
         Dim CrDat As Date
-        If igcs.Length = 0 Then Exit Sub
+        If csvFiles.Length = 0 Then Exit Sub
         Dim line As String
         Dim zeile() As String
         Dim entry As TBest
@@ -162,8 +162,8 @@ Public Class M24_7
         Dim sw As StreamWriter
         Dim fi As FileInfo
 
-        For mal = 0 To igcs.Length - 1
-            Datei = igcs(mal)
+        For mal = 0 To csvFiles.Length - 1
+            Datei = csvFiles(mal)
             ' The ranking file itself is no report.
             If Datei.Substring(Datei.Length - BestDat.Length) = BestDat Then Continue For
 
@@ -276,10 +276,10 @@ Public Class M24_7
                 End If
             Loop
             sr.Close()
-            fi = New FileInfo(igcs(mal))
+            fi = New FileInfo(csvFiles(mal))
             ' Processed reports go to Done so the next run does not count them again. The stored
             ' ranking carries their results forward.
-            File.Move(igcs(mal), Folder & "\Done\" & fi.Name)
+            File.Move(csvFiles(mal), Folder & "\Done\" & fi.Name)
         Next
         sw = New StreamWriter(Folder & "\" & BestDat)
         sw.WriteLine("Rank,Status,Pilot,CN,RN,Plane,Dist,TimePenalty,Time, Speed, Try,DateTime")
@@ -347,9 +347,9 @@ Public Class M24_7
         End If
 
         Dim sr As StreamReader
-        Dim igcs() As String = Directory.GetFiles(Folder, "*.csv")
+        Dim csvFiles() As String = Directory.GetFiles(Folder, "*.csv")
         Dim CrDat As Date
-        If igcs.Length = 0 Then Exit Sub
+        If csvFiles.Length = 0 Then Exit Sub
         Dim line As String
         Dim zeile() As String
         Dim entry As TBest
@@ -359,9 +359,9 @@ Public Class M24_7
         Dim d, w, maxPts As Double
         Dim fi As FileInfo
 
-        For mal = 0 To igcs.Length - 1
+        For mal = 0 To csvFiles.Length - 1
             ar = New ArrayList()
-            Datei = igcs(mal)
+            Datei = csvFiles(mal)
 
             ' The ranking file can sit in the same folder as a .csv file and must not be read as a
             ' report.
@@ -535,8 +535,8 @@ Public Class M24_7
                 End If
             Next
 
-            fi = New FileInfo(igcs(mal))
-            File.Move(igcs(mal), Folder & "\Done\" & fi.Name)
+            fi = New FileInfo(csvFiles(mal))
+            File.Move(csvFiles(mal), Folder & "\Done\" & fi.Name)
         Next
         ' order and write bestdat
         For i As Integer = 0 To B.Count - 2
