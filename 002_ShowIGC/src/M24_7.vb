@@ -157,7 +157,7 @@ Public Class M24_7
         Dim entry As TBest
         Dim index, m, mal As Integer
         Dim tn As Date
-        Dim ln As Double
+        Dim Handikap As Double
         Dim st As String
         Dim sw As StreamWriter
         Dim fi As FileInfo
@@ -192,12 +192,12 @@ Public Class M24_7
                 End If
                 entry.RN = zeile(4)
                 entry.Plane = zeile(5)
-                ' ln turns the plane index into a factor; an index of 110 gives 100/110, about
+                ' Handikap turns the plane index into a factor; an index of 110 gives 100/110, about
                 ' 0.909. It scales distance for non-finishers and speed for finishers.
-                If Watch.Index Then ln = 100 / PlaneIndex(entry.Plane) Else ln = 1
+                If Watch.Index Then Handikap = 100 / PlaneIndex(entry.Plane) Else Handikap = 1
 
                 entry.Dist = Val(ToNumber(zeile(6)))
-                If entry.Status <> "Finished" Then entry.Dist *= ln
+                If entry.Status <> "Finished" Then entry.Dist *= Handikap
                 ' Rounds half up to one decimal: 123.46 becomes Fix(1234.6 + 0.5)/10 = 123.5.
                 entry.Dist = Fix(entry.Dist * 10 + 0.5) / 10
                 ' The report penalty is multiplied by PenFaktor and added to the flight time as
@@ -209,7 +209,7 @@ Public Class M24_7
                     ' Speed in km/h from the time-of-day parts: 150 km in 1:30:00 gives 150/1.5 =
                     ' 100. CInt(x*100)/100 keeps two decimals.
                     entry.Speed = CInt(entry.Dist / (entry.Zeit.Hour + entry.Zeit.Minute / 60 + entry.Zeit.Second / 3600) * 100) / 100
-                    entry.Speed *= ln
+                    entry.Speed *= Handikap
                     entry.Speed = Fix(entry.Speed * 100 + 0.5) / 100
                 End If
                 entry.Datum = CrDat
