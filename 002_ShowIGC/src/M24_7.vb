@@ -353,7 +353,7 @@ Public Class M24_7
         Dim line As String
         Dim zeile() As String
         Dim entry As TBest
-        Dim entry1 As TBest
+        Dim best As TBest
         Dim ar As ArrayList
         Dim index, mal As Integer
         Dim d, w, maxPts As Double
@@ -440,8 +440,8 @@ Public Class M24_7
             n2 = 0 ' nach der Definition der normal finishers müssen alle die bei 20.4.2016 in der Bestenliste drin sind dazugerechnet werden.
             ' da aber bei Reload auch Dnf jetzt als Finishers sein können, weil die gerade was neues sind, werden alle finishers IN dem bechnung aufgenommen!
             For i As Integer = 0 To B.Count - 1
-                entry1 = B(i)
-                If entry1.Status = "Finished" AndAlso entry1.Speed * entry1.Handikap > 2 / 3 * Vmax Then n2 += 1
+                best = B(i)
+                If best.Status = "Finished" AndAlso best.Speed * best.Handikap > 2 / 3 * Vmax Then n2 += 1
             Next
 
             For ii As Integer = 0 To arLink.Length - 1
@@ -451,11 +451,11 @@ Public Class M24_7
                     If entry.Status = "Finished" AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
                 Else
                     If arLink(ii) <> -2 Then
-                        entry1 = B(arLink(ii))
-                        If entry.Status = "Finished" AndAlso entry1.Status <> "Finished" Then
+                        best = B(arLink(ii))
+                        If entry.Status = "Finished" AndAlso best.Status <> "Finished" Then
                             If entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
-                        ElseIf entry.Status = "Finished" AndAlso entry1.Status = "Finished" Then
-                            If entry1.Speed * entry1.Handikap <= 2 / 3 * Vmax AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
+                        ElseIf entry.Status = "Finished" AndAlso best.Status = "Finished" Then
+                            If best.Speed * best.Handikap <= 2 / 3 * Vmax AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
                         End If
                     End If
                 End If
@@ -519,15 +519,15 @@ Public Class M24_7
                         entry.TTry = 1
                         B.Add(entry)
                     Else 'update
-                        entry1 = B(arLink(ii))
+                        best = B(arLink(ii))
                         ' On equal points the new flight replaces the stored one. Either way the
                         ' try count grows by one, and a replacing flight records that count as the
                         ' try it was achieved on.
-                        If entry1.Points > entry.Points Then
-                            entry1.TTry += 1
-                            B(arLink(ii)) = entry1
+                        If best.Points > entry.Points Then
+                            best.TTry += 1
+                            B(arLink(ii)) = best
                         Else
-                            entry.TTry = entry1.TTry + 1
+                            entry.TTry = best.TTry + 1
                             entry.Tr = entry.TTry
                             B(arLink(ii)) = entry
                         End If
