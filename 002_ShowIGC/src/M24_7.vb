@@ -719,11 +719,9 @@ Public Class M24_7
             If x = -1 Then x = BestDat.Length
             Dim HTMdat As String = BestDat.Substring(0, x) & ".htm"
             Dim swHTM As New StreamWriter(Folder & "\" & HTMdat)
-            Dim hStr As String
             ' The title and heading are written only when a comment is set.
             If HTMComment <> "" Then
-                hStr = "<html><head><title>" & HTMComment & "</title></head><body>"
-                swHTM.WriteLine(hStr)
+                swHTM.WriteLine("<html><head><title>" & HTMComment & "</title></head><body>")
                 swHTM.WriteLine("<h2 align=""center"">" & HTMComment & "</h2>")
             End If
             swHTM.WriteLine("<table border=""1"" align=""center"">")
@@ -755,8 +753,7 @@ Public Class M24_7
     ''' column.
     ''' </summary>
     Private Sub TabZeile(Lines() As String, ByVal sw As StreamWriter, ByVal z As Integer)
-        Dim st As String = Lines(z)
-        Dim line() As String = st.Split(",")
+        Dim line() As String = Lines(z).Split(",")
         ' z is zero-based, so rank 1 and every second row after it are shaded.
         If z Mod 2 = 0 Then
             sw.WriteLine("<tr bgcolor=""#F0EBD7"">")
