@@ -157,10 +157,10 @@ Partial Public Class frmShowIGC
 
     Private Sub picMap_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picMap.Paint
         If IsNothing(aktKarte) Then Exit Sub
-        Dim Kurs As Boolean
+        Dim KursDrawn As Boolean
         For i As Integer = 0 To 2
             If Not IsNothing(Tr(i)) AndAlso VisibleRedBlueGreen(i) Then
-                If Not Kurs Then Tr(i).DrawKurs(aktKarte, e.Graphics) : Kurs = True
+                If Not KursDrawn Then Tr(i).DrawKurs(aktKarte, e.Graphics) : KursDrawn = True
                 If Tr(i).AATask Then Tr(i).DrawSAAKurs(aktKarte, e.Graphics, i + 1)
                 Tr(i).DrawTrack(aktKarte, e.Graphics, i + 1)
             End If
