@@ -395,9 +395,7 @@ Public Class frmWatch
     Private Sub RemoveSettings()
         Dim i As Integer = liSettings.SelectedIndex
         If i < 0 Then Exit Sub
-        Dim s As String
-        s = "Do you want to remove the selected item?"
-        If MessageBox.Show(s, "", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+        If MessageBox.Show("Do you want to remove the selected item?", "", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
         ' CopyList has one slot fewer; e.g. removing index 1 of 3 keeps entries 0 and 2. Removing
         ' the only entry leaves an empty array, which saves as an empty file.
         ReDim CopyList(SettingList.Length - 2)
