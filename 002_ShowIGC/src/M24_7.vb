@@ -149,21 +149,21 @@ Public Class M24_7
             MessageBox.Show(Folder & " doesn't exist!")
             Exit Sub
         End If
-        Dim igcs() As String = Directory.GetFiles(Folder, "*.csv")
+        Dim csvFiles() As String = Directory.GetFiles(Folder, "*.csv")
         Dim CrDat As Date
-        If igcs.Length = 0 Then Exit Sub
+        If csvFiles.Length = 0 Then Exit Sub
         Dim line As String
         Dim zeile() As String
         Dim entry As TBest
         Dim index, m, mal As Integer
         Dim tn As Date
-        Dim ln As Double
+        Dim Handikap As Double
         Dim st As String
         Dim sw As StreamWriter
         Dim fi As FileInfo
 
-        For mal = 0 To igcs.Length - 1
-            Datei = igcs(mal)
+        For mal = 0 To csvFiles.Length - 1
+            Datei = csvFiles(mal)
             ' The ranking file itself is no report.
             If Datei.Substring(Datei.Length - BestDat.Length) = BestDat Then Continue For
 
@@ -192,12 +192,12 @@ Public Class M24_7
                 End If
                 entry.RN = zeile(4)
                 entry.Plane = zeile(5)
-                ' ln turns the plane index into a factor; an index of 110 gives 100/110, about
+                ' Handikap turns the plane index into a factor; an index of 110 gives 100/110, about
                 ' 0.909. It scales distance for non-finishers and speed for finishers.
-                If Watch.Index Then ln = 100 / PlaneIndex(entry.Plane) Else ln = 1
+                If Watch.Index Then Handikap = 100 / PlaneIndex(entry.Plane) Else Handikap = 1
 
                 entry.Dist = Val(ToNumber(zeile(6)))
-                If entry.Status <> "Finished" Then entry.Dist *= ln
+                If entry.Status <> "Finished" Then entry.Dist *= Handikap
                 ' Rounds half up to one decimal: 123.46 becomes Fix(1234.6 + 0.5)/10 = 123.5.
                 entry.Dist = Fix(entry.Dist * 10 + 0.5) / 10
                 ' The report penalty is multiplied by PenFaktor and added to the flight time as
@@ -209,7 +209,7 @@ Public Class M24_7
                     ' Speed in km/h from the time-of-day parts: 150 km in 1:30:00 gives 150/1.5 =
                     ' 100. CInt(x*100)/100 keeps two decimals.
                     entry.Speed = CInt(entry.Dist / (entry.Zeit.Hour + entry.Zeit.Minute / 60 + entry.Zeit.Second / 3600) * 100) / 100
-                    entry.Speed *= ln
+                    entry.Speed *= Handikap
                     entry.Speed = Fix(entry.Speed * 100 + 0.5) / 100
                 End If
                 entry.Datum = CrDat
@@ -276,10 +276,10 @@ Public Class M24_7
                 End If
             Loop
             sr.Close()
-            fi = New FileInfo(igcs(mal))
+            fi = New FileInfo(csvFiles(mal))
             ' Processed reports go to Done so the next run does not count them again. The stored
             ' ranking carries their results forward.
-            File.Move(igcs(mal), Folder & "\Done\" & fi.Name)
+            File.Move(csvFiles(mal), Folder & "\Done\" & fi.Name)
         Next
         sw = New StreamWriter(Folder & "\" & BestDat)
         sw.WriteLine("Rank,Status,Pilot,CN,RN,Plane,Dist,TimePenalty,Time, Speed, Try,DateTime")
@@ -347,21 +347,21 @@ Public Class M24_7
         End If
 
         Dim sr As StreamReader
-        Dim igcs() As String = Directory.GetFiles(Folder, "*.csv")
+        Dim csvFiles() As String = Directory.GetFiles(Folder, "*.csv")
         Dim CrDat As Date
-        If igcs.Length = 0 Then Exit Sub
+        If csvFiles.Length = 0 Then Exit Sub
         Dim line As String
         Dim zeile() As String
         Dim entry As TBest
-        Dim entry1 As TBest
+        Dim best As TBest
         Dim ar As ArrayList
         Dim index, mal As Integer
         Dim d, w, maxPts As Double
         Dim fi As FileInfo
 
-        For mal = 0 To igcs.Length - 1
+        For mal = 0 To csvFiles.Length - 1
             ar = New ArrayList()
-            Datei = igcs(mal)
+            Datei = csvFiles(mal)
 
             ' The ranking file can sit in the same folder as a .csv file and must not be read as a
             ' report.
@@ -440,8 +440,8 @@ Public Class M24_7
             n2 = 0 ' nach der Definition der normal finishers müssen alle die bei 20.4.2016 in der Bestenliste drin sind dazugerechnet werden.
             ' da aber bei Reload auch Dnf jetzt als Finishers sein können, weil die gerade was neues sind, werden alle finishers IN dem bechnung aufgenommen!
             For i As Integer = 0 To B.Count - 1
-                entry1 = B(i)
-                If entry1.Status = "Finished" AndAlso entry1.Speed * entry1.Handikap > 2 / 3 * Vmax Then n2 += 1
+                best = B(i)
+                If best.Status = "Finished" AndAlso best.Speed * best.Handikap > 2 / 3 * Vmax Then n2 += 1
             Next
 
             For ii As Integer = 0 To arLink.Length - 1
@@ -451,11 +451,11 @@ Public Class M24_7
                     If entry.Status = "Finished" AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
                 Else
                     If arLink(ii) <> -2 Then
-                        entry1 = B(arLink(ii))
-                        If entry.Status = "Finished" AndAlso entry1.Status <> "Finished" Then
+                        best = B(arLink(ii))
+                        If entry.Status = "Finished" AndAlso best.Status <> "Finished" Then
                             If entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
-                        ElseIf entry.Status = "Finished" AndAlso entry1.Status = "Finished" Then
-                            If entry1.Speed * entry1.Handikap <= 2 / 3 * Vmax AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
+                        ElseIf entry.Status = "Finished" AndAlso best.Status = "Finished" Then
+                            If best.Speed * best.Handikap <= 2 / 3 * Vmax AndAlso entry.Speed * entry.Handikap > 2 / 3 * Vmax Then n2 += 1
                         End If
                     End If
                 End If
@@ -519,15 +519,15 @@ Public Class M24_7
                         entry.TTry = 1
                         B.Add(entry)
                     Else 'update
-                        entry1 = B(arLink(ii))
+                        best = B(arLink(ii))
                         ' On equal points the new flight replaces the stored one. Either way the
                         ' try count grows by one, and a replacing flight records that count as the
                         ' try it was achieved on.
-                        If entry1.Points > entry.Points Then
-                            entry1.TTry += 1
-                            B(arLink(ii)) = entry1
+                        If best.Points > entry.Points Then
+                            best.TTry += 1
+                            B(arLink(ii)) = best
                         Else
-                            entry.TTry = entry1.TTry + 1
+                            entry.TTry = best.TTry + 1
                             entry.Tr = entry.TTry
                             B(arLink(ii)) = entry
                         End If
@@ -535,8 +535,8 @@ Public Class M24_7
                 End If
             Next
 
-            fi = New FileInfo(igcs(mal))
-            File.Move(igcs(mal), Folder & "\Done\" & fi.Name)
+            fi = New FileInfo(csvFiles(mal))
+            File.Move(csvFiles(mal), Folder & "\Done\" & fi.Name)
         Next
         ' order and write bestdat
         For i As Integer = 0 To B.Count - 2
@@ -719,11 +719,9 @@ Public Class M24_7
             If x = -1 Then x = BestDat.Length
             Dim HTMdat As String = BestDat.Substring(0, x) & ".htm"
             Dim swHTM As New StreamWriter(Folder & "\" & HTMdat)
-            Dim hStr As String
             ' The title and heading are written only when a comment is set.
             If HTMComment <> "" Then
-                hStr = "<html><head><title>" & HTMComment & "</title></head><body>"
-                swHTM.WriteLine(hStr)
+                swHTM.WriteLine("<html><head><title>" & HTMComment & "</title></head><body>")
                 swHTM.WriteLine("<h2 align=""center"">" & HTMComment & "</h2>")
             End If
             swHTM.WriteLine("<table border=""1"" align=""center"">")
@@ -755,8 +753,7 @@ Public Class M24_7
     ''' column.
     ''' </summary>
     Private Sub TabZeile(Lines() As String, ByVal sw As StreamWriter, ByVal z As Integer)
-        Dim st As String = Lines(z)
-        Dim line() As String = st.Split(",")
+        Dim line() As String = Lines(z).Split(",")
         ' z is zero-based, so rank 1 and every second row after it are shaded.
         If z Mod 2 = 0 Then
             sw.WriteLine("<tr bgcolor=""#F0EBD7"">")

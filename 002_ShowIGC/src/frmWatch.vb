@@ -220,7 +220,7 @@ Public Class frmWatch
             Exit Sub
         End If
         d = o
-        Dim z As String = o
+        Dim WinName As String = o
         o = lblFolder.Text.Trim
         If o <> "" Then
             d &= "|" & o
@@ -261,7 +261,7 @@ Public Class frmWatch
         ' next.
         ReDim Preserve SettingList(liSettings.Items.Count)
         SettingList(liSettings.Items.Count) = d
-        liSettings.Items.Add(z)
+        liSettings.Items.Add(WinName)
         liSettings.SelectedIndex = liSettings.Items.Count - 1
     End Sub
 
@@ -272,9 +272,8 @@ Public Class frmWatch
     Private Sub GetSettings()
         Dim a As Integer = liSettings.SelectedIndex
         If a < 0 Then Exit Sub
-        Dim h As String = SettingList(a)
 
-        Dim CSVs() As String = h.Split(New Char() {"|"c})
+        Dim CSVs() As String = SettingList(a).Split(New Char() {"|"c})
         ' Only 4, 5, 6, 7 or 9 fields are read. With any other count the entry is ignored and the
         ' fields keep their current values.
         If CSVs.Length <> 4 AndAlso CSVs.Length <> 5 AndAlso CSVs.Length <> 6 AndAlso CSVs.Length <> 7 AndAlso CSVs.Length <> 9 Then Exit Sub
@@ -349,7 +348,7 @@ Public Class frmWatch
             Exit Sub
         End If
         d = o
-        Dim z As String = o
+        Dim WinName As String = o
         o = lblFolder.Text.Trim
         If o <> "" Then
             d &= "|" & o
@@ -385,7 +384,7 @@ Public Class frmWatch
         If chkHTM.Checked Then
             d &= "|HTM|" & txtHTMComment.Text
         End If
-        liSettings.Items(i) = z
+        liSettings.Items(i) = WinName
         SettingList(i) = d
     End Sub
 
@@ -396,9 +395,7 @@ Public Class frmWatch
     Private Sub RemoveSettings()
         Dim i As Integer = liSettings.SelectedIndex
         If i < 0 Then Exit Sub
-        Dim s As String
-        s = "Do you want to remove the selected item?"
-        If MessageBox.Show(s, "", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+        If MessageBox.Show("Do you want to remove the selected item?", "", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
         ' CopyList has one slot fewer; e.g. removing index 1 of 3 keeps entries 0 and 2. Removing
         ' the only entry leaves an empty array, which saves as an empty file.
         ReDim CopyList(SettingList.Length - 2)
@@ -451,11 +448,9 @@ Public Class frmWatch
         End While
         sr.Close()
         liSettings.Items.Clear()
-        Dim o As String
         For c As Integer = 0 To i
             ' The list shows only the text before the first "|", which is the window name.
-            o = SettingList(c).Substring(0, SettingList(c).IndexOf("|")).Trim
-            liSettings.Items.Add(o)
+            liSettings.Items.Add(SettingList(c).Substring(0, SettingList(c).IndexOf("|")).Trim)
         Next
     End Sub
 
