@@ -1336,9 +1336,9 @@ Public Class Track
                     ' starts; a NaN or 0 climb gives 0.
                     For iii As Integer = iStart To iFinish
                         If zNA < WPs(iii).ti Then
-                            Dim qwe As Boolean = False
-                            If System.Single.IsNaN(WPs(iii).mCR) Then qwe = True
-                            If WPs(iii).mCR <> 0 And qwe = False Then
+                            Dim mCRNaN As Boolean = False
+                            If System.Single.IsNaN(WPs(iii).mCR) Then mCRNaN = True
+                            If WPs(iii).mCR <> 0 And mCRNaN = False Then
                                 .TiLeg = CInt((.dAlt / WPs(iii).mCR) - .dTime)
                             Else
                                 .TiLeg = 0
