@@ -1608,19 +1608,19 @@ Public Class Track
             ' Selection sort by climb rate, strongest first. TRel and CRNr are swapped along with
             ' CR, so the three arrays stay aligned.
             For i = 0 To nn - 1
-                Dim minPos As Integer = i
+                Dim maxPos As Integer = i
                 For j = i + 1 To nn
-                    If CR(j) > CR(minPos) Then minPos = j
+                    If CR(j) > CR(maxPos) Then maxPos = j
                 Next
                 t2 = CR(i)
-                CR(i) = CR(minPos)
-                CR(minPos) = t2
+                CR(i) = CR(maxPos)
+                CR(maxPos) = t2
                 t2 = TRel(i)
-                TRel(i) = TRel(minPos)
-                TRel(minPos) = t2
+                TRel(i) = TRel(maxPos)
+                TRel(maxPos) = t2
                 t2 = CRNr(i)
-                CRNr(i) = CRNr(minPos)
-                CRNr(minPos) = t2
+                CRNr(i) = CRNr(maxPos)
+                CRNr(maxPos) = t2
             Next
             ' TRel is made cumulative and then normalised: TRel(i) is the share of circling time
             ' spent in climbs at least as strong as CR(i), and the last entry is 1.
