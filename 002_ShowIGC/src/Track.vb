@@ -1858,13 +1858,13 @@ Public Class Track
         'Sucht im Sektor des Wegpunkts den Punkt, der die Strecke Br1/La1 -> Punkt -> Br2/La2 minimiert:
         'zuerst grob in 45°-Schritten, dann mit dem Newton-Verfahren verfeinert,
         'anschließend werden die Sektorgrenzen W1 und W2 untersucht.
-        Dim krmini As Single
+        Dim BrMin As Single
         Dim beta As Single = 0.5 'Suchbereich: krmin-beta bis krmin+beta
         Dim krmin As Single
-        Dim multPA1 As Single
-        Dim krmini2 As Single
+        Dim distKri As Single
+        Dim LaMin As Single
         Dim s As Single
-        Dim bi, mi As Single
+        Dim BrKreis, LaKreis As Single
         Dim dist As Single = 40000
         Dim distp, distm, dif, dd, dist2, ds As Single
         If Nr <> iStart And Nr <> iFinish Then
@@ -1872,9 +1872,9 @@ Public Class Track
             Dim kri As Single = 0
             ' Coarse pass: nine samples 45° apart around the circle, where 0 and 360 coincide.
             While kri <= 360
-                multPA1 = eAA(Br1, La1, Br2, La2, Nr, kri, AAWPs(Nr).Radius)
-                If multPA1 < dist Then
-                    dist = multPA1
+                distKri = eAA(Br1, La1, Br2, La2, Nr, kri, AAWPs(Nr).Radius)
+                If distKri < dist Then
+                    dist = distKri
                     krmin = kri
                 End If
                 kri += 45
@@ -1891,18 +1891,18 @@ Public Class Track
             End While
             dist2 = 40000
             With AAWPs(Nr)
-                PosBrLa(.Br, .La, .Radius / 1000, krmin, bi, mi)
+                PosBrLa(.Br, .La, .Radius / 1000, krmin, BrKreis, LaKreis)
                 If .W1 = .W2 Then 'der Sektor ist ein Vollkreis
-                    AAWPs(Nr).minBr = bi
-                    AAWPs(Nr).minLa = mi
+                    AAWPs(Nr).minBr = BrKreis
+                    AAWPs(Nr).minLa = LaKreis
                     Exit Sub
                 ElseIf .W1 < .W2 And (krmin >= .W1 And krmin <= .W2) Then
-                    krmini = bi
-                    krmini2 = mi
+                    BrMin = BrKreis
+                    LaMin = LaKreis
                     dist2 = dist
                 ElseIf .W2 < .W1 And (krmin >= .W1 Or krmin <= .W2) Then
-                    krmini = bi
-                    krmini2 = mi
+                    BrMin = BrKreis
+                    LaMin = LaKreis
                     dist2 = dist
                 End If
             End With
@@ -1929,15 +1929,15 @@ Public Class Track
             distm = eAA(Br1, La1, Br2, La2, Nr, krmin, AAWPs(Nr).Radius / 1000)
             If distp < distm And distp < dist2 Then
                 dist2 = distp
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, BrMin, LaMin)
             ElseIf distm <= distp And distm < dist2 Then
                 dist2 = distm
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         Else
             If dist < dist2 Then
                 dist2 = dist
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         End If
         'und die Sektorgrenze W2:
@@ -1957,19 +1957,19 @@ Public Class Track
             distm = eAA(Br1, La1, Br2, La2, Nr, krmin, AAWPs(Nr).Radius / 1000)
             If distp < distm And distp < dist2 Then
                 dist2 = distp
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, BrMin, LaMin)
             ElseIf distm <= distp And distm < dist2 Then
                 dist2 = distm
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         Else
             If dist < dist2 Then
                 dist2 = dist
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         End If
-        AAWPs(Nr).minBr = krmini
-        AAWPs(Nr).minLa = krmini2
+        AAWPs(Nr).minBr = BrMin
+        AAWPs(Nr).minLa = LaMin
     End Sub
     ''' <summary>
     ''' Path length from Br1/La1 to the point at course k and r / 1000 km from area Nr's centre,
