@@ -1698,7 +1698,7 @@ Public Class Track
         Return HEnergie(Nr)
     End Function
     Private Sub InitAAWPs()
-        Dim iHk1, iHk2, iKudek, jj As Single
+        Dim iHk1, iHk2, iKudek, Dist As Single
         ' This array has one entry more than WPs and is indexed like WPs.
         ReDim AAWPs(WPs.GetLength(0))
         AATask = False
@@ -1723,8 +1723,8 @@ Public Class Track
         For i As Integer = iStart + 1 To iFinish - 1
             ' Both courses point into point i. Their mean is the sector axis, flipped by 180 when
             ' the two lie more than 180° apart.
-            iHk1 = Kurs(AAWPs(i - 1).Br, AAWPs(i - 1).La, AAWPs(i).Br, AAWPs(i).La, jj)
-            iHk2 = Kurs(AAWPs(i + 1).Br, AAWPs(i + 1).La, AAWPs(i).Br, AAWPs(i).La, jj)
+            iHk1 = Kurs(AAWPs(i - 1).Br, AAWPs(i - 1).La, AAWPs(i).Br, AAWPs(i).La, Dist)
+            iHk2 = Kurs(AAWPs(i + 1).Br, AAWPs(i + 1).La, AAWPs(i).Br, AAWPs(i).La, Dist)
             iKudek = (iHk1 + iHk2) / 2
             If Math.Abs(iHk2 - iHk1) > 180 Then
                 iKudek = iKudek - 180
@@ -1747,7 +1747,7 @@ Public Class Track
             End If
             AAWPs(i).Angle = WPs(i).Angle
         Next
-        iKudek = Kurs(AAWPs(iFinish - 1).Br, AAWPs(iFinish - 1).La, AAWPs(iFinish).Br, AAWPs(iFinish).La, jj)
+        iKudek = Kurs(AAWPs(iFinish - 1).Br, AAWPs(iFinish - 1).La, AAWPs(iFinish).Br, AAWPs(iFinish).La, Dist)
         ' The finish gets a line across the inbound course, with W1 and W2 lying 90° either side
         ' of it.
         If iKudek > 90 Then AAWPs(iFinish).W2 = iKudek - 90 Else AAWPs(iFinish).W2 = 360 + iKudek - 90
@@ -1811,7 +1811,7 @@ Public Class Track
     ''' minBr/minLa.
     ''' </summary>
     Public Sub FindWp(ByVal nr As Integer)
-        Dim BrK, L_K, Br_, L_, k1, k2, Dist, Dgess, LKmax As Single
+        Dim BrK, L_K, Br_, L_, Dist1, Dist2, Dist, Dgess, LKmax As Single
         Dim ii As Long
         Dim iFixa, iFixb As Long
         If AAWPs(nr).OK Then
@@ -1836,11 +1836,11 @@ Public Class Track
             End If
             For ii = WPs(nr - 1).FixNr To iFixMax
                 If InAA(ii, nr) Then 'der Fix liegt im Sektor des Wegpunkts
-                    LKmax = Kurs(BrK, L_K, Fixes(ii).Br, Fixes(ii).La, k1)
-                    LKmax = Kurs(Br_, L_, Fixes(ii).Br, Fixes(ii).La, k2)
-                    If k1 + k2 > Dgess Then
+                    LKmax = Kurs(BrK, L_K, Fixes(ii).Br, Fixes(ii).La, Dist1)
+                    LKmax = Kurs(Br_, L_, Fixes(ii).Br, Fixes(ii).La, Dist2)
+                    If Dist1 + Dist2 > Dgess Then
                         WPs(nr).FixNr = ii
-                        Dgess = k1 + k2
+                        Dgess = Dist1 + Dist2
                     End If
                 End If
             Next
