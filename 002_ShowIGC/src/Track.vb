@@ -125,7 +125,7 @@ Public Class Track
     ''' × 100 + 4) × 2 = 444.
     ''' </summary>
     Private Sub ReadHoGroundlevel(ByVal fiTRN As String)
-        Dim dt As Integer = 10000
+        Dim minHGL As Integer = 10000
         Using iStream As New System.IO.FileStream(fiTRN, IO.FileMode.Open, IO.FileAccess.Read)
             Dim Pos As Long
             Dim lsb, msb As Byte
@@ -141,9 +141,9 @@ Public Class Track
                     Fixes(i).HoGL = lsb + msb * 256
                 End If
                 ' minHGL is the lowest ground height, starting from 10000.
-                If Fixes(i).HoGL < dt Then dt = CInt(Fixes(i).HoGL)
+                If Fixes(i).HoGL < minHGL Then minHGL = CInt(Fixes(i).HoGL)
             Next
-            MinMax.minHGL = dt
+            MinMax.minHGL = minHGL
         End Using
     End Sub
     Public Structure MiMa
