@@ -1678,7 +1678,7 @@ Public Class Track
     ''' vabs; 30 m/s adds about 45.9 m.
     ''' </summary>
     Public Function HEnergie(ByVal Nr As Long) As Single
-        Dim HE, VspEzi, Winkel, Wa, WS, [AS], dw, dAS, WK, LK, KW As Single
+        Dim HE, vabs, Winkel, Wa, WS, [AS], dw, dAS, WK, LK, KW As Single
         Dim k As Integer
         Wa = Wi.wi
         LK = Wi.dir + 180
@@ -1686,8 +1686,8 @@ Public Class Track
             LK = LK - 360
         End If
         Winkel = Fixes(Nr).Kurs - LK
-        VspEzi = Fixes(Nr).vabs
-        WS = CSng(Math.Sqrt(Wa ^ 2 + VspEzi ^ 2 - (2 * VspEzi * Wa * Math.Cos(Winkel * pi / 180))))
+        vabs = Fixes(Nr).vabs
+        WS = CSng(Math.Sqrt(Wa ^ 2 + vabs ^ 2 - (2 * vabs * Wa * Math.Cos(Winkel * pi / 180))))
         Return CSng(Fixes(Nr).Ho + (WS ^ 2 / 2 / 9.81))
     End Function
     ''' <summary>
