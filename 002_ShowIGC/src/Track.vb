@@ -1580,13 +1580,13 @@ Public Class Track
                 ReDim Preserve CR(j)
                 ReDim Preserve TRel(j)
                 ReDim Preserve CRNr(j)
-                Dim x1A As Long
+                Dim iEnd As Long
                 ' A circling section that is the last column ends at the log's last fix.
                 If i < x Then
-                    x1A = a(0, i + 1)
-                Else : x1A = NFix - 1
+                    iEnd = a(0, i + 1)
+                Else : iEnd = NFix - 1
                 End If
-                TRel(j) = Fixes(x1A).Ti - Fixes(a(0, i)).Ti  'Dauer dieses Steigabschnitts
+                TRel(j) = Fixes(iEnd).Ti - Fixes(a(0, i)).Ti  'Dauer dieses Steigabschnitts
                 ' SectionData expects time relative to Ti0 unless UTC is set.
                 If [Global].UTC Then
                     SectionData(Fixes(a(0, i)).Ti)
@@ -1777,14 +1777,14 @@ Public Class Track
         Next
     End Sub
     ''' <summary>
-    ''' Returns True if fix x lies within the radius of area i and inside W1..W2. W1 = W2 means a
+    ''' Returns True if fix iFix lies within the radius of area i and inside W1..W2. W1 = W2 means a
     ''' full circle, and W2 &lt; W1 a sector across north.
     ''' </summary>
-    Public Function InAA(ByVal x As Long, ByVal i As Integer) As Boolean
+    Public Function InAA(ByVal iFix As Long, ByVal i As Integer) As Boolean
         Dim Br1, La1, Br2, La2, Dist As Single
         Dim k1, k2, k As Single
-        Br1 = Fixes(x).Br
-        La1 = Fixes(x).La
+        Br1 = Fixes(iFix).Br
+        La1 = Fixes(iFix).La
         k = Kurs(AAWPs(i).Br, AAWPs(i).La, Br1, La1, Dist)
         If Dist * 1000 > AAWPs(i).Radius Then Return False
         k1 = AAWPs(i).W1
