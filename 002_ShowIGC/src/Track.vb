@@ -1996,7 +1996,7 @@ Public Class Track
     Private Sub MinToAA(ByVal Nr As Integer)
         Dim BrP, LaP As Single
         Dim miniB, miniL As Single
-        Dim ex_, ex2, k As Single
+        Dim DistVorher, KuFix, DistFix As Single
         Dim LDneu As Single = -0.01
         Dim minTan As Boolean
         Dim FixVorher As Long
@@ -2005,30 +2005,30 @@ Public Class Track
         FixVorher = WPs(Nr - 1).FixNr
         If Nr < iFinish Then
             For jj = WPs(Nr - 1).FixNr To iLandMotor      'Kreis-AA
-                ex2 = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, Fixes(jj).Br, Fixes(jj).La, k)
-                ' k becomes the fix's distance to the circle's edge, which is negative inside the
+                KuFix = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, Fixes(jj).Br, Fixes(jj).La, DistFix)
+                ' DistFix becomes the fix's distance to the circle's edge, which is negative inside the
                 ' circle.
-                k -= r
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, r, ex2, BrP, LaP)
-                Kurs(BrP, LaP, Fixes(FixVorher).Br, Fixes(FixVorher).La, ex_)
+                DistFix -= r
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, r, KuFix, BrP, LaP)
+                Kurs(BrP, LaP, Fixes(FixVorher).Br, Fixes(FixVorher).La, DistVorher)
                 ' With >=, later fixes win ties; scores down to -0.01 are accepted.
-                If ex_ - k >= LDneu Then
+                If DistVorher - DistFix >= LDneu Then
                     miniB = BrP
                     miniL = LaP
-                    LDneu = ex_ - k
+                    LDneu = DistVorher - DistFix
                     WPs(Nr).FixNr = jj
                 End If
             Next
             ' The sector test below takes the bearing of the chosen point.
-            ex2 = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, miniB, miniL, k)
+            KuFix = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, miniB, miniL, DistFix)
             If AAWPs(Nr).Angle = 0 Then 'der Sektor ist ein Vollkreis
                 minTan = True
             Else
                 With AAWPs(Nr)
                     If .W1 > .W2 Then
-                        If (ex2 >= .W1) Or (ex2 <= .W2) Then minTan = True
+                        If (KuFix >= .W1) Or (KuFix <= .W2) Then minTan = True
                     Else
-                        If (ex2 >= .W1) And (ex2 <= .W2) Then minTan = True
+                        If (KuFix >= .W1) And (KuFix <= .W2) Then minTan = True
                     End If
                 End With
             End If
@@ -2044,7 +2044,7 @@ Public Class Track
         mini1 = 0
         Dim Br1, La1, W1, W2 As Single
         Dim BrW1, LaW1, BrW2, LaW2 As Single
-        Dim BrPu, LaPu, BrNa, BrMi, DiBrMi, DiLaMi, WMi As Single
+        Dim DistMitte, DistRand, KuMitte, KuRand, KuW2, DiLaMi, WMi As Single
         Dim ema1, ema2, Dist3 As Single
         Br1 = AAWPs(Nr).Br
         La1 = AAWPs(Nr).La
@@ -2054,41 +2054,41 @@ Public Class Track
         PosBrLa(Br1, La1, r, W1, BrW1, LaW1)
         PosBrLa(Br1, La1, r, W2, BrW2, LaW2)
         For jj = WPs(Nr - 1).FixNr To iLandMotor        'Entfernung zur AA bestimmen
-            BrNa = Kurs(Br1, La1, Fixes(jj).Br, Fixes(jj).La, BrPu)
-            BrMi = Kurs(BrW1, LaW1, Fixes(jj).Br, Fixes(jj).La, LaPu)
-            DiBrMi = Kurs(BrW2, LaW2, Fixes(jj).Br, Fixes(jj).La, DiLaMi)
+            KuMitte = Kurs(Br1, La1, Fixes(jj).Br, Fixes(jj).La, DistMitte)
+            KuRand = Kurs(BrW1, LaW1, Fixes(jj).Br, Fixes(jj).La, DistRand)
+            KuW2 = Kurs(BrW2, LaW2, Fixes(jj).Br, Fixes(jj).La, DiLaMi)
             Dist3 = 0
-            If DiLaMi < LaPu Then      'die Sektorgrenze W2 liegt näher
-                LaPu = DiLaMi
+            If DiLaMi < DistRand Then      'die Sektorgrenze W2 liegt näher
+                DistRand = DiLaMi
                 WMi = W2
-                BrMi = DiBrMi
+                KuRand = KuW2
             Else : WMi = W1
             End If
-            ema1 = Math.Abs(BrNa - WMi)
+            ema1 = Math.Abs(KuMitte - WMi)
             If ema1 > 180 Then ema1 = 360 - ema1
             ' An angle over 90° between the fix bearing and the edge means the centre is nearest.
             If ema1 > 90 Then
-                DiLaMi = BrPu
+                DiLaMi = DistMitte
             Else
-                ema2 = Math.Abs(BrNa - BrMi)
+                ema2 = Math.Abs(KuMitte - KuRand)
                 If ema2 > 180 Then ema2 = 360 - ema2
                 ema2 = 180 - ema2 - ema1
                 If ema2 > 90 Then
-                    DiLaMi = LaPu
+                    DiLaMi = DistRand
                 Else
                     ' This is the perpendicular distance to the edge; Dist3 is then turned into
                     ' the distance from the centre along the edge to the foot.
-                    Dist3 = BrPu * Math.Abs(Math.Sin(ema1 * pi / 180))
+                    Dist3 = DistMitte * Math.Abs(Math.Sin(ema1 * pi / 180))
                     DiLaMi = Dist3
                 End If
             End If
-            If DiLaMi = BrPu Then
+            If DiLaMi = DistMitte Then
                 BrP = Br1
                 LaP = La1
-            ElseIf DiLaMi = LaPu Then
+            ElseIf DiLaMi = DistRand Then
                 PosBrLa(Br1, La1, r, WMi, BrP, LaP)
             Else
-                Dist3 = Math.Sqrt((BrPu ^ 2) - (Dist3 ^ 2))
+                Dist3 = Math.Sqrt((DistMitte ^ 2) - (Dist3 ^ 2))
                 PosBrLa(Br1, La1, Dist3, WMi, BrP, LaP)
             End If
             'Jetzt die Strecke minimieren:
