@@ -1977,15 +1977,15 @@ Public Class Track
     ''' </summary>
     Public Function eAA(ByVal Br1 As Single, ByVal La1 As Single, ByVal Br2 As Single, ByVal La2 As Single,
                         ByVal Nr As Integer, ByVal k As Single, ByVal r As Single) As Single
-        Dim multPA1, mm1, mm2, PaBr, PaLa As Single
+        Dim multPA1, Dist1, Dist2, PaBr, PaLa As Single
         PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, r / 1000, k, PaBr, PaLa)
-        Kurs(Br1, La1, PaBr, PaLa, mm1)
+        Kurs(Br1, La1, PaBr, PaLa, Dist1)
         If Br1 = Br2 And La1 = La2 Then
-            mm2 = 0
+            Dist2 = 0
         Else
-            Kurs(Br2, La2, PaBr, PaLa, mm2)
+            Kurs(Br2, La2, PaBr, PaLa, Dist2)
         End If
-        multPA1 = (mm1 + mm2)
+        multPA1 = (Dist1 + Dist2)
         Return multPA1
     End Function
     ''' <summary>
