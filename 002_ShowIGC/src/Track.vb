@@ -1694,8 +1694,7 @@ Public Class Track
     ''' b only tells this overload apart; the time is mapped to its fix with FindeIx.
     ''' </summary>
     Public Function HEnergie(ByVal ti As Long, ByVal b As Boolean) As Single
-        Dim Nr As Long = FindeIx(ti)
-        Return HEnergie(Nr)
+        Return HEnergie(FindeIx(ti))
     End Function
     Private Sub InitAAWPs()
         Dim iHk1, iHk2, iKudek, Dist As Single
@@ -1977,7 +1976,7 @@ Public Class Track
     ''' </summary>
     Public Function eAA(ByVal Br1 As Single, ByVal La1 As Single, ByVal Br2 As Single, ByVal La2 As Single,
                         ByVal Nr As Integer, ByVal k As Single, ByVal r As Single) As Single
-        Dim multPA1, Dist1, Dist2, PaBr, PaLa As Single
+        Dim Dist1, Dist2, PaBr, PaLa As Single
         PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, r / 1000, k, PaBr, PaLa)
         Kurs(Br1, La1, PaBr, PaLa, Dist1)
         If Br1 = Br2 And La1 = La2 Then
@@ -1985,8 +1984,7 @@ Public Class Track
         Else
             Kurs(Br2, La2, PaBr, PaLa, Dist2)
         End If
-        multPA1 = (Dist1 + Dist2)
-        Return multPA1
+        Return Dist1 + Dist2
     End Function
     ''' <summary>
     ''' For the first unreached area, chooses among fixes from the previous point's fix to
