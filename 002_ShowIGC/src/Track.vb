@@ -1187,7 +1187,7 @@ Public Class Track
         'Berechnet die Daten eines Abschnitts. Die Reihenfolge der Abschnitte ist fest vorgegeben.
         'Im Fall der "kreisenden Abschnitte" ist deren Dauer natürlich variabel.
         '
-        Dim i, j, ii, jj As Integer
+        Dim i, ii, jj As Integer
         Dim dt As Long
         If Not [Global].UTC Then t += Ti0
         dt = Ti1
@@ -1224,9 +1224,8 @@ Public Class Track
         Else
             ' FindeNrA adds Ti0 again by itself, so t is turned back into relative time here.
             If Not [Global].UTC Then t -= Ti0
-            j = Me.FindeNrA(t)         'Abschnittsnummer j des Zeitpunktes t finden 
+            Me.NrA = Me.FindeNrA(t)         'Abschnittsnummer des Zeitpunktes t finden 
             'Diese Funktion ermittelt die Daten des Zeitpunktes t
-            Me.NrA = j                                                            'Abschnittsnummer
             Me.DaSect.GlideCircle = a(1, Me.NrA)                               'ist Gleitabschnitt oder "kreisender" Abschnitt?
             i = Me.FindeIx(Me.Fixes(Me.a(0, NrA)).Ti)                             'Eintrag Numer des Beginns des Abschnitts
             If NrA + 1 > UBound(a, 2) Then                                       'wenn letzter Abschnitt, dann Eintrag vom Endzeitpunkt des Tracks
@@ -1236,9 +1235,8 @@ Public Class Track
             End If
             Me.DaSect.dAlt = CSng(Me.Fixes(jj).Ho - Me.Fixes(i).Ho)                  'Höhendifferenz innerhalb des Abschnitts
             Me.DaSect.Direction = Kurs(Me.Fixes(i).Br, Me.Fixes(i).La, Me.Fixes(jj).Br, Me.Fixes(jj).La, Me.DaSect.dDist) 'Richtung und Strecke vom Abschnittsanfang bis zum Ende
-            dt = Me.Fixes(jj).Ti - Me.Fixes(i).Ti
             With Me.DaSect
-                .dTime = dt
+                .dTime = Me.Fixes(jj).Ti - Me.Fixes(i).Ti
                 .dHE = HEnergie(jj) - HEnergie(i)
                 .CR = CSng(.dAlt / .dTime)                                              'mittleres Steigen über die gesamte Dauer
                 .CRe = .dHE / .dTime
