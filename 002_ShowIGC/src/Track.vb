@@ -1188,13 +1188,13 @@ Public Class Track
         'Im Fall der "kreisenden Abschnitte" ist deren Dauer natürlich variabel.
         '
         Dim i, ii, jj As Integer
-        Dim dt As Long
+        Dim tEnd As Long
         If Not [Global].UTC Then t += Ti0
-        dt = Ti1
-        If Ti1 = 0 Then dt = Ti2
+        tEnd = Ti1
+        If Ti1 = 0 Then tEnd = Ti2
         ' Outside the flown period (Ti0 to Ti1, or to Ti2 when Ti1 is 0), all section values are
         ' 0.
-        If t < Ti0 Or t > dt Then
+        If t < Ti0 Or t > tEnd Then
             Me.DaSect.GlideCircle = 0
             Me.DaSect.GN = 0
             Me.DaSect.GNe = 0
