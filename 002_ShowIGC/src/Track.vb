@@ -1233,7 +1233,7 @@ Public Class Track
             Else                                                                  'sonst Eintrag zum Abschnitt des Zeitpunkts t
                 jj = Me.FindeIx(Me.Fixes(Me.a(0, NrA + 1)).Ti)
             End If
-            Me.DaSect.dAlt = CSng(Me.Fixes(jj).Ho - Me.Fixes(i).Ho)                  'Höhendifferenz innerhalb des Abschnitts
+            Me.DaSect.dAlt = Me.Fixes(jj).Ho - Me.Fixes(i).Ho                  'Höhendifferenz innerhalb des Abschnitts
             Me.DaSect.Direction = Kurs(Me.Fixes(i).Br, Me.Fixes(i).La, Me.Fixes(jj).Br, Me.Fixes(jj).La, Me.DaSect.dDist) 'Richtung und Strecke vom Abschnittsanfang bis zum Ende
             With Me.DaSect
                 .dTime = Me.Fixes(jj).Ti - Me.Fixes(i).Ti
@@ -1322,7 +1322,7 @@ Public Class Track
                     ' Bank follows from tan(bank) = v² / (r g); for example, 625 / (119 × 9.81) ≈
                     ' 0.54, about 28°.
                     .mBank = CSng(Math.Atan(WS ^ 2 / .mRad / 9.81) * 180 / pi)
-                    .IAS = CSng([AS] / k)
+                    .IAS = [AS] / k
                     ' This prevents division by zero in Ti. mCR is a field, so the replacement
                     ' value stays for later calls.
                     If mCR = 0 Then mCR = 0.00001
