@@ -2111,7 +2111,7 @@ Public Class Track
     Private Sub CheckMATask1()
         Dim AnzIx As Integer
         Dim Dgess, Distanz As Single
-        Dim Br, LK As Single
+        Dim Br, La As Single
         Dim ii As Long
         Dim iFiNr As Integer
         Dim iArray() As Integer
@@ -2137,12 +2137,12 @@ Public Class Track
         iArray(1) = iFinish - 1
         For i As Long = iMotor To NFi                  'Radiuskreise der Wegpunkte durchsuchen
             Br = Fixes(i).Br
-            LK = Fixes(i).La
+            La = Fixes(i).La
             For j As Integer = iStart + 1 To iFinish - 1
                 ' The two most recently added points are skipped, so staying in a cylinder or
                 ' going straight back to the previous one adds nothing.
                 If j <> iArray(iArray.Length - 1) And j <> iArray(iArray.Length - 2) Then
-                    Kurs(Br, LK, WPs(j).BrSng, WPs(j).LaSng, Distanz)
+                    Kurs(Br, La, WPs(j).BrSng, WPs(j).LaSng, Distanz)
                     If Distanz * 1000 < WPs(j).Radius Then
                         ReDim Preserve iArray(iArray.Length)
                         ReDim Preserve lArray(lArray.Length)
@@ -2186,7 +2186,7 @@ Public Class Track
     ''' moment.
     ''' </summary>
     Private Sub CheckMATask2()
-        Dim Br, LK As Single
+        Dim Br, La As Single
         Dim ii As Long
         Dim iFiNr As Integer
         Dim NFi, iAnf As Long
@@ -2222,11 +2222,11 @@ Public Class Track
         Dim OK_MATask As Boolean = False    'und die nähesten Fixe zu dessen Radius ausfindig machen.
         For ii = iAnf To NFi
             Br = Fixes(ii).Br
-            LK = Fixes(ii).La
+            La = Fixes(ii).La
             For i As Integer = 2 To iFinish - 1
                 ' Points are told apart by name Na, and the two most recently added are skipped.
                 If WPs(i).Na <> MATWPs(MATWPs.Length - 1).Na And WPs(i).Na <> MATWPs(MATWPs.Length - 2).Na Then
-                    Kurs(Br, LK, WPs(i).BrSng, WPs(i).LaSng, Distanz)
+                    Kurs(Br, La, WPs(i).BrSng, WPs(i).LaSng, Distanz)
                     If Distanz * 1000 < WPs(i).Radius Then
                         ReDim Preserve MATWPs(MATWPs.Length)
                         MATWPs(MATWPs.Length - 1) = WPs(i)
