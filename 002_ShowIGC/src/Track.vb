@@ -2114,8 +2114,8 @@ Public Class Track
         Dim Br, La As Single
         Dim ii As Long
         Dim iFiNr As Integer
-        Dim iArray() As Integer
-        Dim lArray() As Long
+        Dim iWPs() As Integer
+        Dim iFixes() As Long
         Dim NFi As Long
         Dim iMotor As Long = WPs(iFinish - 1).FixNr
         Aussenlandung()      'iFinish ist noch in aktueller Zeit
@@ -2131,40 +2131,40 @@ Public Class Track
             WPs(j).BrSng = GradToDez(WPs(j).Br)
             WPs(j).LaSng = GradToDez(WPs(j).La)
         Next
-        ReDim iArray(1)
-        ReDim lArray(1)
-        iArray(0) = iFinish - 2
-        iArray(1) = iFinish - 1
+        ReDim iWPs(1)
+        ReDim iFixes(1)
+        iWPs(0) = iFinish - 2
+        iWPs(1) = iFinish - 1
         For i As Long = iMotor To NFi                  'Radiuskreise der Wegpunkte durchsuchen
             Br = Fixes(i).Br
             La = Fixes(i).La
             For j As Integer = iStart + 1 To iFinish - 1
                 ' The two most recently added points are skipped, so staying in a cylinder or
                 ' going straight back to the previous one adds nothing.
-                If j <> iArray(iArray.Length - 1) And j <> iArray(iArray.Length - 2) Then
+                If j <> iWPs(iWPs.Length - 1) And j <> iWPs(iWPs.Length - 2) Then
                     Kurs(Br, La, WPs(j).BrSng, WPs(j).LaSng, Distanz)
                     If Distanz * 1000 < WPs(j).Radius Then
-                        ReDim Preserve iArray(iArray.Length)
-                        ReDim Preserve lArray(lArray.Length)
-                        iArray(iArray.Length - 1) = j
-                        lArray(lArray.Length - 1) = i
+                        ReDim Preserve iWPs(iWPs.Length)
+                        ReDim Preserve iFixes(iFixes.Length)
+                        iWPs(iWPs.Length - 1) = j
+                        iFixes(iFixes.Length - 1) = i
                     End If
                 End If
             Next
         Next
         AnzIx = WPs.Length - 1
-        ReDim Preserve WPs(WPs.Length + iArray.Length - 3)
-        Dim nn As Integer = iArray.Length - 2
+        ReDim Preserve WPs(WPs.Length + iWPs.Length - 3)
+        Dim nn As Integer = iWPs.Length - 2
         ' The last two old entries move to the end of the enlarged array, making room from iFinish
         ' on.
         For i As Integer = WPs.Length - 1 To WPs.Length - 2 Step -1
             WPs(i) = WPs(i - nn)
         Next
         For i As Integer = iFinish To iFinish + nn - 1
-            ' The added points start at index 2 of iArray and lArray; indices 0 and 1 only seed
+            ' The added points start at index 2 of iWPs and iFixes; indices 0 and 1 only seed
             ' the skip test.
-            WPs(i) = WPs(iArray(1 + i - iFinish + 1))
-            WPs(i).FixNr = lArray(1 + i - iFinish + 1)
+            WPs(i) = WPs(iWPs(1 + i - iFinish + 1))
+            WPs(i).FixNr = iFixes(1 + i - iFinish + 1)
         Next
         ' ifinishAlt keeps the old finish index; DrawTrack and DrawKurs rely on it.
         ifinishAlt = iFinish
