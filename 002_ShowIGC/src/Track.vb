@@ -125,7 +125,7 @@ Public Class Track
     ''' × 100 + 4) × 2 = 444.
     ''' </summary>
     Private Sub ReadHoGroundlevel(ByVal fiTRN As String)
-        Dim dt As Integer = 10000
+        Dim minHGL As Integer = 10000
         Using iStream As New System.IO.FileStream(fiTRN, IO.FileMode.Open, IO.FileAccess.Read)
             Dim Pos As Long
             Dim lsb, msb As Byte
@@ -141,9 +141,9 @@ Public Class Track
                     Fixes(i).HoGL = lsb + msb * 256
                 End If
                 ' minHGL is the lowest ground height, starting from 10000.
-                If Fixes(i).HoGL < dt Then dt = CInt(Fixes(i).HoGL)
+                If Fixes(i).HoGL < minHGL Then minHGL = CInt(Fixes(i).HoGL)
             Next
-            MinMax.minHGL = dt
+            MinMax.minHGL = minHGL
         End Using
     End Sub
     Public Structure MiMa
@@ -1187,14 +1187,14 @@ Public Class Track
         'Berechnet die Daten eines Abschnitts. Die Reihenfolge der Abschnitte ist fest vorgegeben.
         'Im Fall der "kreisenden Abschnitte" ist deren Dauer natürlich variabel.
         '
-        Dim i, j, ii, jj As Integer
-        Dim dt As Long
+        Dim i, ii, jj As Integer
+        Dim tEnd As Long
         If Not [Global].UTC Then t += Ti0
-        dt = Ti1
-        If Ti1 = 0 Then dt = Ti2
+        tEnd = Ti1
+        If Ti1 = 0 Then tEnd = Ti2
         ' Outside the flown period (Ti0 to Ti1, or to Ti2 when Ti1 is 0), all section values are
         ' 0.
-        If t < Ti0 Or t > dt Then
+        If t < Ti0 Or t > tEnd Then
             Me.DaSect.GlideCircle = 0
             Me.DaSect.GN = 0
             Me.DaSect.GNe = 0
@@ -1224,9 +1224,8 @@ Public Class Track
         Else
             ' FindeNrA adds Ti0 again by itself, so t is turned back into relative time here.
             If Not [Global].UTC Then t -= Ti0
-            j = Me.FindeNrA(t)         'Abschnittsnummer j des Zeitpunktes t finden 
+            Me.NrA = Me.FindeNrA(t)         'Abschnittsnummer des Zeitpunktes t finden 
             'Diese Funktion ermittelt die Daten des Zeitpunktes t
-            Me.NrA = j                                                            'Abschnittsnummer
             Me.DaSect.GlideCircle = a(1, Me.NrA)                               'ist Gleitabschnitt oder "kreisender" Abschnitt?
             i = Me.FindeIx(Me.Fixes(Me.a(0, NrA)).Ti)                             'Eintrag Numer des Beginns des Abschnitts
             If NrA + 1 > UBound(a, 2) Then                                       'wenn letzter Abschnitt, dann Eintrag vom Endzeitpunkt des Tracks
@@ -1234,11 +1233,10 @@ Public Class Track
             Else                                                                  'sonst Eintrag zum Abschnitt des Zeitpunkts t
                 jj = Me.FindeIx(Me.Fixes(Me.a(0, NrA + 1)).Ti)
             End If
-            Me.DaSect.dAlt = CSng(Me.Fixes(jj).Ho - Me.Fixes(i).Ho)                  'Höhendifferenz innerhalb des Abschnitts
+            Me.DaSect.dAlt = Me.Fixes(jj).Ho - Me.Fixes(i).Ho                  'Höhendifferenz innerhalb des Abschnitts
             Me.DaSect.Direction = Kurs(Me.Fixes(i).Br, Me.Fixes(i).La, Me.Fixes(jj).Br, Me.Fixes(jj).La, Me.DaSect.dDist) 'Richtung und Strecke vom Abschnittsanfang bis zum Ende
-            dt = Me.Fixes(jj).Ti - Me.Fixes(i).Ti
             With Me.DaSect
-                .dTime = dt
+                .dTime = Me.Fixes(jj).Ti - Me.Fixes(i).Ti
                 .dHE = HEnergie(jj) - HEnergie(i)
                 .CR = CSng(.dAlt / .dTime)                                              'mittleres Steigen über die gesamte Dauer
                 .CRe = .dHE / .dTime
@@ -1324,7 +1322,7 @@ Public Class Track
                     ' Bank follows from tan(bank) = v² / (r g); for example, 625 / (119 × 9.81) ≈
                     ' 0.54, about 28°.
                     .mBank = CSng(Math.Atan(WS ^ 2 / .mRad / 9.81) * 180 / pi)
-                    .IAS = CSng([AS] / k)
+                    .IAS = [AS] / k
                     ' This prevents division by zero in Ti. mCR is a field, so the replacement
                     ' value stays for later calls.
                     If mCR = 0 Then mCR = 0.00001
@@ -1336,9 +1334,9 @@ Public Class Track
                     ' starts; a NaN or 0 climb gives 0.
                     For iii As Integer = iStart To iFinish
                         If zNA < WPs(iii).ti Then
-                            Dim qwe As Boolean = False
-                            If System.Single.IsNaN(WPs(iii).mCR) Then qwe = True
-                            If WPs(iii).mCR <> 0 And qwe = False Then
+                            Dim mCRNaN As Boolean = False
+                            If System.Single.IsNaN(WPs(iii).mCR) Then mCRNaN = True
+                            If WPs(iii).mCR <> 0 And mCRNaN = False Then
                                 .TiLeg = CInt((.dAlt / WPs(iii).mCR) - .dTime)
                             Else
                                 .TiLeg = 0
@@ -1580,13 +1578,13 @@ Public Class Track
                 ReDim Preserve CR(j)
                 ReDim Preserve TRel(j)
                 ReDim Preserve CRNr(j)
-                Dim x1A As Long
+                Dim iEnd As Long
                 ' A circling section that is the last column ends at the log's last fix.
                 If i < x Then
-                    x1A = a(0, i + 1)
-                Else : x1A = NFix - 1
+                    iEnd = a(0, i + 1)
+                Else : iEnd = NFix - 1
                 End If
-                TRel(j) = Fixes(x1A).Ti - Fixes(a(0, i)).Ti  'Dauer dieses Steigabschnitts
+                TRel(j) = Fixes(iEnd).Ti - Fixes(a(0, i)).Ti  'Dauer dieses Steigabschnitts
                 ' SectionData expects time relative to Ti0 unless UTC is set.
                 If [Global].UTC Then
                     SectionData(Fixes(a(0, i)).Ti)
@@ -1608,19 +1606,19 @@ Public Class Track
             ' Selection sort by climb rate, strongest first. TRel and CRNr are swapped along with
             ' CR, so the three arrays stay aligned.
             For i = 0 To nn - 1
-                Dim minPos As Integer = i
+                Dim maxPos As Integer = i
                 For j = i + 1 To nn
-                    If CR(j) > CR(minPos) Then minPos = j
+                    If CR(j) > CR(maxPos) Then maxPos = j
                 Next
                 t2 = CR(i)
-                CR(i) = CR(minPos)
-                CR(minPos) = t2
+                CR(i) = CR(maxPos)
+                CR(maxPos) = t2
                 t2 = TRel(i)
-                TRel(i) = TRel(minPos)
-                TRel(minPos) = t2
+                TRel(i) = TRel(maxPos)
+                TRel(maxPos) = t2
                 t2 = CRNr(i)
-                CRNr(i) = CRNr(minPos)
-                CRNr(minPos) = t2
+                CRNr(i) = CRNr(maxPos)
+                CRNr(maxPos) = t2
             Next
             ' TRel is made cumulative and then normalised: TRel(i) is the share of circling time
             ' spent in climbs at least as strong as CR(i), and the last entry is 1.
@@ -1678,7 +1676,7 @@ Public Class Track
     ''' vabs; 30 m/s adds about 45.9 m.
     ''' </summary>
     Public Function HEnergie(ByVal Nr As Long) As Single
-        Dim HE, VspEzi, Winkel, Wa, WS, [AS], dw, dAS, WK, LK, KW As Single
+        Dim HE, vabs, Winkel, Wa, WS, [AS], dw, dAS, WK, LK, KW As Single
         Dim k As Integer
         Wa = Wi.wi
         LK = Wi.dir + 180
@@ -1686,19 +1684,18 @@ Public Class Track
             LK = LK - 360
         End If
         Winkel = Fixes(Nr).Kurs - LK
-        VspEzi = Fixes(Nr).vabs
-        WS = CSng(Math.Sqrt(Wa ^ 2 + VspEzi ^ 2 - (2 * VspEzi * Wa * Math.Cos(Winkel * pi / 180))))
+        vabs = Fixes(Nr).vabs
+        WS = CSng(Math.Sqrt(Wa ^ 2 + vabs ^ 2 - (2 * vabs * Wa * Math.Cos(Winkel * pi / 180))))
         Return CSng(Fixes(Nr).Ho + (WS ^ 2 / 2 / 9.81))
     End Function
     ''' <summary>
     ''' b only tells this overload apart; the time is mapped to its fix with FindeIx.
     ''' </summary>
     Public Function HEnergie(ByVal ti As Long, ByVal b As Boolean) As Single
-        Dim Nr As Long = FindeIx(ti)
-        Return HEnergie(Nr)
+        Return HEnergie(FindeIx(ti))
     End Function
     Private Sub InitAAWPs()
-        Dim iHk1, iHk2, iKudek, jj As Single
+        Dim iHk1, iHk2, iKudek, Dist As Single
         ' This array has one entry more than WPs and is indexed like WPs.
         ReDim AAWPs(WPs.GetLength(0))
         AATask = False
@@ -1723,8 +1720,8 @@ Public Class Track
         For i As Integer = iStart + 1 To iFinish - 1
             ' Both courses point into point i. Their mean is the sector axis, flipped by 180 when
             ' the two lie more than 180° apart.
-            iHk1 = Kurs(AAWPs(i - 1).Br, AAWPs(i - 1).La, AAWPs(i).Br, AAWPs(i).La, jj)
-            iHk2 = Kurs(AAWPs(i + 1).Br, AAWPs(i + 1).La, AAWPs(i).Br, AAWPs(i).La, jj)
+            iHk1 = Kurs(AAWPs(i - 1).Br, AAWPs(i - 1).La, AAWPs(i).Br, AAWPs(i).La, Dist)
+            iHk2 = Kurs(AAWPs(i + 1).Br, AAWPs(i + 1).La, AAWPs(i).Br, AAWPs(i).La, Dist)
             iKudek = (iHk1 + iHk2) / 2
             If Math.Abs(iHk2 - iHk1) > 180 Then
                 iKudek = iKudek - 180
@@ -1747,7 +1744,7 @@ Public Class Track
             End If
             AAWPs(i).Angle = WPs(i).Angle
         Next
-        iKudek = Kurs(AAWPs(iFinish - 1).Br, AAWPs(iFinish - 1).La, AAWPs(iFinish).Br, AAWPs(iFinish).La, jj)
+        iKudek = Kurs(AAWPs(iFinish - 1).Br, AAWPs(iFinish - 1).La, AAWPs(iFinish).Br, AAWPs(iFinish).La, Dist)
         ' The finish gets a line across the inbound course, with W1 and W2 lying 90° either side
         ' of it.
         If iKudek > 90 Then AAWPs(iFinish).W2 = iKudek - 90 Else AAWPs(iFinish).W2 = 360 + iKudek - 90
@@ -1777,14 +1774,14 @@ Public Class Track
         Next
     End Sub
     ''' <summary>
-    ''' Returns True if fix x lies within the radius of area i and inside W1..W2. W1 = W2 means a
+    ''' Returns True if fix iFix lies within the radius of area i and inside W1..W2. W1 = W2 means a
     ''' full circle, and W2 &lt; W1 a sector across north.
     ''' </summary>
-    Public Function InAA(ByVal x As Long, ByVal i As Integer) As Boolean
+    Public Function InAA(ByVal iFix As Long, ByVal i As Integer) As Boolean
         Dim Br1, La1, Br2, La2, Dist As Single
         Dim k1, k2, k As Single
-        Br1 = Fixes(x).Br
-        La1 = Fixes(x).La
+        Br1 = Fixes(iFix).Br
+        La1 = Fixes(iFix).La
         k = Kurs(AAWPs(i).Br, AAWPs(i).La, Br1, La1, Dist)
         If Dist * 1000 > AAWPs(i).Radius Then Return False
         k1 = AAWPs(i).W1
@@ -1811,7 +1808,7 @@ Public Class Track
     ''' minBr/minLa.
     ''' </summary>
     Public Sub FindWp(ByVal nr As Integer)
-        Dim BrK, L_K, Br_, L_, k1, k2, Dist, Dgess, LKmax As Single
+        Dim BrK, L_K, Br_, L_, Dist1, Dist2, Dist, Dgess, LKmax As Single
         Dim ii As Long
         Dim iFixa, iFixb As Long
         If AAWPs(nr).OK Then
@@ -1836,11 +1833,11 @@ Public Class Track
             End If
             For ii = WPs(nr - 1).FixNr To iFixMax
                 If InAA(ii, nr) Then 'der Fix liegt im Sektor des Wegpunkts
-                    LKmax = Kurs(BrK, L_K, Fixes(ii).Br, Fixes(ii).La, k1)
-                    LKmax = Kurs(Br_, L_, Fixes(ii).Br, Fixes(ii).La, k2)
-                    If k1 + k2 > Dgess Then
+                    LKmax = Kurs(BrK, L_K, Fixes(ii).Br, Fixes(ii).La, Dist1)
+                    LKmax = Kurs(Br_, L_, Fixes(ii).Br, Fixes(ii).La, Dist2)
+                    If Dist1 + Dist2 > Dgess Then
                         WPs(nr).FixNr = ii
-                        Dgess = k1 + k2
+                        Dgess = Dist1 + Dist2
                     End If
                 End If
             Next
@@ -1858,13 +1855,13 @@ Public Class Track
         'Sucht im Sektor des Wegpunkts den Punkt, der die Strecke Br1/La1 -> Punkt -> Br2/La2 minimiert:
         'zuerst grob in 45°-Schritten, dann mit dem Newton-Verfahren verfeinert,
         'anschließend werden die Sektorgrenzen W1 und W2 untersucht.
-        Dim krmini As Single
+        Dim BrMin As Single
         Dim beta As Single = 0.5 'Suchbereich: krmin-beta bis krmin+beta
         Dim krmin As Single
-        Dim multPA1 As Single
-        Dim krmini2 As Single
+        Dim distKri As Single
+        Dim LaMin As Single
         Dim s As Single
-        Dim bi, mi As Single
+        Dim BrKreis, LaKreis As Single
         Dim dist As Single = 40000
         Dim distp, distm, dif, dd, dist2, ds As Single
         If Nr <> iStart And Nr <> iFinish Then
@@ -1872,9 +1869,9 @@ Public Class Track
             Dim kri As Single = 0
             ' Coarse pass: nine samples 45° apart around the circle, where 0 and 360 coincide.
             While kri <= 360
-                multPA1 = eAA(Br1, La1, Br2, La2, Nr, kri, AAWPs(Nr).Radius)
-                If multPA1 < dist Then
-                    dist = multPA1
+                distKri = eAA(Br1, La1, Br2, La2, Nr, kri, AAWPs(Nr).Radius)
+                If distKri < dist Then
+                    dist = distKri
                     krmin = kri
                 End If
                 kri += 45
@@ -1891,18 +1888,18 @@ Public Class Track
             End While
             dist2 = 40000
             With AAWPs(Nr)
-                PosBrLa(.Br, .La, .Radius / 1000, krmin, bi, mi)
+                PosBrLa(.Br, .La, .Radius / 1000, krmin, BrKreis, LaKreis)
                 If .W1 = .W2 Then 'der Sektor ist ein Vollkreis
-                    AAWPs(Nr).minBr = bi
-                    AAWPs(Nr).minLa = mi
+                    AAWPs(Nr).minBr = BrKreis
+                    AAWPs(Nr).minLa = LaKreis
                     Exit Sub
                 ElseIf .W1 < .W2 And (krmin >= .W1 And krmin <= .W2) Then
-                    krmini = bi
-                    krmini2 = mi
+                    BrMin = BrKreis
+                    LaMin = LaKreis
                     dist2 = dist
                 ElseIf .W2 < .W1 And (krmin >= .W1 Or krmin <= .W2) Then
-                    krmini = bi
-                    krmini2 = mi
+                    BrMin = BrKreis
+                    LaMin = LaKreis
                     dist2 = dist
                 End If
             End With
@@ -1929,15 +1926,15 @@ Public Class Track
             distm = eAA(Br1, La1, Br2, La2, Nr, krmin, AAWPs(Nr).Radius / 1000)
             If distp < distm And distp < dist2 Then
                 dist2 = distp
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, BrMin, LaMin)
             ElseIf distm <= distp And distm < dist2 Then
                 dist2 = distm
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         Else
             If dist < dist2 Then
                 dist2 = dist
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         End If
         'und die Sektorgrenze W2:
@@ -1957,19 +1954,19 @@ Public Class Track
             distm = eAA(Br1, La1, Br2, La2, Nr, krmin, AAWPs(Nr).Radius / 1000)
             If distp < distm And distp < dist2 Then
                 dist2 = distp
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, 0, krmin, BrMin, LaMin)
             ElseIf distm <= distp And distm < dist2 Then
                 dist2 = distm
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         Else
             If dist < dist2 Then
                 dist2 = dist
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, krmini, krmini2)
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, AAWPs(Nr).Radius / 1000, krmin, BrMin, LaMin)
             End If
         End If
-        AAWPs(Nr).minBr = krmini
-        AAWPs(Nr).minLa = krmini2
+        AAWPs(Nr).minBr = BrMin
+        AAWPs(Nr).minLa = LaMin
     End Sub
     ''' <summary>
     ''' Path length from Br1/La1 to the point at course k and r / 1000 km from area Nr's centre,
@@ -1977,16 +1974,15 @@ Public Class Track
     ''' </summary>
     Public Function eAA(ByVal Br1 As Single, ByVal La1 As Single, ByVal Br2 As Single, ByVal La2 As Single,
                         ByVal Nr As Integer, ByVal k As Single, ByVal r As Single) As Single
-        Dim multPA1, mm1, mm2, PaBr, PaLa As Single
+        Dim Dist1, Dist2, PaBr, PaLa As Single
         PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, r / 1000, k, PaBr, PaLa)
-        Kurs(Br1, La1, PaBr, PaLa, mm1)
+        Kurs(Br1, La1, PaBr, PaLa, Dist1)
         If Br1 = Br2 And La1 = La2 Then
-            mm2 = 0
+            Dist2 = 0
         Else
-            Kurs(Br2, La2, PaBr, PaLa, mm2)
+            Kurs(Br2, La2, PaBr, PaLa, Dist2)
         End If
-        multPA1 = (mm1 + mm2)
-        Return multPA1
+        Return Dist1 + Dist2
     End Function
     ''' <summary>
     ''' For the first unreached area, chooses among fixes from the previous point's fix to
@@ -1996,7 +1992,7 @@ Public Class Track
     Private Sub MinToAA(ByVal Nr As Integer)
         Dim BrP, LaP As Single
         Dim miniB, miniL As Single
-        Dim ex_, ex2, k As Single
+        Dim DistVorher, KuFix, DistFix As Single
         Dim LDneu As Single = -0.01
         Dim minTan As Boolean
         Dim FixVorher As Long
@@ -2005,30 +2001,30 @@ Public Class Track
         FixVorher = WPs(Nr - 1).FixNr
         If Nr < iFinish Then
             For jj = WPs(Nr - 1).FixNr To iLandMotor      'Kreis-AA
-                ex2 = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, Fixes(jj).Br, Fixes(jj).La, k)
-                ' k becomes the fix's distance to the circle's edge, which is negative inside the
+                KuFix = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, Fixes(jj).Br, Fixes(jj).La, DistFix)
+                ' DistFix becomes the fix's distance to the circle's edge, which is negative inside the
                 ' circle.
-                k -= r
-                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, r, ex2, BrP, LaP)
-                Kurs(BrP, LaP, Fixes(FixVorher).Br, Fixes(FixVorher).La, ex_)
+                DistFix -= r
+                PosBrLa(AAWPs(Nr).Br, AAWPs(Nr).La, r, KuFix, BrP, LaP)
+                Kurs(BrP, LaP, Fixes(FixVorher).Br, Fixes(FixVorher).La, DistVorher)
                 ' With >=, later fixes win ties; scores down to -0.01 are accepted.
-                If ex_ - k >= LDneu Then
+                If DistVorher - DistFix >= LDneu Then
                     miniB = BrP
                     miniL = LaP
-                    LDneu = ex_ - k
+                    LDneu = DistVorher - DistFix
                     WPs(Nr).FixNr = jj
                 End If
             Next
             ' The sector test below takes the bearing of the chosen point.
-            ex2 = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, miniB, miniL, k)
+            KuFix = Kurs(AAWPs(Nr).Br, AAWPs(Nr).La, miniB, miniL, DistFix)
             If AAWPs(Nr).Angle = 0 Then 'der Sektor ist ein Vollkreis
                 minTan = True
             Else
                 With AAWPs(Nr)
                     If .W1 > .W2 Then
-                        If (ex2 >= .W1) Or (ex2 <= .W2) Then minTan = True
+                        If (KuFix >= .W1) Or (KuFix <= .W2) Then minTan = True
                     Else
-                        If (ex2 >= .W1) And (ex2 <= .W2) Then minTan = True
+                        If (KuFix >= .W1) And (KuFix <= .W2) Then minTan = True
                     End If
                 End With
             End If
@@ -2044,7 +2040,7 @@ Public Class Track
         mini1 = 0
         Dim Br1, La1, W1, W2 As Single
         Dim BrW1, LaW1, BrW2, LaW2 As Single
-        Dim BrPu, LaPu, BrNa, BrMi, DiBrMi, DiLaMi, WMi As Single
+        Dim DistMitte, DistRand, KuMitte, KuRand, KuW2, DiLaMi, WMi As Single
         Dim ema1, ema2, Dist3 As Single
         Br1 = AAWPs(Nr).Br
         La1 = AAWPs(Nr).La
@@ -2054,41 +2050,41 @@ Public Class Track
         PosBrLa(Br1, La1, r, W1, BrW1, LaW1)
         PosBrLa(Br1, La1, r, W2, BrW2, LaW2)
         For jj = WPs(Nr - 1).FixNr To iLandMotor        'Entfernung zur AA bestimmen
-            BrNa = Kurs(Br1, La1, Fixes(jj).Br, Fixes(jj).La, BrPu)
-            BrMi = Kurs(BrW1, LaW1, Fixes(jj).Br, Fixes(jj).La, LaPu)
-            DiBrMi = Kurs(BrW2, LaW2, Fixes(jj).Br, Fixes(jj).La, DiLaMi)
+            KuMitte = Kurs(Br1, La1, Fixes(jj).Br, Fixes(jj).La, DistMitte)
+            KuRand = Kurs(BrW1, LaW1, Fixes(jj).Br, Fixes(jj).La, DistRand)
+            KuW2 = Kurs(BrW2, LaW2, Fixes(jj).Br, Fixes(jj).La, DiLaMi)
             Dist3 = 0
-            If DiLaMi < LaPu Then      'die Sektorgrenze W2 liegt näher
-                LaPu = DiLaMi
+            If DiLaMi < DistRand Then      'die Sektorgrenze W2 liegt näher
+                DistRand = DiLaMi
                 WMi = W2
-                BrMi = DiBrMi
+                KuRand = KuW2
             Else : WMi = W1
             End If
-            ema1 = Math.Abs(BrNa - WMi)
+            ema1 = Math.Abs(KuMitte - WMi)
             If ema1 > 180 Then ema1 = 360 - ema1
             ' An angle over 90° between the fix bearing and the edge means the centre is nearest.
             If ema1 > 90 Then
-                DiLaMi = BrPu
+                DiLaMi = DistMitte
             Else
-                ema2 = Math.Abs(BrNa - BrMi)
+                ema2 = Math.Abs(KuMitte - KuRand)
                 If ema2 > 180 Then ema2 = 360 - ema2
                 ema2 = 180 - ema2 - ema1
                 If ema2 > 90 Then
-                    DiLaMi = LaPu
+                    DiLaMi = DistRand
                 Else
                     ' This is the perpendicular distance to the edge; Dist3 is then turned into
                     ' the distance from the centre along the edge to the foot.
-                    Dist3 = BrPu * Math.Abs(Math.Sin(ema1 * pi / 180))
+                    Dist3 = DistMitte * Math.Abs(Math.Sin(ema1 * pi / 180))
                     DiLaMi = Dist3
                 End If
             End If
-            If DiLaMi = BrPu Then
+            If DiLaMi = DistMitte Then
                 BrP = Br1
                 LaP = La1
-            ElseIf DiLaMi = LaPu Then
+            ElseIf DiLaMi = DistRand Then
                 PosBrLa(Br1, La1, r, WMi, BrP, LaP)
             Else
-                Dist3 = Math.Sqrt((BrPu ^ 2) - (Dist3 ^ 2))
+                Dist3 = Math.Sqrt((DistMitte ^ 2) - (Dist3 ^ 2))
                 PosBrLa(Br1, La1, Dist3, WMi, BrP, LaP)
             End If
             'Jetzt die Strecke minimieren:
@@ -2115,11 +2111,11 @@ Public Class Track
     Private Sub CheckMATask1()
         Dim AnzIx As Integer
         Dim Dgess, Distanz As Single
-        Dim Br, LK As Single
+        Dim Br, La As Single
         Dim ii As Long
         Dim iFiNr As Integer
-        Dim iArray() As Integer
-        Dim lArray() As Long
+        Dim iWPs() As Integer
+        Dim iFixes() As Long
         Dim NFi As Long
         Dim iMotor As Long = WPs(iFinish - 1).FixNr
         Aussenlandung()      'iFinish ist noch in aktueller Zeit
@@ -2135,40 +2131,40 @@ Public Class Track
             WPs(j).BrSng = GradToDez(WPs(j).Br)
             WPs(j).LaSng = GradToDez(WPs(j).La)
         Next
-        ReDim iArray(1)
-        ReDim lArray(1)
-        iArray(0) = iFinish - 2
-        iArray(1) = iFinish - 1
+        ReDim iWPs(1)
+        ReDim iFixes(1)
+        iWPs(0) = iFinish - 2
+        iWPs(1) = iFinish - 1
         For i As Long = iMotor To NFi                  'Radiuskreise der Wegpunkte durchsuchen
             Br = Fixes(i).Br
-            LK = Fixes(i).La
+            La = Fixes(i).La
             For j As Integer = iStart + 1 To iFinish - 1
                 ' The two most recently added points are skipped, so staying in a cylinder or
                 ' going straight back to the previous one adds nothing.
-                If j <> iArray(iArray.Length - 1) And j <> iArray(iArray.Length - 2) Then
-                    Kurs(Br, LK, WPs(j).BrSng, WPs(j).LaSng, Distanz)
+                If j <> iWPs(iWPs.Length - 1) And j <> iWPs(iWPs.Length - 2) Then
+                    Kurs(Br, La, WPs(j).BrSng, WPs(j).LaSng, Distanz)
                     If Distanz * 1000 < WPs(j).Radius Then
-                        ReDim Preserve iArray(iArray.Length)
-                        ReDim Preserve lArray(lArray.Length)
-                        iArray(iArray.Length - 1) = j
-                        lArray(lArray.Length - 1) = i
+                        ReDim Preserve iWPs(iWPs.Length)
+                        ReDim Preserve iFixes(iFixes.Length)
+                        iWPs(iWPs.Length - 1) = j
+                        iFixes(iFixes.Length - 1) = i
                     End If
                 End If
             Next
         Next
         AnzIx = WPs.Length - 1
-        ReDim Preserve WPs(WPs.Length + iArray.Length - 3)
-        Dim nn As Integer = iArray.Length - 2
+        ReDim Preserve WPs(WPs.Length + iWPs.Length - 3)
+        Dim nn As Integer = iWPs.Length - 2
         ' The last two old entries move to the end of the enlarged array, making room from iFinish
         ' on.
         For i As Integer = WPs.Length - 1 To WPs.Length - 2 Step -1
             WPs(i) = WPs(i - nn)
         Next
         For i As Integer = iFinish To iFinish + nn - 1
-            ' The added points start at index 2 of iArray and lArray; indices 0 and 1 only seed
+            ' The added points start at index 2 of iWPs and iFixes; indices 0 and 1 only seed
             ' the skip test.
-            WPs(i) = WPs(iArray(1 + i - iFinish + 1))
-            WPs(i).FixNr = lArray(1 + i - iFinish + 1)
+            WPs(i) = WPs(iWPs(1 + i - iFinish + 1))
+            WPs(i).FixNr = iFixes(1 + i - iFinish + 1)
         Next
         ' ifinishAlt keeps the old finish index; DrawTrack and DrawKurs rely on it.
         ifinishAlt = iFinish
@@ -2190,7 +2186,7 @@ Public Class Track
     ''' moment.
     ''' </summary>
     Private Sub CheckMATask2()
-        Dim Br, LK As Single
+        Dim Br, La As Single
         Dim ii As Long
         Dim iFiNr As Integer
         Dim NFi, iAnf As Long
@@ -2226,11 +2222,11 @@ Public Class Track
         Dim OK_MATask As Boolean = False    'und die nähesten Fixe zu dessen Radius ausfindig machen.
         For ii = iAnf To NFi
             Br = Fixes(ii).Br
-            LK = Fixes(ii).La
+            La = Fixes(ii).La
             For i As Integer = 2 To iFinish - 1
                 ' Points are told apart by name Na, and the two most recently added are skipped.
                 If WPs(i).Na <> MATWPs(MATWPs.Length - 1).Na And WPs(i).Na <> MATWPs(MATWPs.Length - 2).Na Then
-                    Kurs(Br, LK, WPs(i).BrSng, WPs(i).LaSng, Distanz)
+                    Kurs(Br, La, WPs(i).BrSng, WPs(i).LaSng, Distanz)
                     If Distanz * 1000 < WPs(i).Radius Then
                         ReDim Preserve MATWPs(MATWPs.Length)
                         MATWPs(MATWPs.Length - 1) = WPs(i)
