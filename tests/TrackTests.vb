@@ -45,14 +45,14 @@ Public Class TrackTests
         Return New Track(IgcData.Write(Path.Combine(Dir, kind & finished & ".igc"), kind, finished), Nothing, 0)
     End Function
 
-    ''' <summary>The report (Ausgabe.c) of one track as the main window shows it: headline and summary.</summary>
+    ''' <summary>The report (Ausgabe.ShowReport) of one track as the main window shows it: headline and summary.</summary>
     Private Shared Function Report(t As Track) As String
         Using f As New frmShowIGC
             [Global].Tr = {t, Nothing, Nothing}
             [Global].VisibleRedBlueGreen = {True, False, False}
             [Global].ShowActual = True : [Global].ShowSummary = True : [Global].ShowSection = False : [Global].SpecSect = False
             Dim a As New Ausgabe(f)
-            a.c(f.txtBox, t.Ti1 - 600)
+            a.ShowReport(f.txtBox, t.Ti1 - 600)
             Return f.txtBox.Text
         End Using
     End Function

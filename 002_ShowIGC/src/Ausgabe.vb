@@ -145,7 +145,7 @@ Public Class Ausgabe
                     ' cosines; TAS2 is the squared airspeed. Example: 30 m/s ground speed with a 5
                     ' m/s wind blowing along the track gives sqrt(25 + 900 - 300) = 25 m/s, which
                     ' is 90 km/h.
-                    TAS2 = Track.Wi.wi ^ 2 + Vgnd ^ 2 - 2 * Vgnd * Track.Wi.wi * Math.Cos(x * 3.14159265 / 180)
+                    TAS2 = Track.Wi.wi ^ 2 + Vgnd ^ 2 - 2 * Vgnd * Track.Wi.wi * Math.Cos(x * Track.pi / 180)
                     e(9, ih) = Math.Round(Math.Sqrt(TAS2) * 3.6, 2) 'Vko in km/h
                     'Radius:
                     k = 0
@@ -153,10 +153,10 @@ Public Class Ausgabe
                     If k <> 0 Then 'ist gCircle, Tendenz nach unten wird verneint:
                         ' Circle radius r = v·k/(2π), taking k as the circle time. Example: 25 m/s
                         ' and k = 30 gives about 119 m.
-                        r = (k * (Math.Sqrt(TAS2)) / 2 / 3.14159265)
+                        r = (k * (Math.Sqrt(TAS2)) / 2 / Track.pi)
                         ' Bank angle from tan φ = v²/(r·g), where TAS2 is already v². Example: 625 /
                         ' 119 / 9.81 gives about 0.535, which is about 28°.
-                        n = (Math.Atan(TAS2 / r / 9.81)) * 180 / 3.14159265
+                        n = (Math.Atan(TAS2 / r / 9.81)) * 180 / Track.pi
                         e(10, ih) = r.ToString("0")
                         e(11, ih) = n
                     Else
@@ -267,7 +267,7 @@ Public Class Ausgabe
     ''' view. Otherwise the time is stored in ti before any block is computed, because
     ''' ComputeGeneral reads it.
     ''' </summary>
-    Sub c(ByRef tb As TextBox, zeit As Integer)
+    Sub ShowReport(ByRef tb As TextBox, zeit As Integer)
         Dim s As String, n, i As Integer
         Dim di As Double, sIAS As String
         If SpecSect Then
@@ -1167,7 +1167,7 @@ Public Class Ausgabe
             If j <= Tr(i).iFinish Then
                 'head wind component:
                 Da = Tr(i).WPs(j).dir - Track.Wi.dir + 180
-                Dim VwT As Single = Track.Wi.wi * Math.Cos(Da * 3.14159265 / 180)
+                Dim VwT As Single = Track.Wi.wi * Math.Cos(Da * Track.pi / 180)
                 ' For AAT the previous area must be reached before the leg counts.
                 If Not Tr(i).AATask Or (Tr(i).AATask And Tr(i).AAWPs(j - 1).OK) Then
                     If (Not Tr(i).AATask And Tr(i).WPs(j).ti > 0) Or (Tr(i).AATask And Tr(i).AAWPs(j).OK) Then

@@ -152,7 +152,7 @@ Partial Public Class frmShowIGC
         End If
         picMap.Invalidate()
         picBaro.Invalidate()
-        Aus.c(txtBox, Zeit)
+        Aus.ShowReport(txtBox, Zeit)
     End Sub
 
     Private Sub picMap_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picMap.Paint
