@@ -124,16 +124,16 @@ Public Class Baro
                                 g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                             End If
                             If ShowSection Then
-                                x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ti)
-                                y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ho)
+                                x1 = TiToX(Tr(tn).Fixes(Tr(tn).Abschnitte(0, Tr(tn).NrA)).Ti)
+                                y1 = HtoY(Tr(tn).Fixes(Tr(tn).Abschnitte(0, Tr(tn).NrA)).Ho)
                                 g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
                                 g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                                 lu = Tr(tn).NrA + 1
                                 ' For the last section the end index is clamped, so both marks
                                 ' fall on the same column of a.
-                                If lu > UBound(Tr(tn).a, 2) Then lu = UBound(Tr(tn).a, 2)
-                                x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, lu)).Ti)
-                                y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, lu)).Ho)
+                                If lu > UBound(Tr(tn).Abschnitte, 2) Then lu = UBound(Tr(tn).Abschnitte, 2)
+                                x1 = TiToX(Tr(tn).Fixes(Tr(tn).Abschnitte(0, lu)).Ti)
+                                y1 = HtoY(Tr(tn).Fixes(Tr(tn).Abschnitte(0, lu)).Ho)
                                 g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
                                 g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                             End If
@@ -202,14 +202,14 @@ Public Class Baro
                             g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                         End If
                         If ShowSection Then
-                            x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ti - Tr(tn).Ti0)
-                            y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, Tr(tn).NrA)).Ho)
+                            x1 = TiToX(Tr(tn).Fixes(Tr(tn).Abschnitte(0, Tr(tn).NrA)).Ti - Tr(tn).Ti0)
+                            y1 = HtoY(Tr(tn).Fixes(Tr(tn).Abschnitte(0, Tr(tn).NrA)).Ho)
                             g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
                             g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                             ipp = Tr(tn).NrA + 1
-                            If ipp > UBound(Tr(tn).a, 2) Then ipp = UBound(Tr(tn).a, 2)
-                            x1 = TiToX(Tr(tn).Fixes(Tr(tn).a(0, ipp)).Ti - Tr(tn).Ti0)
-                            y1 = HtoY(Tr(tn).Fixes(Tr(tn).a(0, ipp)).Ho)
+                            If ipp > UBound(Tr(tn).Abschnitte, 2) Then ipp = UBound(Tr(tn).Abschnitte, 2)
+                            x1 = TiToX(Tr(tn).Fixes(Tr(tn).Abschnitte(0, ipp)).Ti - Tr(tn).Ti0)
+                            y1 = HtoY(Tr(tn).Fixes(Tr(tn).Abschnitte(0, ipp)).Ho)
                             g.FillEllipse(pen.Brush, x1 - 5, y1 - 5, 10, 10)
                             g.FillEllipse(Brushes.White, x1 - 3, y1 - 3, 6, 6)
                         End If

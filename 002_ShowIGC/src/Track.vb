@@ -204,9 +204,9 @@ Public Class Track
         Dim s As Double = 0
         '
         x = 0
-        x = a.GetUpperBound(1)
+        x = Abschnitte.GetUpperBound(1)
         For i As Long = 0 To x
-            s += Fixes(a(0, i)).Ho
+            s += Fixes(Abschnitte(0, i)).Ho
         Next
         s = s / (x + 1)
         Return Math.Round(s / 100) * 100
@@ -340,12 +340,12 @@ Public Class Track
         ' Draws rings at the start of section NrA and of the next section, or the same one again
         ' when NrA is the last column.
         If [Global].ShowSection Then
-            aktKarte.BrLa_xy(Fixes(a(0, NrA)).Br, Fixes(a(0, NrA)).La, xP, yP)
+            aktKarte.BrLa_xy(Fixes(Abschnitte(0, NrA)).Br, Fixes(Abschnitte(0, NrA)).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
             gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
             s = NrA + 1
-            If s > UBound(a, 2) Then s = NrA
-            aktKarte.BrLa_xy(Fixes(a(0, s)).Br, Fixes(a(0, s)).La, xP, yP)
+            If s > UBound(Abschnitte, 2) Then s = NrA
+            aktKarte.BrLa_xy(Fixes(Abschnitte(0, s)).Br, Fixes(Abschnitte(0, s)).La, xP, yP)
             gr.FillEllipse(stift.Brush, xP - 5, yP - 5, 10, 10)
             gr.FillEllipse(Brushes.White, xP - 3, yP - 3, 6, 6)
         End If
@@ -877,7 +877,7 @@ Public Class Track
         End If
     End Sub
     Public Sub MakeSections()
-        'Teilt den Flug in Gleit- (0) und Kreisabschnitte (1) auf und legt sie in a() ab.
+        'Teilt den Flug in Gleit- (0) und Kreisabschnitte (1) auf und legt sie in Abschnitte() ab.
         Dim iEnd As Integer
         Dim LetzterWP As Boolean = False
         Dim dn, iAnf, nA, Modus As Integer
@@ -942,16 +942,16 @@ Public Class Track
                             nn = nn + 1
                         Else
                             If iFx = iAnf Then
-                                ReDim Preserve a(1, nA)
+                                ReDim Preserve Abschnitte(1, nA)
                                 nA = nA + 1
-                                a(1, nA - 1) = 0
-                                a(0, nA - 1) = iAnf
+                                Abschnitte(1, nA - 1) = 0
+                                Abschnitte(0, nA - 1) = iAnf
                             End If
                             iFx = iFx + nn
-                            ReDim Preserve a(1, nA)
+                            ReDim Preserve Abschnitte(1, nA)
                             nA = nA + 1
-                            a(1, nA - 1) = 1
-                            a(0, nA - 1) = iFx
+                            Abschnitte(1, nA - 1) = 1
+                            Abschnitte(0, nA - 1) = iFx
                             Exit Do
                         End If
                     Loop
@@ -979,10 +979,10 @@ Public Class Track
                                 ' A circling section that turned less than 270° in total is
                                 ' dropped, and the glide before it continues. Verbunden stops the
                                 ' glide branch from opening a new column.
-                                If Ku(iFx, iFx - a(0, nA - 1)) < 270 Then
+                                If Ku(iFx, iFx - Abschnitte(0, nA - 1)) < 270 Then
                                     Verbunden = True
                                     nA = nA - 1
-                                    ReDim Preserve a(1, nA)
+                                    ReDim Preserve Abschnitte(1, nA)
                                     Modus = 0
                                     Exit Do
                                 End If
@@ -995,10 +995,10 @@ Public Class Track
                     If Verbunden Then
                         Verbunden = False
                     Else
-                        ReDim Preserve a(1, nA)
+                        ReDim Preserve Abschnitte(1, nA)
                         nA = nA + 1
-                        a(0, nA - 1) = iFx
-                        a(1, nA - 1) = 0
+                        Abschnitte(0, nA - 1) = iFx
+                        Abschnitte(1, nA - 1) = 0
                     End If
                     Do
                         If iFx + dn >= iEnd Then
@@ -1018,8 +1018,8 @@ Public Class Track
         Next
         ' The closing column holds the end fix of the last leg, so section n always ends where
         ' column n + 1 starts; its a(1) stays 0.
-        ReDim Preserve a(1, nA)
-        a(0, nA) = iEnd
+        ReDim Preserve Abschnitte(1, nA)
+        Abschnitte(0, nA) = iEnd
         GlobalData()
     End Sub
     Structure DataSect
@@ -1122,7 +1122,7 @@ Public Class Track
     Public CoStartzeit As String
     Public Ti1, Ti2 As Integer
     Public mCR As Single
-    Public a(,) As Integer    'Abschnitte
+    Public Abschnitte(,) As Integer
     Public NrA As Integer
     Public AltCircle As Integer
     Public deltaT, dtCircle As Integer
@@ -1165,19 +1165,19 @@ Public Class Track
     ''' Returns the column of a() whose first fix time is the last one not after t. A t before
     ''' column 1 gives 0, a t after the last column gives UBound(a, 2), and any exception gives 0.
     ''' </summary>
-    Public Function FindeNrA(ByVal t As Integer) As Integer        'Sucht bei Integrationszeit t den Abschnitt aus a()
+    Public Function FindeNrA(ByVal t As Integer) As Integer        'Sucht bei Integrationszeit t den Abschnitt aus Abschnitte()
         'Die dazu gehörenden Fixeintrage sind im Bereich [Fixes[a[t, i], Fixes[a(t, i+1]-1]
         Dim ii As Integer
         ' Outside UTC mode, t is relative to Ti0.
         If Not [Global].UTC Then t += Ti0
         Try
-            For i As Integer = 1 To UBound(a, 2)
-                If t < Fixes(a(0, i)).Ti Then
+            For i As Integer = 1 To UBound(Abschnitte, 2)
+                If t < Fixes(Abschnitte(0, i)).Ti Then
                     ii = i - 1
                     Exit Try
                 End If
             Next
-            ii = UBound(a, 2)
+            ii = UBound(Abschnitte, 2)
         Catch ex As Exception
             ii = 0
         End Try
@@ -1226,12 +1226,12 @@ Public Class Track
             If Not [Global].UTC Then t -= Ti0
             Me.NrA = Me.FindeNrA(t)         'Abschnittsnummer des Zeitpunktes t finden 
             'Diese Funktion ermittelt die Daten des Zeitpunktes t
-            Me.DaSect.GlideCircle = a(1, Me.NrA)                               'ist Gleitabschnitt oder "kreisender" Abschnitt?
-            i = Me.FindeIx(Me.Fixes(Me.a(0, NrA)).Ti)                             'Eintrag Numer des Beginns des Abschnitts
-            If NrA + 1 > UBound(a, 2) Then                                       'wenn letzter Abschnitt, dann Eintrag vom Endzeitpunkt des Tracks
+            Me.DaSect.GlideCircle = Abschnitte(1, Me.NrA)                               'ist Gleitabschnitt oder "kreisender" Abschnitt?
+            i = Me.FindeIx(Me.Fixes(Me.Abschnitte(0, NrA)).Ti)                             'Eintrag Numer des Beginns des Abschnitts
+            If NrA + 1 > UBound(Abschnitte, 2) Then                                       'wenn letzter Abschnitt, dann Eintrag vom Endzeitpunkt des Tracks
                 jj = Me.FindeIx(Ti1)
             Else                                                                  'sonst Eintrag zum Abschnitt des Zeitpunkts t
-                jj = Me.FindeIx(Me.Fixes(Me.a(0, NrA + 1)).Ti)
+                jj = Me.FindeIx(Me.Fixes(Me.Abschnitte(0, NrA + 1)).Ti)
             End If
             Me.DaSect.dAlt = Me.Fixes(jj).Ho - Me.Fixes(i).Ho                  'Höhendifferenz innerhalb des Abschnitts
             Me.DaSect.Direction = Kurs(Me.Fixes(i).Br, Me.Fixes(i).La, Me.Fixes(jj).Br, Me.Fixes(jj).La, Me.DaSect.dDist) 'Richtung und Strecke vom Abschnittsanfang bis zum Ende
@@ -1329,7 +1329,7 @@ Public Class Track
                     ' Time gained or lost against the flight's mean climb. For example, 300 m at
                     ' 1.5 m/s would take 200 s, so a 150 s climb gives 50.
                     .Ti = CInt((.dAlt / mCR) - .dTime)
-                    Dim zNA As Integer = Fixes(a(0, NrA)).Ti
+                    Dim zNA As Integer = Fixes(Abschnitte(0, NrA)).Ti
                     ' TiLeg uses the mean climb of the first point reached after this section
                     ' starts; a NaN or 0 climb gives 0.
                     For iii As Integer = iStart To iFinish
@@ -1401,17 +1401,17 @@ Public Class Track
         Dim nGn, nStr, nDist, nIAs, nTAS As Single
         Dim dW As Single
         nCircle = 0
-        If IsNothing(a) Then Exit Sub
+        If IsNothing(Abschnitte) Then Exit Sub
         ' Height gain and time are summed over all circling sections. The loop bound leaves out
         ' the closing column, so i + 1 stays valid.
-        For i = 0 To UBound(a, 2) - 1
-            If a(1, i) = 1 Then
+        For i = 0 To UBound(Abschnitte, 2) - 1
+            If Abschnitte(1, i) = 1 Then
                 If [Global].EnergyBased Then
-                    dAlt = dAlt + HEnergie(a(0, i + 1)) - HEnergie(a(0, i))
+                    dAlt = dAlt + HEnergie(Abschnitte(0, i + 1)) - HEnergie(Abschnitte(0, i))
                 Else
-                    dAlt = dAlt + Fixes(a(0, i + 1)).Ho - Fixes(a(0, i)).Ho
+                    dAlt = dAlt + Fixes(Abschnitte(0, i + 1)).Ho - Fixes(Abschnitte(0, i)).Ho
                 End If
-                dt = dt + Fixes(a(0, i + 1)).Ti - Fixes(a(0, i)).Ti
+                dt = dt + Fixes(Abschnitte(0, i + 1)).Ti - Fixes(Abschnitte(0, i)).Ti
                 nCircle = nCircle + 1
             End If
         Next
@@ -1460,17 +1460,17 @@ Public Class Track
             dd = 0
             WPs(i).mFL = 0
             For ii As Integer = iaa To ibb
-                WPs(i).mFL += Fixes(a(0, ii)).Ho
-                If a(1, ii) = 1 Then        'kreisender Abschnitt
+                WPs(i).mFL += Fixes(Abschnitte(0, ii)).Ho
+                If Abschnitte(1, ii) = 1 Then        'kreisender Abschnitt
                     If [Global].EnergyBased Then
-                        dAlt = dAlt + HEnergie(a(0, ii + 1)) - HEnergie(a(0, ii))
+                        dAlt = dAlt + HEnergie(Abschnitte(0, ii + 1)) - HEnergie(Abschnitte(0, ii))
                     Else
-                        dAlt = dAlt + Fixes(a(0, ii + 1)).Ho - Fixes(a(0, ii)).Ho
+                        dAlt = dAlt + Fixes(Abschnitte(0, ii + 1)).Ho - Fixes(Abschnitte(0, ii)).Ho
                     End If
-                    dt = dt + Fixes(a(0, ii + 1)).Ti - Fixes(a(0, ii)).Ti
+                    dt = dt + Fixes(Abschnitte(0, ii + 1)).Ti - Fixes(Abschnitte(0, ii)).Ti
                     WPs(i).nCircle += 1
                 Else                      'Gleitabschnitt
-                    SectionData(Fixes(a(0, ii)).Ti)      'Zeitpunkt des 1. Fixeintrags dieses Abschnitts
+                    SectionData(Fixes(Abschnitte(0, ii)).Ti)      'Zeitpunkt des 1. Fixeintrags dieses Abschnitts
                     If [Global].EnergyBased Then
                         ' Summing distance / glide ratio and dividing the total distance by that
                         ' sum gives a distance-weighted harmonic mean. For example, 10 km at 40
@@ -1483,7 +1483,7 @@ Public Class Track
                     sIAS = sIAS + (DaSect.IAS * DaSect.dDist)
                     sTAS = sTAS + (DaSect.TAS * DaSect.dDist)
                     ' Weg is the fix-to-fix track length of the glides only.
-                    For iii As Integer = a(0, ii) To a(0, ii + 1) - 1
+                    For iii As Integer = Abschnitte(0, ii) To Abschnitte(0, ii + 1) - 1
                         dWKu = Kurs(Fixes(iii + 1).Br, Fixes(iii + 1).La, Fixes(iii).Br, Fixes(iii).La, dW)
                         WPs(i).Weg += dW
                     Next
@@ -1494,19 +1494,19 @@ Public Class Track
             ' start, leaving out the drift while circling. Weg_oK is the straight distance from
             ' that start to the chained end.
             For ii As Integer = iaa To ibb             'Schleife über die Zeit (Eintragsnummer)
-                If a(1, ii) = 0 Then
+                If Abschnitte(1, ii) = 0 Then
                     If POCorrect Then
                         POCorrect = False
-                        WPs(i).Br1_oK = Fixes(a(0, ii)).Br
-                        WPs(i).La1_oK = Fixes(a(0, ii)).La
+                        WPs(i).Br1_oK = Fixes(Abschnitte(0, ii)).Br
+                        WPs(i).La1_oK = Fixes(Abschnitte(0, ii)).La
                         WPs(i).Br2_oK = WPs(i).Br1_oK
                         WPs(i).La2_oK = WPs(i).La1_oK
                     End If
                     Dim BrK, L_K, Br_, L_ As Single
-                    BrK = Fixes(a(0, ii)).Br                 'Anfangspunkt des Abschnitts
-                    L_K = Fixes(a(0, ii)).La
-                    Br_ = Fixes(a(0, ii + 1) - 1).Br          'Endpunkt des Abschnitts
-                    L_ = Fixes(a(0, ii + 1) - 1).La
+                    BrK = Fixes(Abschnitte(0, ii)).Br                 'Anfangspunkt des Abschnitts
+                    L_K = Fixes(Abschnitte(0, ii)).La
+                    Br_ = Fixes(Abschnitte(0, ii + 1) - 1).Br          'Endpunkt des Abschnitts
+                    L_ = Fixes(Abschnitte(0, ii + 1) - 1).La
                     Dim k As Single = Kurs(BrK, L_K, Br_, L_, dd)
                     PosBrLa(WPs(i).Br2_oK, WPs(i).La2_oK, dd, k, WPs(i).Br2_oK, WPs(i).La2_oK)
                 End If
@@ -1572,24 +1572,24 @@ Public Class Track
 
         Dim j, x As Integer
         j = 0
-        x = a.GetUpperBound(1)
+        x = Abschnitte.GetUpperBound(1)
         For i = 0 To x
-            If a(1, i) = 1 Then
+            If Abschnitte(1, i) = 1 Then
                 ReDim Preserve CR(j)
                 ReDim Preserve TRel(j)
                 ReDim Preserve CRNr(j)
                 Dim iEnd As Long
                 ' A circling section that is the last column ends at the log's last fix.
                 If i < x Then
-                    iEnd = a(0, i + 1)
+                    iEnd = Abschnitte(0, i + 1)
                 Else : iEnd = NFix - 1
                 End If
-                TRel(j) = Fixes(iEnd).Ti - Fixes(a(0, i)).Ti  'Dauer dieses Steigabschnitts
+                TRel(j) = Fixes(iEnd).Ti - Fixes(Abschnitte(0, i)).Ti  'Dauer dieses Steigabschnitts
                 ' SectionData expects time relative to Ti0 unless UTC is set.
                 If [Global].UTC Then
-                    SectionData(Fixes(a(0, i)).Ti)
+                    SectionData(Fixes(Abschnitte(0, i)).Ti)
                 Else
-                    SectionData(Fixes(a(0, i)).Ti - Ti0)
+                    SectionData(Fixes(Abschnitte(0, i)).Ti - Ti0)
                 End If
                 If [Global].EnergyBased Then
                     CR(j) = DaSect.CRe

@@ -194,7 +194,7 @@ Partial Public Class frmShowIGC
             If Baro.CRSelect = 0 Then Exit Sub
             ' The chosen climb: the time at the start of its section.
             Dim t As Track = Tr(Baro.iSelect)
-            Zeit = t.Fixes(t.a(0, t.CRNr(Baro.CRSelect - 1))).Ti
+            Zeit = t.Fixes(t.Abschnitte(0, t.CRNr(Baro.CRSelect - 1))).Ti
             If Not UTC Then Zeit -= AktTrack.Ti0
         Else
             Zeit = Baro.XToTi(e.X)
