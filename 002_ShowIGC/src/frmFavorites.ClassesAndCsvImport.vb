@@ -300,7 +300,7 @@ Partial Public Class frmFavorites
         Dim CN As String
         Dim Dist As Single
         Dim Last As Integer
-        Dim Penal As String = CStr(0)
+        Dim Penal As String = "0"
         Dim Grp As String = ""
         Dim zeile As String
         Dim Team As Integer
@@ -355,7 +355,7 @@ Partial Public Class frmFavorites
     End Sub
     'Loads a single CSV like the FAI18.csv
     Private Sub LoadCSV(Pfad As String)
-        Dim CN As String, Dist As Single, Last As Integer, Penal As String = CStr(0), Grp As String = ""
+        Dim CN As String, Dist As Single, Last As Integer, Penal As String = "0", Grp As String = ""
         Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
         Dim f As StreamReader = New StreamReader(Pfad, enc)
         Dim hi As Integer
@@ -421,7 +421,7 @@ Partial Public Class frmFavorites
     End Sub
 
     Private Sub LoadCSV()
-        Dim CN As String, Dist As Single, Last As Integer, Penal As String = CStr(0), Grp As String = ""
+        Dim CN As String, Dist As Single, Last As Integer, Penal As String = "0", Grp As String = ""
         diaOpenFile.Multiselect = True
         diaOpenFile.Filter = "CSV files (*.CSV)|*.CSV|All files (*.*)|*.*"
         If diaOpenFile.ShowDialog = Windows.Forms.DialogResult.OK Then
