@@ -504,15 +504,15 @@ Public Class Ausgabe
     ''' </summary>
     Sub MakeSummary()
         Dim j, i, si(2) As Integer, dTi As Int64
-        Dim w, deltaW As String, x As Single
+        Dim w, Wert As String, x As Single
         Te(2) = ""
         If nTr = 0 Then Exit Sub
         w = Eintrag("SUMMARY", 0, 0) & vbCrLf
         w &= Eintrag("Dist.:", 0, 0) 'Gesamtdistanz ohne Fixes
         For i = 0 To nTr - 1 'Summary für Red, Blue, Green
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
-                deltaW = Math.Round(Tr(i).Strecke, 1)
-                w &= Eintrag(deltaW, i + 1, 2)
+                Wert = Math.Round(Tr(i).Strecke, 1)
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf
@@ -522,10 +522,10 @@ Public Class Ausgabe
                 ' Percent of task distance is shown only for racing tasks; AAT and MAT leave it
                 ' blank.
                 If Not Tr(i).AATask And Not MATask Then
-                    deltaW = Math.Round(Tr(i).Strecke / Tr(i).WPs(Tr(i).iFinish).e * 100, 2) & " %"
-                Else : deltaW = ""
+                    Wert = Math.Round(Tr(i).Strecke / Tr(i).WPs(Tr(i).iFinish).e * 100, 2) & " %"
+                Else : Wert = ""
                 End If
-                w &= Eintrag(deltaW, i + 1, 2)
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf
@@ -534,27 +534,27 @@ Public Class Ausgabe
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
                 ' Elapsed time runs from Ti00 to Ti2 when Ti2 is set, otherwise to Ti1.
                 If Tr(i).Ti2 = 0 Then
-                    deltaW = SekToHHMMSS(Tr(i).Ti1 - Tr(i).Ti00)
+                    Wert = SekToHHMMSS(Tr(i).Ti1 - Tr(i).Ti00)
                 Else
-                    deltaW = SekToHHMMSS(Tr(i).Ti2 - Tr(i).Ti00)
+                    Wert = SekToHHMMSS(Tr(i).Ti2 - Tr(i).Ti00)
                 End If
-                w &= Eintrag(deltaW, i + 1, 2)
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf
         w &= Eintrag("Miss Fix:", 0, 0)
         For i = 0 To nTr - 1 'Summary für Red, Blue, Green
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
-                deltaW = Tr(i).MissingFixes
-                w &= Eintrag(deltaW, i + 1, 2)
+                Wert = Tr(i).MissingFixes
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf
         w &= Eintrag("Mis Fix%:", 0, 0)
         For i = 0 To nTr - 1 'Summary für Red, Blue, Green
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
-                deltaW = Math.Round(Tr(i).MissFixesProz, 2)
-                w &= Eintrag(deltaW, i + 1, 2)
+                Wert = Math.Round(Tr(i).MissFixesProz, 2)
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf
@@ -575,8 +575,8 @@ Public Class Ausgabe
                 ElseIf MATask And dTi > 0 Then
                     If dTi < Tr(i).MATime Then dTi = Tr(i).MATime
                 End If
-                If dTi > 0 Then deltaW = Math.Round(Tr(i).Strecke / dTi * 3600, 2) Else deltaW = ""
-                w &= Eintrag(deltaW, i + 1, 2)
+                If dTi > 0 Then Wert = Math.Round(Tr(i).Strecke / dTi * 3600, 2) Else Wert = ""
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf
@@ -610,8 +610,8 @@ Public Class Ausgabe
                 ' Height difference between the fixes nearest Ti1 and Ti0.
                 si(0) = Tr(i).FindeIx(Tr(i).Ti0)
                 si(1) = Tr(i).FindeIx(Tr(i).Ti1)
-                deltaW = Tr(i).Fixes(si(1)).Ho - Tr(i).Fixes(si(0)).Ho
-                w &= Eintrag(deltaW, i + 1, 2)
+                Wert = Tr(i).Fixes(si(1)).Ho - Tr(i).Fixes(si(0)).Ho
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf
@@ -715,8 +715,8 @@ Public Class Ausgabe
         For i = 0 To nTr - 1
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
                 x = Tr(i).Weg - Tr(i).Weg_oK
-                deltaW = x.ToString("0.0")
-                w &= Eintrag(deltaW, i + 1, 2)
+                Wert = x.ToString("0.0")
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         'Umweg [%]
@@ -725,8 +725,8 @@ Public Class Ausgabe
         For i = 0 To nTr - 1
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
                 Dim dw As Double = Math.Round((Tr(i).Weg - Tr(i).Weg_oK) / Tr(i).WPs(Tr(i).iFinish).e * 100, 1)
-                deltaW = dw.ToString("0.0")
-                w &= Eintrag(deltaW, i + 1, 2)
+                Wert = dw.ToString("0.0")
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         'Differenz direkt / optimal
@@ -735,8 +735,8 @@ Public Class Ausgabe
         For i = 0 To nTr - 1
             If Not IsNothing(Tr(i)) And VisibleRedBlueGreen(i) Then
                 Dim delta As Double = Math.Round(Tr(i).Weg_oK - Tr(i).WPs(Tr(i).iFinish).e, 1)
-                deltaW = delta.ToString("0.0")
-                w &= Eintrag(deltaW, i + 1, 2)
+                Wert = delta.ToString("0.0")
+                w &= Eintrag(Wert, i + 1, 2)
             End If
         Next
         w &= vbCrLf & vbCrLf
